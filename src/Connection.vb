@@ -1,0 +1,23 @@
+Imports System.Data.SqlClient
+Imports System.Drawing.Printing
+
+
+Public Class Connection
+
+    Public banco As SqlConnection
+
+    Function SqlConn() As SqlConnection
+        Try
+            ' Waits up to 99 seconds to connect; construction failures return Nothing, not an
+            ' exception.
+            Return (New SqlConnection(CadSis.StringConexao & ";Connection Timeout=99"))
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
+
+    Sub New()
+        banco = New SqlClient.SqlConnection(CadSis.StringConexao)
+    End Sub
+
+End Class

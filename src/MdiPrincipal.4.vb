@@ -1,0 +1,607 @@
+Partial Public Class MdiPrincipal
+    Inherits System.Windows.Forms.Form
+
+    'MENU - Contratação de Temporários Sem Processo Seletivo MODO = 17 
+    Private Sub TemporarioSemProcessoSeletivoElement_Click(sender As Object, e As EventArgs) Handles TemporarioSemProcessoSeletivoElement.Click
+
+        ' Each menu handler below follows this pattern. The grid is cleared only when the mode
+        ' changes, so clicking the menu of the current mode keeps the rows already read. Columns
+        ' are cleared before the data source is dropped so that the next source builds its own
+        ' columns instead of reusing the previous mode's layout.
+        If CadSis.Modo <> 17 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            ' Reset the progress bar so a new read starts from zero.
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        ' The mode must be set before Habilita, which decides the CSV or database source and the
+        ' checkbox visibility from CadSis.Modo.
+        CadSis.Modo = 17
+        ' Generate and Print are disabled on every click, even when the mode is unchanged and the
+        ' grid keeps its rows.
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        ' Hide the two-line mode layout so that only lblModo shows the mode name.
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        ' This runs before Habilita, so the grid is shown before the CSV button and its label are
+        ' updated.
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        ' Mode 17 is the only mode here that asks for the admission CSV.
+        lblTexto.Text = "Aguardando a leitura do CSV da Admissão!"
+
+        lblModo.Text = "Contratação Temporários Sem Processo Seletivo"
+    End Sub
+    'MENU - Concurso Público Efetivo MODO = 18
+    Private Sub ConcursoPublicoEfetivoElement_Click(sender As Object, e As EventArgs) Handles ConcursoPublicoEfetivoElement.Click
+        If CadSis.Modo <> 18 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 18
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        ' Modes 18 to 23 share this selection-process message. Only lblModo tells them apart.
+        lblTexto.Text = "Aguardando a leitura do CSV do Processo de Seleção!"
+
+        lblModo.Text = "Concurso Público Efetivo"
+    End Sub
+
+    'MENU - Concurso Público Temporário MODO = 19
+    Private Sub ConcursoPublicoTemporarioElement_Click(sender As Object, e As EventArgs) Handles ConcursoPublicoTemporarioElement.Click
+        If CadSis.Modo <> 19 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 19
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV do Processo de Seleção!"
+
+        lblModo.Text = "Concurso Público Temporário"
+    End Sub
+
+    'MENU - Convocação MODO = 20
+    Private Sub ConvocacaoElement_Click(sender As Object, e As EventArgs) Handles ConvocacaoElement.Click
+        If CadSis.Modo <> 20 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 20
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV do Processo de Seleção!"
+
+        lblModo.Text = "Convocação"
+    End Sub
+
+    'MENU - Lista Classificação MODO = 21
+    Private Sub ListaClassificacaoElement_Click(sender As Object, e As EventArgs) Handles ListaClassificacaoElement.Click
+        If CadSis.Modo <> 21 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 21
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV do Processo de Seleção!"
+
+        lblModo.Text = "Lista Classificação"
+    End Sub
+
+    'MENU - Prazo Prorrogação MODO = 22
+    Private Sub PrazoProrrogacaoElement_Click(sender As Object, e As EventArgs) Handles PrazoProrrogacaoElement.Click
+        If CadSis.Modo <> 22 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 22
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV do Processo de Seleção!"
+
+        lblModo.Text = "Prazo Prorrogação"
+    End Sub
+
+    'MENU - Processo Seletivo Simplificado MODO = 23
+    Private Sub ProcessoSeletivoSimplificadoElement_Click(sender As Object, e As EventArgs) Handles ProcessoSeletivoSimplificadoElement.Click
+        If CadSis.Modo <> 23 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 23
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV do Processo de Seleção!"
+
+        lblModo.Text = "Processo Seletivo Simplificado"
+    End Sub
+
+    'MENU - Aposentadoria MODO = 24
+    Private Sub aposentadoriaElement_Click(sender As Object, e As EventArgs) Handles aposentadoriaElement.Click
+        If CadSis.Modo <> 24 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 24
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        ' Modes 24 to 27 share this retirement message.
+        lblTexto.Text = "Aguardando a leitura do CSV da Aposentadoria!"
+
+        lblModo.Text = "Aposentadoria"
+    End Sub
+    'MENU - Apostila Retificatória Aposentadoria MODO = 25
+    Private Sub ApostilaRetificatoriaAposentadoriaElement_Click(sender As Object, e As EventArgs) Handles ApostilaRetificatoriaAposentadoriaElement.Click
+        If CadSis.Modo <> 25 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 25
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV da Aposentadoria!"
+
+        lblModo.Text = "Apostila Retificatória Aposentadoria"
+    End Sub
+
+    'MENU - Apostila Retificatória Complemento Proventos Aposentadoria MODO = 26
+    Private Sub ApostilaRetificatoriaComplementoProventosAposentadoriaElement_Click(sender As Object, e As EventArgs) Handles ApostilaRetificatoriaComplementoProventosAposentadoriaElement.Click
+        If CadSis.Modo <> 26 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 26
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV da Aposentadoria!"
+
+        lblModo.Text = "Apostila Retificatória Complemento Proventos Aposentadoria"
+    End Sub
+
+    'MENU - Complemento Proventos Aposentadoria MODO = 27
+    Private Sub ComplementoProventosAposentadoriaElement_Click(sender As Object, e As EventArgs) Handles ComplementoProventosAposentadoriaElement.Click
+        If CadSis.Modo <> 27 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 27
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV da Aposentadoria!"
+
+        lblModo.Text = "Complemento Proventos Aposentadoria"
+    End Sub
+
+    'MENU - Apostila Retificatória Complemento Proventos Pensão MODO = 28
+    Private Sub ApostilaRetificatoriaComplementoProventosPensaoElement_Click(sender As Object, e As EventArgs) Handles ApostilaRetificatoriaComplementoProventosPensaoElement.Click
+        If CadSis.Modo <> 28 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 28
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        ' Modes 28 to 31 share this pension message.
+        lblTexto.Text = "Aguardando a leitura do CSV de Pensão!"
+
+        lblModo.Text = "Apostila Retificatoria Complemento Proventos Pensao"
+    End Sub
+    'MENU - Apostila Retificatória Pensão MODO = 29
+    Private Sub ApostilaRetificatoriaPensaoElement_Click(sender As Object, e As EventArgs) Handles ApostilaRetificatoriaPensaoElement.Click
+        If CadSis.Modo <> 29 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 29
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV de Pensão!"
+
+        lblModo.Text = "Apostila Retificatoria Pensao"
+    End Sub
+    'MENU - Complemento Proventos Pensão MODO = 30
+    Private Sub ComplementoProventosPensaoElement_Click(sender As Object, e As EventArgs) Handles ComplementoProventosPensaoElement.Click
+        If CadSis.Modo <> 30 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 30
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV de Pensão!"
+
+        lblModo.Text = "Complemento Proventos Pensao"
+    End Sub
+    'MENU - Pensão MODO = 31
+    Private Sub pensaoElement_Click(sender As Object, e As EventArgs) Handles pensaoElement.Click
+        If CadSis.Modo <> 31 Then
+            Me.CSVGridView.Columns.Clear()
+            Me.CSVGridControl.DataSource = Nothing
+            Me.CSVGridControl.RefreshDataSource()
+            Me.CSVGridView.RefreshData()
+            Me.BarraCarregamento.EditValue = 0
+        End If
+
+        CadSis.Modo = 31
+        GerarButton.Enabled = False
+        ImprimirButton.Enabled = False
+
+        Me.lblModo.Visible = True
+        Me.TxtModo1.Visible = False
+        Me.TxtModo2.Visible = False
+        Me.modoTableLayoutPanel.Visible = False
+        Me.PainelModo.Visible = True
+
+        If folhaPainel.Visible = True Then
+            folhaPainel.Visible = False
+        End If
+
+        MostraGridCSV()
+        Habilita()
+
+        lblTexto.Visible = True
+        lblTexto.Text = "Aguardando a leitura do CSV de Pensão!"
+
+        lblModo.Text = "Pensão"
+    End Sub
+
+    ''' <summary>
+    ''' Sets the data source (CSV or database) and the grouping checkboxes from CadSis.Modo. Every
+    ''' mode handler calls it after setting the mode. For modes 17 to 31 neither checkbox test below
+    ''' matches, so both checkboxes keep the visibility left by the previous mode.
+    ''' </summary>
+    Public Sub Habilita()
+        ' Modes 6 to 14 start with the database as the source. Any other mode starts with CSV.
+        If CadSis.Modo = 6 Or CadSis.Modo = 7 Or CadSis.Modo = 8 Or CadSis.Modo = 9 Or CadSis.Modo = 10 _
+            Or CadSis.Modo = 11 Or CadSis.Modo = 12 Or CadSis.Modo = 13 Or CadSis.Modo = 14 Then
+            'nos modos 6, 7, 8, 9, 11 e 12 programação para ter o checkbox agruparFirmasCheckBox
+            If CadSis.Modo = 6 Or CadSis.Modo = 7 Or CadSis.Modo = 8 Or CadSis.Modo = 9 Or CadSis.Modo = 11 _
+                Or CadSis.Modo = 12 Then
+                ' Firm grouping and movement grouping are never shown together. Movement grouping
+                ' is hidden here.
+                agruparFirmasCheckBox.Visible = True
+                agruparMovimentoCheckBox.Visible = False
+            End If
+            'nos modos 1, 2, 3, 4, 5, 10, 13 e 14 programação para NÃO ter o checkbox agruparFirmasCheckBox
+            If CadSis.Modo = 1 Or CadSis.Modo = 2 Or CadSis.Modo = 3 Or CadSis.Modo = 4 Or CadSis.Modo = 5 Or _
+               CadSis.Modo = 10 Or CadSis.Modo = 13 Or CadSis.Modo = 14 Then
+                ' Inside this branch only modes 10, 13 and 14 reach this point, because 1 to 5
+                ' fail the outer test.
+                agruparFirmasCheckBox.Visible = False
+                agruparMovimentoCheckBox.Visible = False
+            End If
+
+            'Apresenta CSV Off
+            CSVButton.Appearance.Image = My.Resources.CSVOFF
+            ' The button text follows SemCSV, so the read button names the source that will be
+            ' used.
+            LerCSVButton.Text = "Ler Base de Dados"
+            CSVButton.ToolTip = "CSV não disponível para este modo!"
+            ' True means the data is read from the database, not from a CSV.
+            CadSis.SemCSV = True
+        Else
+
+            ' In this branch only modes 1 to 5 can match. Modes 10, 13 and 14 were handled above.
+            If CadSis.Modo = 1 Or CadSis.Modo = 2 Or CadSis.Modo = 3 Or CadSis.Modo = 4 Or CadSis.Modo = 5 Or _
+               CadSis.Modo = 10 Or CadSis.Modo = 13 Or CadSis.Modo = 14 Then
+                agruparFirmasCheckBox.Visible = False
+                agruparMovimentoCheckBox.Visible = False
+
+            End If
+            'apresenta CSV ON
+            CadSis.SemCSV = False
+            CSVButton.Appearance.Image = My.Resources.CSVON
+            LerCSVButton.Text = "Ler CSV"
+            ' This tooltip matches the one CSVButton_Click shows in CSV state, so both paths show
+            ' the same text.
+            CSVButton.ToolTip = "Clique se for a primeira vez que enviará o arquivo XML"
+        End If
+    End Sub
+
+    Private Sub ConfiguracaoButton_Click(sender As Object, e As EventArgs) Handles ConfiguracaoButton.Click
+        Dim formulario As New AudespForm
+        ' The dialog result is not used. Closing the dialog has no effect on the main form's
+        ' state.
+        Dim resultado = formulario.ShowDialog()
+
+    End Sub
+
+    Private Sub CSVButton_Click(sender As Object, e As EventArgs) Handles CSVButton.Click
+        'antes de alterar o status do CSVButton vade verificar se pode ou não altera-lo
+        If CadSis.Modo <> 6 And CadSis.Modo <> 9 Then
+            ' Each click flips the source. The image, text and tooltip below must stay in step
+            ' with SemCSV.
+            CadSis.SemCSV = Not CadSis.SemCSV
+            If CadSis.SemCSV Then
+                'Apresenta CSV Off
+                CSVButton.Appearance.Image = My.Resources.CSVOFF
+                LerCSVButton.Text = "Ler Base de Dados"
+                ' In database state the toggle uses this tooltip instead of Habilita's "not
+                ' available" text, so the wording depends on how the state was reached.
+                CSVButton.ToolTip = "Clique se NÃO for a primeira vez que enviará o arquivo XML"
+            Else
+                'Apresenta CSV On
+                CSVButton.Appearance.Image = My.Resources.CSVON
+                LerCSVButton.Text = "Ler CSV"
+                CSVButton.ToolTip = "Clique se for a primeira vez que enviará o arquivo XML"
+            End If
+
+            ' Lets the new image and text repaint before the handler returns.
+            Application.DoEvents()
+        End If
+    End Sub
+
+    Private Sub SobreButton_Click(sender As Object, e As EventArgs) Handles SobreButton.Click
+        About.ShowDialog()
+    End Sub
+
+    Private Sub SairButton_Click(sender As Object, e As EventArgs) Handles SairButton.Click
+        Me.Close()
+
+    End Sub
+
+
+End Class

@@ -15,7 +15,7 @@ Public Class ConcessaoBusiness
     ''' <summary>
     ''' Builds one Concessao per office of the entity type: type 1 gives offices 1 to 3, type 2
     ''' gives 4 and 5, type 3 gives only the office 6 or 7 found by GetTipoCargo. Any other type
-    ''' yields an empty list; an exception or no office found yields Nothing.
+    ''' yields an empty list; an exception, no office found or a cancelled prompt yields Nothing.
     ''' </summary>
     Public Function LerBase()
         Try
@@ -112,6 +112,9 @@ Public Class ConcessaoBusiness
                 End Select
             End If
 
+            ' HouveReajuste gives Nothing for a cancelled prompt, which the grid and ConcessaoXML
+            ' cannot take.
+            If csvList.Contains(Nothing) Then Return Nothing
             Return csvList
 
         Catch ex As Exception
@@ -236,10 +239,10 @@ Public Class ConcessaoBusiness
                     ' formatted text, so a grid filled afterwards from the same list shows these
                     ' values rather than what was typed. The XML carries a dot as decimal
                     ' separator, hence the comma replacement.
-                    objCSV.ValorAnterior = Replace(CadSis.FormatDecimal(objCSV.ValorAnterior, 2), ",", ".")
+                    objCSV.ValorAnterior = Replace(dbPrincipal.FormatDecimal(objCSV.ValorAnterior, 2), ",", ".")
                     objCSV.ValorAnterior = Replace(objCSV.ValorAnterior, ",", ".")
                     sb.AppendLine("            <reaj:ValorAnterior>" & objCSV.ValorAnterior & "</reaj:ValorAnterior>")
-                    objCSV.ValorAtual = Replace(CadSis.FormatDecimal(objCSV.ValorAtual, 2), ",", ".")
+                    objCSV.ValorAtual = Replace(dbPrincipal.FormatDecimal(objCSV.ValorAtual, 2), ",", ".")
                     sb.AppendLine("            <reaj:ValorAtual>" & objCSV.ValorAtual & "</reaj:ValorAtual>")
                     sb.AppendLine("            <reaj:IdentificacaoAto>" & objCSV.Legislacao & "</reaj:IdentificacaoAto>")
                     sb.AppendLine("        </reaj:ReajusteConcedido>")

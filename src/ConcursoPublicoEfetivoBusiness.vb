@@ -110,7 +110,7 @@ Public Class ConcursoPublicoEfetivoBusiness
                 "( SELECT TOP 1 CPF FROM ResponsavelInformacoesEletronica ORDER BY Codigo DESC ) AS CpfResponsavelHomologacao, " &
                 "( SELECT AN.CGFUNCAO AS CodigoCargo FROM AFPAI07 AN WHERE AN.CODEMP = A7.CodEmp AND AN.CODFIRMA = A7.CodFirma AND AN.ANO = A7.ANO AND AN.MES = A7.MES AND AN.CHAPA = C.CodigoResponsavelHomologacao ) AS CodigoCargoResponsavelHomologacao, " &
                 "T.ClassificacaoConcurso AS OrdemClassificacao, T.CodigoTipoGrupoEspecial, " &
-                "DATEDIFF( YEAR, C.DataPublicacaoEdital, C.ProrrogadoData ) AS AnoPrazoValidadeInicdtPrazo, DATEDIFF( MONTH, C.DataPublicacaoEdital, C.ProrrogadoData ) AS MesPrazoValidadeInicdtPrazo, DATEDIFF( DAY, C.DataPublicacaoEdital, C.ProrrogadoData ) AS DiaPrazoPrevistoPror, " &
+                "DATEDIFF( YEAR, C.DataPublicacaoEdital, C.ProrrogadoData ) AS AnodtPrazoProrrogValidade, DATEDIFF( MONTH, C.DataPublicacaoEdital, C.ProrrogadoData ) AS MesdtPrazoProrrogValidade, DATEDIFF( DAY, C.DataPublicacaoEdital, C.ProrrogadoData ) AS DiadtPrazoProrrogValidade, " &
                 "C.ProrrogadoData AS DtPublicProrrogConcurso " &
                 "FROM AFPAI09 A9 INNER JOIN AFPAI07 A7 ON A9.CODEMP = A7.CODEMP AND A9.CODFIRMA = A7.CODFIRMA AND A9.CHAPA = A7.chapa " &
                 "LEFT JOIN TrabalhadorAdmissao T ON T.CODEMP = A7.CODEMP AND T.CODFIRMA = A7.CODFIRMA AND T.CHAPA = A7.CHAPA " &

@@ -103,7 +103,7 @@ Public Class ConcursoPublicoTemporarioBusiness
             ' The sql argument is appended verbatim after the last WHERE condition. It must be
             ' empty or begin with a connective such as AND.
             Dim concursoPublicoTemporarioBaseList = banco.Query(Of ConcursoPublicoTemporario)(
-                String.Format("SELECT DISTINCT A9.CHAPA AS Codigo, A9.NOME AS NomeContratado, A9.DTNASC AS DataNascimento, A9.PIS, " &
+                String.Format("SELECT DISTINCT A9.CHAPA AS Codigo, A9.NOME AS NomeClassificado, A9.DTNASC AS DataNascimento, A9.PIS, " &
                 "A9.CPF AS CpfClassificado, A9.RG, A6.CodigoTCE, A7.CGFUNCAO AS CodigoCargo, A7.FUNCDESCR AS FuncaoDescricao, " &
                 "A7.FuncaoComissao, A7.DescricaoFComissao AS FuncaoComissaoDescricao, T.DataPrazoDeterminado AS DataTermino, " &
                 "T.IdConcurso, C.ID, C.TIPO, CASE C.TIPO WHEN 'Concurso Público Efetivo' THEN 1 WHEN 'Concurso Público Temporário' THEN 2 " &
@@ -117,8 +117,8 @@ Public Class ConcursoPublicoTemporarioBusiness
                 "C.CodigoResponsavelHomologacao, ( SELECT AN.CGFUNCAO AS CodigoCargo FROM AFPAI07 AN WHERE AN.CODEMP = A7.CodEmp " &
                 "AND AN.CODFIRMA = A7.CodFirma AND AN.ANO = A7.ANO AND AN.MES = A7.MES AND AN.CHAPA = C.CodigoResponsavelHomologacao ) " &
                 "AS CodigoCargoResponsavelHomologacao, T.ClassificacaoConcurso AS OrdemClassificacao, " &
-                "YEAR (C.ProrrogadoData) AS AnoPrazoValidadeInicdtPrazo, MONTH (C.ProrrogadoData) AS MesPrazoValidadeInicdtPrazo, " &
-                "DAY (C.ProrrogadoData) AS DiaPrazoPrevistoPror, C.ProrrogadoData AS DtPublicProrrogConcurso FROM AFPAI09 A9 " &
+                "YEAR (C.ProrrogadoData) AS AnodtPrazoProrrogValidade, MONTH (C.ProrrogadoData) AS MesdtPrazoProrrogValidade, " &
+                "DAY (C.ProrrogadoData) AS DiadtPrazoProrrogValidade, C.ProrrogadoData AS DtPublicProrrogConcurso FROM AFPAI09 A9 " &
                 "INNER JOIN AFPAI07 A7 ON A9.CODEMP = A7.CODEMP AND A9.CODFIRMA = A7.CODFIRMA AND A9.CHAPA = A7.chapa " &
                 "LEFT JOIN TrabalhadorAdmissao T ON T.CODEMP = A7.CODEMP AND T.CODFIRMA = A7.CODFIRMA AND T.CHAPA = A7.CHAPA " &
                 "INNER JOIN Concurso C ON T.CODEMP = C.CODEMP AND T.CODFIRMA = C.CODFIRMA AND T.IdConcurso = C.ID " &
@@ -151,6 +151,9 @@ Public Class ConcursoPublicoTemporarioBusiness
                 concursoPublicoTemporario2.AnoPrazoValidadeInic = concursoPublicoTemp.AnoPrazoValidadeInic
                 concursoPublicoTemporario2.MesPrazoValidadeInic = concursoPublicoTemp.MesPrazoValidadeInic
                 concursoPublicoTemporario2.DiaPrazoValidadeInic = concursoPublicoTemp.DiaPrazoValidadeInic
+                concursoPublicoTemporario2.AnoPrazo = concursoPublicoTemp.AnoPrazoValidadeInic
+                concursoPublicoTemporario2.MesPrazo = concursoPublicoTemp.MesPrazoValidadeInic
+                concursoPublicoTemporario2.DiaPrazo = concursoPublicoTemp.DiaPrazoValidadeInic
 
                 concursoPublicoTemporario2.AnoPrazoPrevistoPror = concursoPublicoTemp.AnoPrazoPrevistoPror
                 concursoPublicoTemporario2.MesPrazoPrevistoPror = concursoPublicoTemp.MesPrazoPrevistoPror

@@ -214,7 +214,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
     ''' Maps a norm type name to its numeric code, returned as text. Text that matches no name is
     ''' returned unchanged.
     ''' </summary>
-    Private Function BuscaTipoNorma(ByVal TipoNorma As String)
+    Public Function BuscaTipoNorma(ByVal TipoNorma As String)
 
         If TipoNorma = "Constituição Estadual" Then
             TipoNorma = 1

@@ -214,6 +214,8 @@ Partial Public Class MdiPrincipal
         TxtModo2.Visible = True
         TxtModo2.Text = "Histórico de Vagas"
         Me.modoTableLayoutPanel.Visible = True
+        Panel3.Visible = True
+        panelHistorico.Visible = True
         Me.PainelModo.Visible = False
         TxtModo1.Appearance.ForeColor = Color.White
         TxtModo2.Appearance.ForeColor = Color.LightGray
@@ -289,6 +291,8 @@ Partial Public Class MdiPrincipal
         TxtModo2.Visible = True
         TxtModo2.Text = "Histórico de Lotação"
         Me.modoTableLayoutPanel.Visible = True
+        Panel3.Visible = True
+        panelHistorico.Visible = True
         Me.PainelModo.Visible = False
         ' Same two-tab start state as Cargo: the first tab is active and SubModo is 1.
         TxtModo1.Appearance.ForeColor = Color.White

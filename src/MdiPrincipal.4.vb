@@ -1,4 +1,4 @@
-Partial Public Class MdiPrincipal
+﻿Partial Public Class MdiPrincipal
     Inherits System.Windows.Forms.Form
 
     'MENU - Contratação de Temporários Sem Processo Seletivo MODO = 17 
@@ -601,6 +601,314 @@ Partial Public Class MdiPrincipal
     Private Sub SairButton_Click(sender As Object, e As EventArgs) Handles SairButton.Click
         Me.Close()
 
+    End Sub
+
+    ''' <summary>
+    ''' Brings the main grid in front of the history grid, with its own counters.
+    ''' </summary>
+    Public Sub MostraGridCSV()
+        CSVGridControl.BringToFront()
+        lblInvalidos.Visible = True
+        lblInconsistentes.Visible = True
+        lblPendentes.Visible = True
+        lblEnviados.Visible = True
+        lblInvalidosHistorico.Visible = False
+        lblInconsistentesHistorico.Visible = False
+        lblPendentesHistorico.Visible = False
+        lblEnviadoHistorico.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Brings the history grid of modes 3 and 5 in front of the main grid, with its own counters.
+    ''' </summary>
+    Public Sub MostraGridHistorico()
+        HistoricoGridControl.BringToFront()
+        lblInvalidos.Visible = False
+        lblInconsistentes.Visible = False
+        lblPendentes.Visible = False
+        lblEnviados.Visible = False
+        lblInvalidosHistorico.Visible = True
+        lblInconsistentesHistorico.Visible = True
+        lblPendentesHistorico.Visible = True
+        lblEnviadoHistorico.Visible = True
+    End Sub
+
+    ''' <summary>
+    ''' First tab of modes 3 and 5 (Cargo, Lotação de Agente Público): SubModo 1 and the main grid.
+    ''' </summary>
+    Private Sub TxtModo1_Click(sender As Object, e As EventArgs) Handles TxtModo1.Click, Panel3.Click
+        CadSis.SubModo = 1
+        TxtModo1.Appearance.ForeColor = Color.White
+        TxtModo2.Appearance.ForeColor = Color.LightGray
+        Panel3.BackColor = Color.FromArgb(85, 138, 227)
+        panelHistorico.BackColor = Color.FromArgb(146, 192, 243)
+        MostraGridCSV()
+        If CadSis.Modo = 3 Then
+            lblTexto.Text = "Aguardando a leitura do CSV de Quadro Pessoal!"
+        Else
+            lblTexto.Text = "Aguardando a leitura do CSV de Quadro Funcional!"
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Second tab of modes 3 and 5 (Histórico de Vagas, Histórico de Lotação): SubModo 2 and the
+    ''' history grid.
+    ''' </summary>
+    Private Sub TxtModo2_Click(sender As Object, e As EventArgs) Handles TxtModo2.Click, panelHistorico.Click
+        CadSis.SubModo = 2
+        TxtModo1.Appearance.ForeColor = Color.LightGray
+        TxtModo2.Appearance.ForeColor = Color.White
+        Panel3.BackColor = Color.FromArgb(146, 192, 243)
+        panelHistorico.BackColor = Color.FromArgb(85, 138, 227)
+        MostraGridHistorico()
+        If CadSis.Modo = 3 Then
+            lblTexto.Text = "Aguardando a leitura do CSV de Histórico de Vagas!"
+        Else
+            lblTexto.Text = "Aguardando a leitura do CSV de Histórico de Lotação!"
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads the mode's records: the CSV chosen here (when the source is the CSV), then the
+    ''' database, into the mode's list and grid.
+    ''' </summary>
+    Private Sub LerCSVButton_Click(sender As Object, e As EventArgs) Handles LerCSVButton.Click
+        If CadSis.SemCSV = False Then
+            If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+            BarraCarregamento.Properties.Maximum = IO.File.ReadAllLines(OpenFileDialog1.FileName, System.Text.Encoding.Default).Length
+        End If
+        BarraCarregamento.EditValue = 0
+        CadSis.Total = 0
+        pbLoading.Visible = True
+        Application.DoEvents()
+        Select Case CadSis.Modo
+            Case 1
+                atoNormativoList = objPrincipal.AtoNormativo()
+                If atoNormativoList IsNot Nothing Then ImprimirButton.Enabled = True
+            Case 2
+                agentePublicoList = objPrincipal.LerAgentePublico()
+                If agentePublicoList IsNot Nothing Then ImprimirButton.Enabled = True
+            Case 3
+                If CadSis.SubModo = 1 Then
+                    cargoList = objPrincipal.Cargos()
+                    If cargoList IsNot Nothing Then ImprimirButton.Enabled = True
+                Else
+                    historicoVagaList = objPrincipal.HistoricoVagas()
+                    If historicoVagaList IsNot Nothing Then ImprimirButton.Enabled = True
+                End If
+            Case 4
+                funcaoList = objPrincipal.Funcao()
+                If funcaoList IsNot Nothing Then ImprimirButton.Enabled = True
+            Case 5
+                If CadSis.SubModo = 1 Then
+                    lotacaoAgentePublicoList = objPrincipal.LerLotacaoAgentePublico()
+                    If lotacaoAgentePublicoList IsNot Nothing Then ImprimirButton.Enabled = True
+                Else
+                    historicoAgentePublicoList = objPrincipal.HistoricoAgentePublico()
+                    If historicoAgentePublicoList IsNot Nothing Then ImprimirButton.Enabled = True
+                End If
+            Case 6
+                sql = If(agruparFirmasCheckBox.Checked, "", " AND codFirma = " & CadSis.CodFirma & " ")
+                quadroPessoalList = objPrincipal.QuadroPessoal(OpenFileDialog1, sql, agruparFirmasCheckBox.Checked)
+                If quadroPessoalList IsNot Nothing Then ImprimirButton.Enabled = True
+            Case 7
+                ' The reader splices the filter as it is, and A7 and A9 both have CODFIRMA.
+                sql = If(agruparFirmasCheckBox.Checked, "", " AND A7.CODFIRMA = " & CadSis.CodFirma)
+                aposentadoList = New AposentadoPensionistaBusiness().LerBase(aposentadoList, sql)
+                If aposentadoList IsNot Nothing Then
+                    AposentadoPensionistaBusiness.ArrumaGrid(aposentadoList)
+                    CadSis.AtualizaGrid(True, "Documento de Aposentados e Pensionistas", "CPF", "Nome")
+                    GerarButton.Enabled = True
+                    ImprimirButton.Enabled = True
+                End If
+            Case 9
+                sql = If(agruparFirmasCheckBox.Checked, "", " AND codFirma = " & CadSis.CodFirma & " ")
+                folhaOrdinariaList = VerificaFolhaOrdinaria(sql)
+                If folhaOrdinariaList IsNot Nothing Then
+                    FolhaOrdinariaBusiness.ArrumaGrid(folhaOrdinariaList)
+                    CadSis.AtualizaGrid(True, "Documento de Folha Ordinária", "Código", "Nome")
+                    GerarButton.Enabled = False
+                    ImprimirButton.Enabled = True
+                End If
+            Case 10
+                ' Agrupar por Movimento gives one row per movement of the month, otherwise one row
+                ' for the session movement. The firm option is not shown here: the session firm.
+                If agruparMovimentoCheckBox.Checked Then
+                    resumoList = objPrincipal.RelatorioResumoFolhaOrdinaria()
+                    ResumoFolhaOrdinariaBusiness.ArrumaGrid(resumoList)
+                    CadSis.AtualizaGrid(True, "Resumo da Folha Ordinária", "Movimento", "FGTS")
+                Else
+                    sql = " AND codFirma = " & CadSis.CodFirma & " "
+                    resumoFolhaOrdinariaList = objPrincipal.ResumoFolhaOrdinaria(sql)
+                End If
+                GerarButton.Enabled = False
+                ImprimirButton.Enabled = True
+            Case 11
+                If Not (calculoMensalCheckBox.Checked Or calculoRescisorioCheckBox.Checked Or decimoTerceiroCheckBox.Checked) Then
+                    MsgBox("Selecione ao menos um cálculo!", MsgBoxStyle.Information)
+                    Exit Select
+                End If
+                sql = If(agruparFirmasCheckBox.Checked, "", " AND codFirma = " & CadSis.CodFirma & " ")
+                pagamentoFolhaOrdinariaList = New PagamentoFolhaOrdinariaBusiness().LerBase(calculoMensalCheckBox.Checked, decimoTerceiroCheckBox.Checked, calculoRescisorioCheckBox.Checked, sql)
+                If pagamentoFolhaOrdinariaList IsNot Nothing Then
+                    PagamentoFolhaOrdinariaBusiness.ArrumaGrid(pagamentoFolhaOrdinariaList)
+                    CadSis.AtualizaGrid(True, "Documento de Pagamento da Folha Ordinária", "Código", "Nome")
+                    GerarButton.Enabled = True
+                    ImprimirButton.Enabled = True
+                End If
+            Case 12
+                If Not (calculoMensalCheckBox.Checked Or calculoRescisorioCheckBox.Checked Or decimoTerceiroCheckBox.Checked) Then
+                    MsgBox("Selecione ao menos um cálculo!", MsgBoxStyle.Information)
+                    Exit Select
+                End If
+                sql = If(agruparFirmasCheckBox.Checked, "", " AND codFirma = " & CadSis.CodFirma & " ")
+                folhaSuplementarList = VerificaFolhaSuplementar(sql)
+                If folhaSuplementarList IsNot Nothing Then
+                    FolhaSuplementarBusiness.ArrumaGrid(folhaSuplementarList)
+                    CadSis.AtualizaGrid(True, "Documento de Folha Suplementar", "Código", "Nome")
+                    GerarButton.Enabled = True
+                    ImprimirButton.Enabled = True
+                End If
+            Case 13
+                RemuneracaoGrid = VerificaRemuneracao()
+                If RemuneracaoGrid IsNot Nothing Then
+                    RemuneracaoAgentePoliticosBusiness.ArrumaGrid(RemuneracaoGrid)
+                    CadSis.AtualizaGrid(True, "Documento de Remuneração de Agentes Políticos", "CPF", "Cargo")
+                    GerarButton.Enabled = False
+                    ImprimirButton.Enabled = True
+                End If
+            Case 14
+                concessaoList = New ConcessaoBusiness().LerBase()
+                If concessaoList IsNot Nothing Then
+                    ConcessaoBusiness.ArrumaGrid(concessaoList)
+                    CadSis.AtualizaGrid(True, "Documento de Concessão de Reajuste de Agentes Políticos", "Cargo", "Índice")
+                    GerarButton.Enabled = True
+                    ImprimirButton.Enabled = True
+                End If
+            Case 15
+                Dim leitor As New AdmissaoEfetivosBusiness
+                Dim lista As New List(Of AdmissaoEfetivos)
+                If CadSis.SemCSV = False Then lista = leitor.LerCSV()
+                If lista IsNot Nothing Then lista = leitor.LerBase(lista, "")
+                If lista IsNot Nothing Then
+                    AdmissaoEfetivosBusiness.ArrumaGrid(lista)
+                    If leitor.VerificaErro(lista) Then
+                        CadSis.AtualizaGrid(True, "Documento de Admissão de Efetivos", "CPF", "Nome")
+                        admissaoEfetivosList = lista
+                        GerarButton.Enabled = True
+                        ImprimirButton.Enabled = True
+                    End If
+                End If
+            Case 17
+                Dim leitor As New ContTempSemProcSelBusiness
+                Dim lista As New List(Of ContTempSemProcSel)
+                If CadSis.SemCSV = False Then lista = leitor.LerCSV()
+                If lista IsNot Nothing Then lista = leitor.LerBase(lista, "")
+                If lista IsNot Nothing Then
+                    ContTempSemProcSelBusiness.ArrumaGrid(lista)
+                    If leitor.VerificaErro(lista) Then
+                        CadSis.AtualizaGrid(True, "Documento de Contratação de Temporários sem Processo Seletivo", "CPF", "Nome")
+                        contTempSemProcSelList = lista
+                        GerarButton.Enabled = True
+                        ImprimirButton.Enabled = True
+                    End If
+                End If
+            Case 18
+                Dim leitor As New ConcursoPublicoEfetivoBusiness
+                Dim lista As New List(Of ConcursoPublicoEfetivo)
+                If CadSis.SemCSV = False Then lista = leitor.LerCSV()
+                If lista IsNot Nothing Then lista = leitor.LerBase(lista, "")
+                If lista IsNot Nothing Then
+                    ConcursoPublicoEfetivoBusiness.ArrumaGrid(lista)
+                    If leitor.VerificaErro(lista) Then
+                        CadSis.AtualizaGrid(True, "Documento de Concurso Público Efetivo", "CPF", "Nome")
+                        concursoPublicoEfetivoList = lista
+                        GerarButton.Enabled = True
+                        ImprimirButton.Enabled = True
+                    End If
+                End If
+            Case 19
+                Dim leitor As New ConcursoPublicoTemporarioBusiness
+                Dim lista As New List(Of ConcursoPublicoTemporario)
+                If CadSis.SemCSV = False Then lista = leitor.LerCSV()
+                If lista IsNot Nothing Then lista = leitor.LerBase(lista, "")
+                If lista IsNot Nothing Then
+                    ConcursoPublicoTemporarioBusiness.ArrumaGrid(lista)
+                    If leitor.VerificaErro(lista) Then
+                        CadSis.AtualizaGrid(True, "Documento de Concurso Público Temporário", "CPF", "Nome")
+                        concursoPublicoTemporarioList = lista
+                        GerarButton.Enabled = True
+                        ImprimirButton.Enabled = True
+                    End If
+                End If
+            Case 23
+                Dim leitor As New ProcessoSeletivoSimplificadoBusiness
+                Dim lista As New List(Of ProcessoSeletivoSimplificado)
+                If CadSis.SemCSV = False Then lista = leitor.LerCSV()
+                If lista IsNot Nothing Then lista = leitor.LerBase(lista)
+                If lista IsNot Nothing Then
+                    ProcessoSeletivoSimplificadoBusiness.ArrumaGrid(lista)
+                    If leitor.VerificaErro(lista) Then
+                        CadSis.AtualizaGrid(True, "Documento de Processo Seletivo Simplificado", "Número / Ano", "Função")
+                        processoSelSimpList = lista
+                        GerarButton.Enabled = True
+                        ImprimirButton.Enabled = True
+                    End If
+                End If
+        End Select
+        pbLoading.Visible = False
+    End Sub
+
+    ''' <summary>
+    ''' Importar: writes the inconsistent records of the list read into the payroll database.
+    ''' </summary>
+    Private Sub GravarButton_Click(sender As Object, e As EventArgs) Handles GravarButton.Click
+        Select Case CadSis.Modo
+            Case 1
+                If atoNormativoList IsNot Nothing AndAlso atoNormativoList.Count > 0 Then objPrincipal.GravarAtoNormativo(atoNormativoList)
+            Case 2
+                If agentePublicoList IsNot Nothing AndAlso agentePublicoList.Count > 0 Then objPrincipal.GravarAgentePublico(agentePublicoList)
+            Case 3
+                If CadSis.SubModo = 1 Then
+                    If cargoList IsNot Nothing AndAlso cargoList.Count > 0 Then objPrincipal.GravarCargos(cargoList)
+                Else
+                    If historicoVagaList IsNot Nothing AndAlso historicoVagaList.Count > 0 Then objPrincipal.GravarHistoricoVagas(historicoVagaList)
+                End If
+            Case 4
+                If funcaoList IsNot Nothing AndAlso funcaoList.Count > 0 Then objPrincipal.GravarFuncao(funcaoList)
+            Case 5
+                If CadSis.SubModo = 1 Then
+                    If lotacaoAgentePublicoList IsNot Nothing AndAlso lotacaoAgentePublicoList.Count > 0 Then objPrincipal.GravarLotacaoAgentePublico(lotacaoAgentePublicoList)
+                Else
+                    If historicoAgentePublicoList IsNot Nothing AndAlso historicoAgentePublicoList.Count > 0 Then objPrincipal.GravarHistoricoAgentePublico(historicoAgentePublicoList)
+                End If
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' Gerar XML: the mode's generator with the list read.
+    ''' </summary>
+    Private Sub GerarButton_Click(sender As Object, e As EventArgs) Handles GerarButton.Click
+        Select Case CadSis.Modo
+            Case 7
+                AposentadoPensionistaBusiness.AposentadoPensionistaXML(aposentadoList)
+            Case 11
+                PagamentoFolhaOrdinariaBusiness.PagamentoFolhaOrdinariaXML(pagamentoFolhaOrdinariaList, dataPagamentoTextBox.Text)
+            Case 12
+                FolhaSuplementarBusiness.FolhaSuplementarXML(folhaSuplementarList, dataPagamentoTextBox.Text)
+            Case 14
+                ConcessaoBusiness.ConcessaoXML(concessaoList)
+            Case 15
+                AdmissaoEfetivosBusiness.AdmissaoEfetivosXML(admissaoEfetivosList)
+            Case 17
+                ContTempSemProcSelBusiness.ContratacaoTemporariosSemProcessoSeletivoXML(contTempSemProcSelList)
+            Case 18
+                ConcursoPublicoEfetivoBusiness.ConcursoPublicoEfetivoXML(concursoPublicoEfetivoList)
+            Case 19
+                ConcursoPublicoTemporarioBusiness.ConcursoPublicoTemporarioXML(concursoPublicoTemporarioList)
+            Case 23
+                ProcessoSeletivoSimplificadoBusiness.ProcessoSeletivoSimplificadoXML(processoSelSimpList)
+        End Select
     End Sub
 
 

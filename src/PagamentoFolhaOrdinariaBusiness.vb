@@ -209,7 +209,7 @@ Public Class PagamentoFolhaOrdinariaBusiness
             ElseIf calculoMensal = True And calculoRescisorio = True And calculo13 = False Then
                 fList = CalculoMensalRescisorio(sql)
             ElseIf calculoMensal = True And calculoRescisorio = False And calculo13 = False Then
-                fList = CalculoMensal(sql)
+                fList = Me.CalculoMensal(sql)
             End If
 
             If fList.Count > 0 Then

@@ -1,0 +1,2 @@
+Public Class Aposentadoria
+End Class

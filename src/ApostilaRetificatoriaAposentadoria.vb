@@ -1,0 +1,2 @@
+Public Class ApostilaRetificatoriaAposentadoria
+End Class

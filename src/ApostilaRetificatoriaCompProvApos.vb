@@ -1,0 +1,2 @@
+Public Class ApostilaRetificatoriaCompProvApos
+End Class

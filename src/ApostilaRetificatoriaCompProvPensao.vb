@@ -1,0 +1,2 @@
+Public Class ApostilaRetificatoriaCompProvPensao
+End Class

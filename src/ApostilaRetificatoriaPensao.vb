@@ -1,0 +1,2 @@
+Public Class ApostilaRetificatoriaPensao
+End Class

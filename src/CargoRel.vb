@@ -1,0 +1,2 @@
+Public Class CargoRel
+End Class

@@ -1,0 +1,2 @@
+Public Class ComplementoProventosAposentadoria
+End Class

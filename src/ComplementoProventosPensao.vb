@@ -1,0 +1,2 @@
+Public Class ComplementoProventosPensao
+End Class

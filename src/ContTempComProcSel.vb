@@ -1,0 +1,2 @@
+Public Class ContTempComProcSel
+End Class

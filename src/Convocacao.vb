@@ -1,0 +1,2 @@
+Public Class Convocacao
+End Class

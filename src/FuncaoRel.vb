@@ -1,0 +1,2 @@
+Public Class FuncaoRel
+End Class

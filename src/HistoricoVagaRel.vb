@@ -1,0 +1,2 @@
+Public Class HistoricoVagaRel
+End Class

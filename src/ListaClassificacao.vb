@@ -1,0 +1,2 @@
+Public Class ListaClassificacao
+End Class

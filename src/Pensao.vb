@@ -1,0 +1,2 @@
+Public Class Pensao
+End Class

@@ -1,0 +1,2 @@
+Public Class PrazoProrrogacao
+End Class

@@ -31,14 +31,14 @@ Public Class ConcursoPublicoTemporario
     Public Property DataAdmissao As String
     Public Property PermiteAtribPontoTitulo As String
     Public Property NumVagasCargoFuncao As String
-    Public Property CodigoEntidadePrevista As String
+    Public Property CodigoEntidadePrevista As Object
     Public Property DataPublicacaoListaClassificacao As Date?
     Public Property DataAtoHomologacaoConcurso As Date?
     Public Property DataValidadeInicial As Date?
     Public Property DataPublicacaoHomologacao As Date?
     Public Property CodigoCargo As String
     Public Property CodigoCargoResponsavelHomologacao As String
-    Public Property CodigoMunicipioEntidadePrevista As String
+    Public Property CodigoMunicipioEntidadePrevista As Object
     Public Property CodigoMunicipio As String
     Public Property OrdemClassificacao As Integer
     Public Property CodigoEntidade As String

@@ -165,6 +165,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                 concursoPublicoTemporario2.DataPublicacaoEdital = CDate(concursoPublicoTemp.DataPublicacaoEdital.Value.ToShortDateString)
                 concursoPublicoTemporario2.MeioPublicacaoEdital = concursoPublicoTemp.MeioPublicacaoEdital
                 concursoPublicoTemporario2.PermiteAtribPontoTitulo = concursoPublicoTemp.PermiteAtribPontoTitulo
+                concursoPublicoTemporario2.CodigoCargo = concursoPublicoTemp.CodigoCargo
                 concursoPublicoTemporario2.NumVagasCargoFuncao = concursoPublicoTemp.NumVagasCargoFuncao
                 concursoPublicoTemporario2.DataPublicacaoListaClassificacao = CDate(concursoPublicoTemp.DataPublicacaoListaClassificacao.Value.ToShortDateString)
 

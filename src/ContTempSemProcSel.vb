@@ -18,9 +18,9 @@ Public Class ContTempSemProcSel
     Public Property prazoMaximoContratacao As String
     Public Property CodigoEntidade As String
     Public Property CodigoMunicipio As String
-    Public Property numeroDecreto As Integer
-    Public Property numeroConvenio As String
-    Public Property nomeConvenente As String
+    Public Property numeroDecreto As Object
+    Public Property numeroConvenio As Object
+    Public Property nomeConvenente As Object
     Public Property Status As Integer
     Public Property StatusDescricao As String
 End Class

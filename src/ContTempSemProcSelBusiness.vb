@@ -228,7 +228,7 @@ Public Class ContTempSemProcSelBusiness
                 Else
                     processoSeletivo.CodigoFuncao = resultado.CodigoTCE
                 End If
-                processoSeletivo.numeroDecreto = 0
+                processoSeletivo.numeroDecreto = Nothing
                 processoSeletivo.dataDecreto = Nothing
                 processoSeletivo.prazoMaximoContratacao = resultado.prazoMaximoContratacao
                 processoSeletivo.fundamentoLegal = resultado.fundamentoLegal

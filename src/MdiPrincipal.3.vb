@@ -214,8 +214,6 @@ Partial Public Class MdiPrincipal
         TxtModo2.Visible = True
         TxtModo2.Text = "Histórico de Vagas"
         Me.modoTableLayoutPanel.Visible = True
-        Panel3.Visible = True
-        panelHistorico.Visible = True
         Me.PainelModo.Visible = False
         TxtModo1.Appearance.ForeColor = Color.White
         TxtModo2.Appearance.ForeColor = Color.LightGray
@@ -291,8 +289,6 @@ Partial Public Class MdiPrincipal
         TxtModo2.Visible = True
         TxtModo2.Text = "Histórico de Lotação"
         Me.modoTableLayoutPanel.Visible = True
-        Panel3.Visible = True
-        panelHistorico.Visible = True
         Me.PainelModo.Visible = False
         ' Same two-tab start state as Cargo: the first tab is active and SubModo is 1.
         TxtModo1.Appearance.ForeColor = Color.White
@@ -483,10 +479,7 @@ Partial Public Class MdiPrincipal
         TxtModo1.Text = lblModo.Text
         TxtModo1.Visible = False
         TxtModo2.Visible = False
-        ' Unlike the other modes, this hides panelHistorico and Panel3 directly instead of
-        ' modoTableLayoutPanel.
-        panelHistorico.Visible = False
-        Panel3.Visible = False
+        modoTableLayoutPanel.Visible = False
         PainelModo.Visible = True
         folhaPainel.Visible = True
         pagamentoFolhaOrdinariaList = New List(Of PagamentoFolhaOrdinaria)

@@ -610,7 +610,7 @@ next_record:
                         Dim desconto = New FolhaOrdinariaBusiness().CalculoMenResDescontoPensionista(funcionario)
                         folha.Desconto = desconto
                     ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then
-                        Dim desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(funcionario)
+                        Dim desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(funcionario)
                         folha.Desconto = desconto
                     ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then
                         Dim desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDesconto(funcionario)

@@ -799,8 +799,8 @@ proximo:
                     Exit Sub
                 End If
 
-                Dim valorPagoContaCorrenteAgente As Decimal = Convert.ToDecimal(item.ValorPagto)
-                Dim valorPagoOutrasFormasAgente As Decimal = Convert.ToDecimal(item.ValorPagtoOutra)
+                Dim valorPagoContaCorrenteAgente As Decimal = Convert.ToDecimal(item.ValorPagto, CultureInfo.InvariantCulture)
+                Dim valorPagoOutrasFormasAgente As Decimal = Convert.ToDecimal(item.ValorPagtoOutra, CultureInfo.InvariantCulture)
 
                 If valorPagoContaCorrenteAgente < 0 Then
                     MsgBox("O valor pago em conta corrente não pode ser negativo." & vbCrLf &
@@ -933,8 +933,8 @@ proximo:
                     Exit Sub
                 End If
 
-                Dim valorPagoContaCorrentePensionista As Decimal = Convert.ToDecimal(item.ValorPagto)
-                Dim valorPagoOutrasFormasPensionista As Decimal = Convert.ToDecimal(item.ValorPagtoOutra)
+                Dim valorPagoContaCorrentePensionista As Decimal = Convert.ToDecimal(item.ValorPagto, CultureInfo.InvariantCulture)
+                Dim valorPagoOutrasFormasPensionista As Decimal = Convert.ToDecimal(item.ValorPagtoOutra, CultureInfo.InvariantCulture)
 
                 If valorPagoContaCorrentePensionista < 0 Then
                     MsgBox("O valor pago em conta corrente do pensionista não pode ser negativo." & vbCrLf &

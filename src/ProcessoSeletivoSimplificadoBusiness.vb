@@ -112,7 +112,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
  "C.DataPublicacaoEdital, C.MeioPublicacaoEdital, C.PermiteAtribPontoTitulo, A6.VAGAS AS NumVagasCargoFuncao, C.DataPublicacaoListaClassificacao, C.DataAtoHomologacaoConcurso, C.DataValidadeInicial, C.DataPublicacaoHomologacao, " &
  "( SELECT TOP 1 CPF FROM ResponsavelInformacoesEletronica ORDER BY Codigo DESC ) AS CpfResponsavelHomologacao, C.CodigoResponsavelHomologacao, " &
  "( SELECT AN.CGFUNCAO AS CodigoCargo FROM AFPAI07 AN WHERE AN.CODEMP = A7.CodEmp AND AN.CODFIRMA = A7.CodFirma AND AN.ANO = A7.ANO AND AN.MES = A7.MES AND AN.CHAPA = C.CodigoResponsavelHomologacao ) AS CodigoCargoResponsavelHomologacao, " &
- "T.ClassificacaoConcurso AS OrdemClassificacao, YEAR (C.ProrrogadoData) AS AnoPrazoValidadeInicdtPrazo, MONTH (C.ProrrogadoData) AS MesPrazoValidadeInicdtPrazo, DAY (C.ProrrogadoData) AS DiaPrazoPrevistoPror, C.ProrrogadoData AS DtPublicProrrogConcurso " &
+ "T.ClassificacaoConcurso AS OrdemClassificacao, YEAR (C.ProrrogadoData) AS AnodtPrazoProrrogValidade, MONTH (C.ProrrogadoData) AS MesdtPrazoProrrogValidade, DAY (C.ProrrogadoData) AS DiadtPrazoProrrogValidade, C.ProrrogadoData AS DtPublicProrrogConcurso " &
  "FROM AFPAI09 A9 INNER JOIN AFPAI07 A7 ON A9.CODEMP = A7.CODEMP AND A9.CODFIRMA = A7.CODFIRMA AND A9.CHAPA = A7.chapa " &
  "LEFT JOIN TrabalhadorAdmissao T ON T.CODEMP = A7.CODEMP AND T.CODFIRMA = A7.CODFIRMA AND T.CHAPA = A7.CHAPA " &
  "INNER JOIN Concurso C ON T.CODEMP = C.CODEMP AND T.CODFIRMA = C.CODFIRMA AND T.IdConcurso = C.ID " &
@@ -135,6 +135,8 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                 processoSeletivo.Municipio = CadSis.CodMunicipio
                 processoSeletivo.Entidade = CadSis.CodEntidade
                 processoSeletivo.EntidadeDescricao = CadSis.NomeEntidade
+                processoSeletivo.CodigoEntidadePrevista = CadSis.CodEntidade
+                processoSeletivo.CodigoMunicipioEntidadePrevista = CadSis.CodMunicipio
                 processoSeletivo.numeroProcessoSelecao = item.numeroProcessoSelecao
                 processoSeletivo.anoProcessoSelecao = item.anoProcessoSelecao
                 processoSeletivo.anoPrazoValidadeInic = item.anoPrazoValidadeInic

@@ -3,7 +3,7 @@ Imports System.Reflection
 ''' <summary>
 ''' Modes 1 to 6: a CSV made like the court's and the payroll rows give each record its status and
 ''' the counters on screen (dbPrincipal's readers), and Importar (dbPrincipal.Gravar*) writes the
-''' Inconsistente records and turns them Enviado. Each test works in a firm of its own (70s), so
+''' Inconsistente records and turns them Enviado. Each test works in a firm of its own (11 to 24), so
 ''' that other tests' rows do not count.
 ''' </summary>
 Public Class Modos1a6Tests
@@ -64,9 +64,9 @@ Public Class Modos1a6Tests
 
     <Fact>
     Public Sub AtoNormativoLeComparaEImporta()
-        Prepara(1, 71)
-        Executa("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,DataPublicacao,DataVigencia) VALUES (1,71,10,2020,6,@d,@d)", New With {.d = New Date(2020, 1, 10)})
-        Executa("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,DataPublicacao,DataVigencia) VALUES (1,71,11,2021,3,@d,@d)", New With {.d = New Date(2021, 2, 11)})
+        Prepara(1, 11)
+        Executa("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,DataPublicacao,DataVigencia) VALUES (1,11,10,2020,6,@d,@d)", New With {.d = New Date(2020, 1, 10)})
+        Executa("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,DataPublicacao,DataVigencia) VALUES (1,11,11,2021,3,@d,@d)", New With {.d = New Date(2021, 2, 11)})
         CSV("Atos Normativos;;;;;;", "Município;Entidade;Número;Ano;Tipo de Norma;Data de Publicação;Data de Vigência",
             "Vila Nova;" & Entidade & ";10;2020;Lei;" & d1 & ";" & d1,
             "Vila Nova;" & Entidade & ";12;2022;Decreto;" & d3 & ";" & d3,
@@ -79,7 +79,7 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().GravarAtoNormativo(lista)
         Assert.Equal("1/0/1/2", Contadores())
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AtosNormativo WHERE CODFIRMA = 71 AND Numero = 12 AND Ano = 2022 AND Tipo = 3 AND DataVigencia = @d", New With {.d = New Date(2022, 3, 12)}))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AtosNormativo WHERE CODFIRMA = 11 AND Numero = 12 AND Ano = 2022 AND Tipo = 3 AND DataVigencia = @d", New With {.d = New Date(2022, 3, 12)}))
         Assert.Contains("Gravado com Sucesso!", Mensagens)
 
         Call New dbPrincipal().AtoNormativo()
@@ -88,10 +88,10 @@ Public Class Modos1a6Tests
 
     <Fact>
     Public Sub AgentePublicoLeComparaEImporta()
-        Prepara(2, 72)
-        Funcionario(72, 1, "ANA", "11122233344")
-        Funcionario(72, 2, "BRUNO", "22233344455")
-        Executa("UPDATE AFPAI09 SET DTNASC = @d, SEXO = 'M', NACRAIS = 10, INSTRAIS = '9' WHERE CODFIRMA = 72 AND CHAPA = 2", New With {.d = New Date(1990, 5, 1)})
+        Prepara(2, 12)
+        Funcionario(12, 1, "ANA", "11122233344")
+        Funcionario(12, 2, "BRUNO", "22233344455")
+        Executa("UPDATE AFPAI09 SET DTNASC = @d, SEXO = 'M', NACRAIS = 10, INSTRAIS = '9' WHERE CODFIRMA = 12 AND CHAPA = 2", New With {.d = New Date(1990, 5, 1)})
         CSV("Agentes Públicos;;;;;;;;;", "Município;Entidade;Nome;CPF;PIS;Data de Nascimento;Sexo;Nacionalidade;Escolaridade;Especialidade",
             "Vila Nova;" & Entidade & ";ANA;111.222.333-44;1;" & d1 & ";Feminino;10;9;",
             "Vila Nova;" & Entidade & ";CARLA;333.444.555-66;2;" & d2 & ";Feminino;10 - Brasileira;9 - Superior;Direito",
@@ -102,15 +102,15 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().GravarAgentePublico(lista)
         Assert.Equal("1/0/1/2", Contadores())
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI09 WHERE CODFIRMA = 72 AND CPF = '33344455566' AND SEXO = 'F' AND NACRAIS = 10 AND INSTRAIS = '9' AND DTNASC = @d", New With {.d = New Date(2021, 2, 11)}))
-        Assert.Equal(0, Conta("SELECT COUNT(*) FROM AFPAI09 WHERE CPF = '44455566677'"))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI09 WHERE CODFIRMA = 12 AND CPF = '33344455566' AND SEXO = 'F' AND NACRAIS = 10 AND INSTRAIS = '9' AND DTNASC = @d", New With {.d = New Date(2021, 2, 11)}))
+        Assert.Equal(0, Conta("SELECT COUNT(*) FROM AFPAI09 WHERE CODFIRMA = 12 AND CPF = '44455566677'"))
     End Sub
 
     <Fact>
     Public Sub CargoLeComparaEImporta()
-        Prepara(3, 73)
-        CargoFuncao(73, 100, "PROFESSOR", 2, "5100")
-        CargoFuncao(73, 101, "MOTORISTA", 2)
+        Prepara(3, 13)
+        CargoFuncao(13, 100, "PROFESSOR", 2, "5100")
+        CargoFuncao(13, 101, "MOTORISTA", 2)
         CSV("Cargos;;;", "Município;Entidade;Código;Nome",
             "Vila Nova;" & Entidade & ";5100-Professor;PROFESSOR",
             "Vila Nova;" & Entidade & ";102;VIGIA",
@@ -121,13 +121,13 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().GravarCargos(lista)
         Assert.Equal("1/0/1/2", Contadores())
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI06 WHERE CODFIRMA = 73 AND ANO = @ano AND MES = @mes AND CODFUN = 102 AND DESCRICAO = 'VIGIA' AND TIPOCADASTRO = 2", New With {.ano = AnoTeste, .mes = MesTeste}))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI06 WHERE CODFIRMA = 13 AND ANO = @ano AND MES = @mes AND CODFUN = 102 AND DESCRICAO = 'VIGIA' AND TIPOCADASTRO = 2", New With {.ano = AnoTeste, .mes = MesTeste}))
     End Sub
 
     <Fact>
     Public Sub CargoCadastradoComoFuncaoSoMudaSeConfirmado()
-        Prepara(3, 74)
-        CargoFuncao(74, 104, "ASSESSOR", 1)
+        Prepara(3, 14)
+        CargoFuncao(14, 104, "ASSESSOR", 1)
         CSV("Município;Entidade;Código;Nome", "Vila Nova;" & Entidade & ";104;ASSESSOR")
         Dim lista As List(Of Cargo) = New dbPrincipal().Cargos()
         Assert.Equal("0/1/0/0", Contadores())
@@ -135,7 +135,7 @@ Public Class Modos1a6Tests
         ' The question is closed unanswered, which is a No: nothing changes.
         Call New dbPrincipal().GravarCargos(lista)
         Assert.Contains(Mensagens, Function(m) m.StartsWith("Cargo 104 - ASSESSOR já enviado para o AUDESP"))
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI06 WHERE CODFIRMA = 74 AND TIPOCADASTRO = 1"))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI06 WHERE CODFIRMA = 14 AND TIPOCADASTRO = 1"))
 
         ' Yes runs Update, which turns the função into the cargo.
         Assert.True(New CargoBusiness().Update(lista(0)))
@@ -145,9 +145,9 @@ Public Class Modos1a6Tests
 
     <Fact>
     Public Sub FuncaoLeComparaEImporta()
-        Prepara(4, 75)
-        CargoFuncao(75, 200, "DIRETOR", 1)
-        CargoFuncao(75, 201, "CHEFE", 1)
+        Prepara(4, 15)
+        CargoFuncao(15, 200, "DIRETOR", 1)
+        CargoFuncao(15, 201, "CHEFE", 1)
         CSV("Funções;;;", "Município;Entidade;Código;Nome",
             "Vila Nova;" & Entidade & ";200;DIRETOR",
             "Vila Nova;" & Entidade & ";202;COORDENADOR",
@@ -158,32 +158,32 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().GravarFuncao(lista)
         Assert.Equal("1/0/1/2", Contadores())
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI06 WHERE CODFIRMA = 75 AND CODFUN = 202 AND DESCRICAO = 'COORDENADOR' AND TIPOCADASTRO = 1"))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI06 WHERE CODFIRMA = 15 AND CODFUN = 202 AND DESCRICAO = 'COORDENADOR' AND TIPOCADASTRO = 1"))
     End Sub
 
     <Fact>
     Public Sub FuncaoJaCadastradaNaFolhaParaAImportacao()
-        Prepara(4, 76)
-        CargoFuncao(76, 203, "ENGENHEIRO", 2)
+        Prepara(4, 16)
+        CargoFuncao(16, 203, "ENGENHEIRO", 2)
         CSV("Município;Entidade;Código;Nome", "Vila Nova;" & Entidade & ";203;ENGENHEIRO")
         Dim lista As List(Of Funcao) = New dbPrincipal().Funcao()
         Assert.Equal("0/1/0/0", Contadores())
 
         Call New dbPrincipal().GravarFuncao(lista)
         Assert.Contains(Mensagens, Function(m) m.StartsWith("Função: 203 - ENGENHEIRO,  já cadastrado"))
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI06 WHERE CODFIRMA = 76"))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM AFPAI06 WHERE CODFIRMA = 16"))
         Assert.Equal(1, lista(0).Status)
     End Sub
 
     <Fact>
     Public Sub LotacaoLeComparaEImporta()
-        Prepara(5, 77)
-        CargoFuncao(77, 300, "PROFESSOR", 2)
-        Funcionario(77, 1, "ANA", "11122233344", funcao:=300)
-        Funcionario(77, 2, "BIA", "22233344455", funcao:=300)
-        Funcionario(77, 3, "CAIO", "33344455566", funcao:=300)
-        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,77,1,300,1,@d,@d)", New With {.d = New Date(2020, 1, 10)})
-        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,77,2,300,1,@d,@d)", New With {.d = New Date(2021, 2, 11)})
+        Prepara(5, 17)
+        CargoFuncao(17, 300, "PROFESSOR", 2)
+        Funcionario(17, 1, "ANA", "11122233344", funcao:=300)
+        Funcionario(17, 2, "BIA", "22233344455", funcao:=300)
+        Funcionario(17, 3, "CAIO", "33344455566", funcao:=300)
+        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,17,1,300,1,@d,@d)", New With {.d = New Date(2020, 1, 10)})
+        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,17,2,300,1,@d,@d)", New With {.d = New Date(2021, 2, 11)})
         CSV("Lotação de Agentes Públicos;;;;;;;", "Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função",
             "Vila Nova;" & Entidade & ";ANA;111.222.333-44;" & d1 & ";" & d1 & ";PROFESSOR;",
             "Vila Nova;" & Entidade & ";CAIO;333.444.555-66;" & d3 & ";" & d3 & ";PROFESSOR;",
@@ -194,7 +194,7 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().GravarLotacaoAgentePublico(lista)
         Assert.Equal("1/0/1/2", Contadores())
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM LOTACAOAGP WHERE CODFIRMA = 77 AND CHAPA = 3 AND FUNCAO = 300 AND TPREGISTRO = 1 AND DTLOTACAO = @d", New With {.d = New Date(2022, 3, 12)}))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM LOTACAOAGP WHERE CODFIRMA = 17 AND CHAPA = 3 AND FUNCAO = 300 AND TPREGISTRO = 1 AND DTLOTACAO = @d", New With {.d = New Date(2022, 3, 12)}))
 
         Call New dbPrincipal().LerLotacaoAgentePublico()
         Assert.Equal("1/0/1/2", Contadores())
@@ -202,8 +202,8 @@ Public Class Modos1a6Tests
 
     <Fact>
     Public Sub LotacaoSemChapaNaoImporta()
-        Prepara(5, 78)
-        CargoFuncao(78, 301, "PROFESSOR", 2)
+        Prepara(5, 18)
+        CargoFuncao(18, 301, "PROFESSOR", 2)
         CSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função",
             "Vila Nova;" & Entidade & ";EDU;555.666.777-88;" & d1 & ";" & d1 & ";PROFESSOR;")
         Dim lista As List(Of LotacaoAgentePublico) = New dbPrincipal().LerLotacaoAgentePublico()
@@ -211,16 +211,16 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().GravarLotacaoAgentePublico(lista)
         Assert.Contains(Mensagens, Function(m) m.StartsWith("Não existe chapa para o Agente Público EDU"))
-        Assert.Equal(0, Conta("SELECT COUNT(*) FROM LOTACAOAGP WHERE CODFIRMA = 78"))
+        Assert.Equal(0, Conta("SELECT COUNT(*) FROM LOTACAOAGP WHERE CODFIRMA = 18"))
     End Sub
 
     <Fact>
     Public Sub HistoricoDeVagasLeComparaEImporta()
-        Prepara(3, 79, 2)
-        CargoFuncao(79, 600, "AGENTE", 2)
-        CargoFuncao(79, 601, "GUARDA", 2)
-        Executa("INSERT INTO HistoricoVagas (CODEMP,CODFIRMA,CODFUN,TIPOALTERACAO,ATO,DATA,DATAHISTORICO,VAGAS) VALUES (1,79,600,1,'',@d,@d,5)", New With {.d = New Date(2020, 1, 10)})
-        Executa("INSERT INTO HistoricoVagas (CODEMP,CODFIRMA,CODFUN,TIPOALTERACAO,ATO,DATA,DATAHISTORICO,VAGAS) VALUES (1,79,601,1,'',@d,@d,2)", New With {.d = New Date(2021, 2, 11)})
+        Prepara(3, 19, 2)
+        CargoFuncao(19, 600, "AGENTE", 2)
+        CargoFuncao(19, 601, "GUARDA", 2)
+        Executa("INSERT INTO HistoricoVagas (CODEMP,CODFIRMA,CODFUN,TIPOALTERACAO,ATO,DATA,DATAHISTORICO,VAGAS) VALUES (1,19,600,1,'',@d,@d,5)", New With {.d = New Date(2020, 1, 10)})
+        Executa("INSERT INTO HistoricoVagas (CODEMP,CODFIRMA,CODFUN,TIPOALTERACAO,ATO,DATA,DATAHISTORICO,VAGAS) VALUES (1,19,601,1,'',@d,@d,2)", New With {.d = New Date(2021, 2, 11)})
         CSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
             "Vila Nova;" & Entidade & ";600;AGENTE;Criação de vaga;5;" & d1 & ";Não;;;",
             "Vila Nova;" & Entidade & ";600;AGENTE;Aumento de vaga;3;" & d3 & ";Sim;10;2022;Lei")
@@ -230,7 +230,7 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().GravarHistoricoVagas(lista)
         Assert.Equal("0/0/1/2", Contadores())
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM HistoricoVagas WHERE CODFIRMA = 79 AND CODFUN = 600 AND TIPOALTERACAO = 3 AND VAGAS = 3"))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM HistoricoVagas WHERE CODFIRMA = 19 AND CODFUN = 600 AND TIPOALTERACAO = 3 AND VAGAS = 3"))
 
         Call New dbPrincipal().HistoricoVagas()
         Assert.Equal("0/0/1/2", Contadores())
@@ -238,14 +238,14 @@ Public Class Modos1a6Tests
 
     <Fact>
     Public Sub HistoricoDeLotacaoLeComparaEImporta()
-        Prepara(5, 80, 2)
-        Executa("INSERT INTO TbAudesp (CODEMP,CodFirma,Codigo,NomeEntidade,TipoEntidade,CadastroEntidade,GeraFirma,GeraFirmaVerba) VALUES (1,80,6291,@e,1,12345,0,0)", New With {.e = Entidade})
-        CargoFuncao(80, 700, "PROFESSOR", 2)
-        Funcionario(80, 1, "ANA", "11122233344", funcao:=700)
-        Funcionario(80, 2, "BIA", "22233344455", funcao:=700)
-        Funcionario(80, 3, "CAIO", "33344455566", funcao:=700)
-        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO,DTHISTORICO,SITUACAO) VALUES (1,80,1,700,2,@d,@d,@d,1)", New With {.d = New Date(2020, 1, 10)})
-        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO,DTHISTORICO,SITUACAO) VALUES (1,80,2,700,2,@d,@d,@d,1)", New With {.d = New Date(2021, 2, 11)})
+        Prepara(5, 20, 2)
+        Executa("INSERT INTO TbAudesp (CODEMP,CodFirma,Codigo,NomeEntidade,TipoEntidade,CadastroEntidade,GeraFirma,GeraFirmaVerba) VALUES (1,20,6291,@e,1,12345,0,0)", New With {.e = Entidade})
+        CargoFuncao(20, 700, "PROFESSOR", 2)
+        Funcionario(20, 1, "ANA", "11122233344", funcao:=700)
+        Funcionario(20, 2, "BIA", "22233344455", funcao:=700)
+        Funcionario(20, 3, "CAIO", "33344455566", funcao:=700)
+        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO,DTHISTORICO,SITUACAO) VALUES (1,20,1,700,2,@d,@d,@d,1)", New With {.d = New Date(2020, 1, 10)})
+        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO,DTHISTORICO,SITUACAO) VALUES (1,20,2,700,2,@d,@d,@d,1)", New With {.d = New Date(2021, 2, 11)})
         CSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função;Data;Situação",
             "Vila Nova;" & Entidade & ";ANA;111.222.333-44;" & d1 & ";" & d1 & ";PROFESSOR;;" & d1 & ";Ativo",
             "Vila Nova;" & Entidade & ";CAIO;333.444.555-66;" & d3 & ";" & d3 & ";PROFESSOR;;" & d3 & ";Ativo")
@@ -255,18 +255,18 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().GravarHistoricoAgentePublico(lista)
         Assert.Equal("0/0/1/2", Contadores())
-        Assert.Equal(1, Conta("SELECT COUNT(*) FROM LOTACAOAGP WHERE CODFIRMA = 80 AND CHAPA = 3 AND FUNCAO = 700 AND TPREGISTRO = 2"))
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM LOTACAOAGP WHERE CODFIRMA = 20 AND CHAPA = 3 AND FUNCAO = 700 AND TPREGISTRO = 2"))
     End Sub
 
     <Fact>
     Public Sub QuadroPessoalLeAsVagasDaFirma()
-        Prepara(6, 81)
+        Prepara(6, 21)
         CadSis.SemCSV = True
-        CargoFuncao(81, 800, "PROFESSOR", 2, "9800", 10)
-        CargoFuncao(81, 801, "VIGIA", 2)
-        Funcionario(81, 1, "ANA", "1", funcao:=800)
-        Funcionario(81, 2, "BIA", "2", funcao:=800)
-        Funcionario(81, 3, "CAIO", "3", ativid:=1, funcao:=800)
+        CargoFuncao(21, 800, "PROFESSOR", 2, "9800", 10)
+        CargoFuncao(21, 801, "VIGIA", 2)
+        Funcionario(21, 1, "ANA", "1", funcao:=800)
+        Funcionario(21, 2, "BIA", "2", funcao:=800)
+        Funcionario(21, 3, "CAIO", "3", ativid:=1, funcao:=800)
         Tela.agruparFirmasCheckBox.Checked = False
 
         ' Ler Base de Dados: no file is asked for in this mode.
@@ -280,12 +280,12 @@ Public Class Modos1a6Tests
 
     <Fact>
     Public Sub QuadroPessoalAgrupaAsFirmasPeloCodigoTCE()
-        Prepara(6, 82)
+        Prepara(6, 22)
         CadSis.SemCSV = True
-        CargoFuncao(82, 810, "PROFESSOR", 2, "9810", 10)
-        CargoFuncao(83, 910, "PROFESSOR", 2, "9810", 5)
-        Funcionario(82, 1, "ANA", "1", funcao:=810)
-        Funcionario(83, 1, "BIA", "2", funcao:=910)
+        CargoFuncao(22, 810, "PROFESSOR", 2, "9810", 10)
+        CargoFuncao(23, 910, "PROFESSOR", 2, "9810", 5)
+        Funcionario(22, 1, "ANA", "1", funcao:=810)
+        Funcionario(23, 1, "BIA", "2", funcao:=910)
 
         Dim lista As List(Of QuadroPessoal) = New dbPrincipal().QuadroPessoal(Tela.OpenFileDialog1, "", True)
         Dim professor As QuadroPessoal = lista.Single(Function(x) x.CodigoTCE = "9810")
@@ -294,7 +294,7 @@ Public Class Modos1a6Tests
 
     <Fact>
     Public Sub AbasDosModos3e5TrocamOSubModoEAGrade()
-        Prepara(3, 84)
+        Prepara(3, 24)
         Clica(Tela.TxtModo2)
         Assert.Equal(2, CadSis.SubModo)
         Assert.True(Tela.Panel2.Controls.GetChildIndex(Tela.HistoricoGridControl) < Tela.Panel2.Controls.GetChildIndex(Tela.CSVGridControl))

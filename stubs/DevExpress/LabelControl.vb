@@ -73,9 +73,11 @@ Namespace DevExpress.XtraEditors
 
         ''' <summary>
         ''' Com AutoSizeMode Horizontal a largura acompanha a imagem e o texto; a altura fica a do
-        ''' designer.
+        ''' designer. Enquanto o designer monta a tela vale a largura que ele deu (já medida para o
+        ''' texto dele); só as trocas de texto depois disso mudam a largura.
         ''' </summary>
         Private Sub AjustaLargura()
+            If Not IsHandleCreated Then Exit Sub
             Dim largura = TextRenderer.MeasureText(Text, If(Appearance.Font, Font), Size.Empty, TextFormatFlags.NoPadding).Width
             If Appearance.Image IsNot Nothing Then largura += Appearance.Image.Width + EspacoImagem
             Width = largura

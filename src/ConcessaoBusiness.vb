@@ -235,15 +235,13 @@ Public Class ConcessaoBusiness
                     sb.AppendLine("        <reaj:ReajusteConcedido>")
                     sb.AppendLine("            <reaj:IndiceConcedido>" & objCSV.Indice & "</reaj:IndiceConcedido>")
                     sb.AppendLine("            <reaj:MesReajuste>" & objCSV.MesAtual & "</reaj:MesReajuste>")
-                    ' ValorAnterior and ValorAtual are overwritten in the caller's list with the
-                    ' formatted text, so a grid filled afterwards from the same list shows these
-                    ' values rather than what was typed. The XML carries a dot as decimal
-                    ' separator, hence the comma replacement.
-                    objCSV.ValorAnterior = Replace(dbPrincipal.FormatDecimal(objCSV.ValorAnterior, 2), ",", ".")
-                    objCSV.ValorAnterior = Replace(objCSV.ValorAnterior, ",", ".")
-                    sb.AppendLine("            <reaj:ValorAnterior>" & objCSV.ValorAnterior & "</reaj:ValorAnterior>")
-                    objCSV.ValorAtual = Replace(dbPrincipal.FormatDecimal(objCSV.ValorAtual, 2), ",", ".")
-                    sb.AppendLine("            <reaj:ValorAtual>" & objCSV.ValorAtual & "</reaj:ValorAtual>")
+                    ' The XML carries a dot as decimal separator and no thousands separator, hence
+                    ' the dots are dropped and the comma replaced. The list keeps the values as
+                    ' typed, so generating again formats the same values.
+                    Dim valorAnterior As String = Replace(Replace(dbPrincipal.FormatDecimal(objCSV.ValorAnterior, 2), ".", ""), ",", ".")
+                    sb.AppendLine("            <reaj:ValorAnterior>" & valorAnterior & "</reaj:ValorAnterior>")
+                    Dim valorAtual As String = Replace(Replace(dbPrincipal.FormatDecimal(objCSV.ValorAtual, 2), ".", ""), ",", ".")
+                    sb.AppendLine("            <reaj:ValorAtual>" & valorAtual & "</reaj:ValorAtual>")
                     sb.AppendLine("            <reaj:IdentificacaoAto>" & objCSV.Legislacao & "</reaj:IdentificacaoAto>")
                     sb.AppendLine("        </reaj:ReajusteConcedido>")
                     sb.AppendLine("    </reaj:ReajusteCargo>")

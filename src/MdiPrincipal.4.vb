@@ -911,5 +911,56 @@
         End Select
     End Sub
 
+    ''' <summary>
+    ''' Imprimir: the document of the last read, under the title CadSis.AtualizaGrid kept.
+    ''' </summary>
+    Private Sub ImprimirButton_Click(sender As Object, e As EventArgs) Handles ImprimirButton.Click
+        Imprime(False)
+    End Sub
+
+    ''' <summary>
+    ''' "Registros Pendentes": the same document with only the records waiting for the XML.
+    ''' </summary>
+    Private Sub lbcRegistrosPendentes_Click(sender As Object, e As EventArgs) Handles lbcRegistrosPendentes.Click
+        Imprime(True)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the report of the firm with the title and captions of the last read, the records of
+    ''' the grid shown with their status (in mode 10 the summary of each movement), and the errors
+    ''' and inconsistencies of the last check. In mode 5, history tab, the functions without
+    ''' lotação are reported first, in their own report.
+    ''' </summary>
+    Private Sub Imprime(somentePendentes As Boolean)
+        If CadSis.Modo = 5 And CadSis.SubModo = 2 And Not somentePendentes Then
+            If New HistoricoLotacaoBusiness().VerificaInconsistencia() Then Exit Sub
+        End If
+        Dim grid As DevExpress.XtraGrid.GridControl = If((CadSis.Modo = 3 Or CadSis.Modo = 5) And CadSis.SubModo = 2, HistoricoGridControl, CSVGridControl)
+        Dim lidos = If(CadSis.Modo = 10, objPrincipal.RelatorioResumoFolhaOrdinaria(), grid.DataSource)
+        Dim registros As IList = Nothing
+        If lidos IsNot Nothing Then
+            ' A list of the same type as the one read, so the report gets the record's columns.
+            registros = Activator.CreateInstance(lidos.GetType())
+            For Each item In lidos
+                If Not somentePendentes OrElse item.Status = EnumHelper.Status.Pendente Then registros.Add(item)
+            Next
+        End If
+        If registros Is Nothing OrElse registros.Count = 0 Then
+            MsgBox(If(somentePendentes, "Não há registros pendentes para imprimir!", "Não há registros para imprimir!"), MsgBoxStyle.Information)
+            Exit Sub
+        End If
+
+        Dim report As New Stimulsoft.Report.StiReport
+        report.Load(Application.StartupPath & "\relatorios\registros.mrt")
+        report.Dictionary.Databases.Clear()
+        report.RegData("Firma", New FirmaBusiness().GetFirma)
+        report.RegData("Documento", New With {.Titulo = CadSis.Titulo, .Coluna1 = CadSis.Coluna1, .Coluna2 = CadSis.Coluna2})
+        report.RegData("Registros", registros)
+        report.RegData("erros", If(somentePendentes, CadSis.dtErro.Clone(), CadSis.dtErro))
+        report.RegData("inconsistentes", If(somentePendentes, CadSis.dtInconsistentes.Clone(), CadSis.dtInconsistentes))
+        report.Compile()
+        report.Show()
+    End Sub
+
 
 End Class

@@ -286,7 +286,7 @@ Public Class PagamentoFolhaOrdinariaBusiness
                     End If
                     funGeraAudesp = VerificaFuncaoGeraAudesp(item)
                     If funGeraAudesp.GeraAudesp Is Nothing Then
-                        MsgBox("Função " + item.FUNCAO + " - " & funGeraAudesp.Descricao & " - " & "não informada se gera audesp.", vbInformation)
+                        MsgBox("Função " + item.CGFuncao + " - " & funGeraAudesp.Descricao & " - " & "não informada se gera audesp.", vbInformation)
                         Return Nothing
                     End If
 

@@ -8,6 +8,13 @@ Imports System.Reflection
 ''' dd/MM/yyyy text), so these tests run in pt-BR.
 ''' </summary>
 Public Class Modos7a14Tests
+    Implements IDisposable
+
+    Private ReadOnly cultura As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Threading.Thread.CurrentThread.CurrentCulture = cultura
+    End Sub
 
     Private Shared ReadOnly Property Tela As MdiPrincipal
         Get
@@ -146,6 +153,10 @@ Public Class Modos7a14Tests
         Dim arquivo = XML("PagamentoFolhaOrdinariaXML")
         Assert.Contains("<pfo:MesPagamento>01</pfo:MesPagamento>", arquivo)
         Assert.Contains("<pfo:valorPagoContaCorrente>1800.00</pfo:valorPagoContaCorrente>", arquivo)
+
+        Executa("UPDATE AFPAI06 SET GERAAUDESP = NULL WHERE CODFIRMA = 84")
+        Clica(Tela.LerCSVButton)
+        Assert.Contains("Função 10 - CARGO - não informada se gera audesp.", Mensagens)
     End Sub
 
     <Fact>
@@ -214,6 +225,13 @@ Public Class Modos7a14Tests
         Assert.Equal({1, 2, 3}, Linhas(Of Concessao)().Select(Function(x) x.Cargo))
         Clica(Tela.GerarButton)
         Assert.Equal(3, XML("ConcessaoXML").Split({"Nenhum reajuste concedido"}, StringSplitOptions.None).Length - 1)
+
+        ' Amounts as typed, with no thousands separator in the XML, also when generated again.
+        Dim reajuste As New Concessao With {.Cargo = 1, .Reajuste = True, .MesAtual = 3, .Indice = "IPCA", .ValorAnterior = "10000", .ValorAtual = "11000,5", .Legislacao = "Lei 1"}
+        ConcessaoBusiness.ConcessaoXML(New List(Of Concessao) From {reajuste})
+        ConcessaoBusiness.ConcessaoXML(New List(Of Concessao) From {reajuste})
+        Assert.Contains("<reaj:ValorAnterior>10000.00</reaj:ValorAnterior>", XML("ConcessaoXML"))
+        Assert.Contains("<reaj:ValorAtual>11000.50</reaj:ValorAtual>", XML("ConcessaoXML"))
     End Sub
 
 End Class

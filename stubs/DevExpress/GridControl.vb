@@ -99,8 +99,11 @@ Namespace DevExpress.XtraGrid
             End Get
             Set(value As Object)
                 _dataSource = value
-                If MainView IsNot Nothing Then MainView.FonteMudou()
-                RecarregaLinhas()
+                If MainView IsNot Nothing Then
+                    MainView.FonteMudou()
+                Else
+                    RecarregaLinhas()
+                End If
             End Set
         End Property
 
@@ -130,9 +133,10 @@ Namespace DevExpress.XtraGrid
         End Function
 
         Friend Sub RecarregaLinhas()
-            Dim linhas = If(Lista Is Nothing, 0, Lista.Count)
-            Grade.RowCount = 0
-            If Grade.ColumnCount > 0 Then Grade.RowCount = linhas
+            Dim linhas = If(Lista Is Nothing OrElse Grade.ColumnCount = 0, 0, Lista.Count)
+            ' Limpar de uma vez é bem mais rápido que tirar linha a linha ao diminuir RowCount.
+            If linhas < Grade.RowCount Then Grade.Rows.Clear()
+            Grade.RowCount = linhas
             Grade.Invalidate()
         End Sub
 

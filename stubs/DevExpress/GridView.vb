@@ -204,7 +204,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If GridControl Is Nothing Then Exit Sub
             Dim grade = GridControl.Grade
 
-            grade.RowCount = 0
+            grade.Rows.Clear()
             grade.Columns.Clear()
             For Each coluna In Columns
                 Dim tipo = If(coluna.Descritor Is Nothing, GetType(String), coluna.Descritor.PropertyType)

@@ -19,6 +19,7 @@ Namespace DevExpress.XtraEditors
         Private Const EspacoImagem As Integer = 4
         Private _toolTip As String = ""
         Private _sobre As Boolean
+        Private _temTexto As Boolean
 
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property AppearanceHovered As New AppearanceObject
@@ -44,19 +45,20 @@ Namespace DevExpress.XtraEditors
         End Property
 
         Private Sub AparenciaMudou(sender As Object, e As EventArgs)
-            AjustaLargura()
+            If _temTexto Then AjustaLargura()
             Invalidate()
         End Sub
 
         Protected Overrides Sub OnTextChanged(e As EventArgs)
             MyBase.OnTextChanged(e)
-            AjustaLargura()
+            If _temTexto Then AjustaLargura()
+            _temTexto = True
             Invalidate()
         End Sub
 
         Protected Overrides Sub OnFontChanged(e As EventArgs)
             MyBase.OnFontChanged(e)
-            AjustaLargura()
+            If _temTexto Then AjustaLargura()
         End Sub
 
         Protected Overrides Sub OnMouseEnter(e As EventArgs)
@@ -73,11 +75,10 @@ Namespace DevExpress.XtraEditors
 
         ''' <summary>
         ''' Com AutoSizeMode Horizontal a largura acompanha a imagem e o texto; a altura fica a do
-        ''' designer. Enquanto o designer monta a tela vale a largura que ele deu (já medida para o
-        ''' texto dele); só as trocas de texto depois disso mudam a largura.
+        ''' designer. Para o primeiro texto vale a largura que o designer deu (já medida para ele);
+        ''' as trocas de texto, fonte ou imagem depois disso mudam a largura.
         ''' </summary>
         Private Sub AjustaLargura()
-            If Not IsHandleCreated Then Exit Sub
             Dim largura = TextRenderer.MeasureText(Text, If(Appearance.Font, Font), Size.Empty, TextFormatFlags.NoPadding).Width
             If Appearance.Image IsNot Nothing Then largura += Appearance.Image.Width + EspacoImagem
             Width = largura

@@ -1,0 +1,95 @@
+Imports System.Reflection
+
+''' <summary>
+''' Printing: Imprimir and the "Registros Pendentes" label register, in the report window, the firm,
+''' the title of the last read and its records (all, or the pending ones), with the errors found;
+''' in mode 5, history tab, the functions without lotação come in their own report. Firms of their
+''' own (170s).
+''' </summary>
+Public Class ImpressaoTests
+
+    Private Const Entidade As String = "PREFEITURA MUNICIPAL DE VILA NOVA"
+    Private ReadOnly d1 As String = New Date(2020, 1, 10).ToShortDateString
+
+    Private Shared ReadOnly Property Tela As MdiPrincipal
+        Get
+            Return GeraXML.My.MyProject.Forms.MdiPrincipal
+        End Get
+    End Property
+
+    Private Shared Sub Clica(controle As Control)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controle, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Reads mode 1 (Ato Normativo) of the firm as the read button does, from a CSV with these rows.</summary>
+    Private Shared Sub LeAtos(firma As Integer, ParamArray linhas() As String)
+        Ambiente.Prepara()
+        CadSis.CodFirma = firma
+        CadSis.Modo = 1
+        CadSis.SubModo = 1
+        CadSis.SemCSV = False
+        Executa("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,DataPublicacao,DataVigencia) VALUES (1,@firma,10,2020,6,@d,@d), (1,@firma,11,2021,3,@d,@d)", New With {firma, .d = New Date(2020, 1, 10)})
+        Tela.OpenFileDialog1.FileName = Ambiente.CriaCSV({"Município;Entidade;Número;Ano;Tipo de Norma;Data de Publicação;Data de Vigência"}.Concat(linhas).ToArray)
+        Tela.BarraCarregamento.Properties.Maximum = linhas.Length + 1
+        Call New dbPrincipal().AtoNormativo()
+    End Sub
+
+    ''' <summary>The rows of each source of the report window now open with that layout, which is then closed.</summary>
+    Private Shared Function Relatorio(layout As String) As Dictionary(Of String, DataTable)
+        Dim janela = Application.OpenForms.Cast(Of Form).Single(Function(f) f.Text = layout)
+        Dim fontes = janela.Controls.OfType(Of TabControl).Single.TabPages.Cast(Of TabPage).
+            ToDictionary(Function(aba) aba.Text, Function(aba) CType(CType(aba.Controls(0), DataGridView).DataSource, DataTable))
+        janela.Close()
+        Return fontes
+    End Function
+
+    <Fact>
+    Public Sub ImprimeODocumentoDaLeituraEOsPendentes()
+        LeAtos(171, "Vila Nova;" & Entidade & ";10;2020;Lei;" & d1 & ";" & d1,
+                    "Vila Nova;" & Entidade & ";12;2022;Decreto;" & d1 & ";" & d1,
+                    "Vila Nova;" & Entidade & ";13;2022;Portaria;" & d1 & ";")
+        Executa("INSERT INTO AFPAI02 (CODEMP,CODFIRMA,ANO,MES,NOMFIRMA) VALUES (1,171,@ano,@mes,'CAMARA DE VILA NOVA')", New With {.ano = AnoTeste, .mes = MesTeste})
+
+        Clica(Tela.ImprimirButton)
+        Dim fontes = Relatorio("registros.mrt")
+        Assert.Equal({"Firma", "Documento", "Registros", "erros", "inconsistentes"}, fontes.Keys)
+        Assert.Equal("CAMARA DE VILA NOVA", fontes("Firma").Rows(0)("Nome"))
+        Assert.Equal({"Documento de Atos Normativos", "Número / Ano", "Descrição"}, fontes("Documento").Rows(0).ItemArray)
+        Assert.Equal({0, 1, 2, 3}, fontes("Registros").Rows.Cast(Of DataRow).Select(Function(r) CInt(r("Status"))).OrderBy(Function(s) s))
+        Assert.Equal(1, fontes("erros").Rows.Count)
+
+        Clica(Tela.lbcRegistrosPendentes)
+        fontes = Relatorio("registros.mrt")
+        Assert.Equal("11", fontes("Registros").Rows.Cast(Of DataRow).Single()("Numero"))
+        Assert.Equal(0, fontes("erros").Rows.Count)
+        Assert.Empty(Mensagens)
+    End Sub
+
+    <Fact>
+    Public Sub SemRegistrosOuSemPendentesNaoHaRelatorio()
+        LeAtos(172, "Vila Nova;" & Entidade & ";10;2020;Lei;" & d1 & ";" & d1, "Vila Nova;" & Entidade & ";11;2021;Decreto;" & d1 & ";" & d1)
+        Clica(Tela.lbcRegistrosPendentes)
+        GetType(MdiPrincipal).GetMethod("ConcursoPublicoEfetivoElement_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
+        Clica(Tela.ImprimirButton)
+        Assert.Equal({"Não há registros pendentes para imprimir!", "Não há registros para imprimir!"}, Mensagens)
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Text = "registros.mrt")
+    End Sub
+
+    <Fact>
+    Public Sub HistoricoDeLotacaoImprimeAsFuncoesSemHistorico()
+        Ambiente.Prepara()
+        CadSis.CodFirma = 173
+        CadSis.Modo = 5
+        CadSis.SubModo = 2
+        Executa("INSERT INTO AFPAI09 (CODEMP,CODFIRMA,CHAPA,NOME,CPF) VALUES (1,173,1,'IVO','12312312312')")
+        Executa("INSERT INTO AFPAI07 (CODEMP,CODFIRMA,ANO,MES,CHAPA,CGFUNCAO,FUNCDESCR,ATIVID) VALUES (1,173,@ano,@mes,1,30,'VIGIA',0)", New With {.ano = AnoTeste, .mes = MesTeste})
+        Executa("INSERT INTO AFPAI06 (CODEMP,CODFIRMA,ANO,MES,CODFUN,DESCRICAO,GERAAUDESP) VALUES (1,173,@ano,@mes,30,'VIGIA',1)", New With {.ano = AnoTeste, .mes = MesTeste})
+        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,173,1,30,1,@d,@d)", New With {.d = New Date(2020, 1, 10)})
+
+        Clica(Tela.ImprimirButton)
+        Dim erro = Relatorio("registros_inconsistentesLotacaoHistorico.mrt")("erros").Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"1", "IVO", "30", "VIGIA", "Faltando Hístórico"}, erro.ItemArray)
+        Assert.Equal({"Foram encontrados 1 erros!"}, Mensagens)
+    End Sub
+
+End Class

@@ -4,6 +4,8 @@
 # program under Mono. Arguments: ANO MES FIRMA MOVIMENTO USUARIO (defaults: this month, firm 1,
 # movement 1, this user).
 set -euo pipefail
+# The program is written for Brazilian Portuguese (dates dd/MM/yyyy, decimal comma).
+export LANG=pt_BR.UTF-8
 raiz=$(cd "$(dirname "$0")" && pwd)
 porta=${GERAXML_PORTA:-14330}
 dados=${GERAXML_DADOS:-$raiz/dados}

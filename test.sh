@@ -2,6 +2,8 @@
 # Builds everything and runs the tests under Mono and Xvfb, against the SQL Server stand-in
 # started here on a fresh database. Ends with the line "N passed, N failed".
 set -uo pipefail
+# The program is written for Brazilian Portuguese (dates dd/MM/yyyy, decimal comma).
+export LANG=pt_BR.UTF-8
 raiz=$(cd "$(dirname "$0")" && pwd)
 cd "$raiz"
 dotnet build stubs/SqlServer/SqlServer.vbproj -nologo -v q || exit 1

@@ -1,4 +1,4 @@
-﻿Partial Public Class MdiPrincipal
+Partial Public Class MdiPrincipal
     Inherits System.Windows.Forms.Form
 
     'MENU - Contratação de Temporários Sem Processo Seletivo MODO = 17 
@@ -951,7 +951,7 @@
         End If
 
         Dim report As New Stimulsoft.Report.StiReport
-        report.Load(Application.StartupPath & "\relatorios\registros.mrt")
+        report.Load(Application.StartupPath & "\relatorios\" & CadSis.Titulo & ".mrt")
         report.Dictionary.Databases.Clear()
         report.RegData("Firma", New FirmaBusiness().GetFirma)
         report.RegData("Documento", New With {.Titulo = CadSis.Titulo, .Coluna1 = CadSis.Coluna1, .Coluna2 = CadSis.Coluna2})

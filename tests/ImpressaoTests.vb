@@ -51,7 +51,7 @@ Public Class ImpressaoTests
         Executa("INSERT INTO AFPAI02 (CODEMP,CODFIRMA,ANO,MES,NOMFIRMA) VALUES (1,171,@ano,@mes,'CAMARA DE VILA NOVA')", New With {.ano = AnoTeste, .mes = MesTeste})
 
         Clica(Tela.ImprimirButton)
-        Dim fontes = Relatorio("registros.mrt")
+        Dim fontes = Relatorio("Documento de Atos Normativos.mrt")
         Assert.Equal({"Firma", "Documento", "Registros", "erros", "inconsistentes"}, fontes.Keys)
         Assert.Equal("CAMARA DE VILA NOVA", fontes("Firma").Rows(0)("Nome"))
         Assert.Equal({"Documento de Atos Normativos", "Número / Ano", "Descrição"}, fontes("Documento").Rows(0).ItemArray)
@@ -59,7 +59,7 @@ Public Class ImpressaoTests
         Assert.Equal(1, fontes("erros").Rows.Count)
 
         Clica(Tela.lbcRegistrosPendentes)
-        fontes = Relatorio("registros.mrt")
+        fontes = Relatorio("Documento de Atos Normativos.mrt")
         Assert.Equal("11", fontes("Registros").Rows.Cast(Of DataRow).Single()("Numero"))
         Assert.Equal(0, fontes("erros").Rows.Count)
         Assert.Empty(Mensagens)
@@ -72,7 +72,7 @@ Public Class ImpressaoTests
         GetType(MdiPrincipal).GetMethod("ConcursoPublicoEfetivoElement_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
         Clica(Tela.ImprimirButton)
         Assert.Equal({"Não há registros pendentes para imprimir!", "Não há registros para imprimir!"}, Mensagens)
-        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Text = "registros.mrt")
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Text.EndsWith(".mrt"))
     End Sub
 
     <Fact>

@@ -18,7 +18,7 @@ trap 'kill $servidor 2>/dev/null; rm -rf "$tmp"' EXIT
 for i in $(seq 100); do grep -q listening "$tmp/sqlserver.log" && break; sleep 0.2; done
 # The program's registry settings (SaveSetting) and output go to a home of their own.
 mkdir -p "$tmp/home" && cd "$tmp"
-HOME="$tmp/home" GERAXML_PORTA=$porta PATH="$raiz/stubs:$PATH" timeout 1800 xvfb-run -a \
+TMPDIR="$tmp" HOME="$tmp/home" GERAXML_PORTA=$porta PATH="$raiz/stubs:$PATH" timeout 1800 xvfb-run -a \
   mono "$runner" "$raiz/tests/bin/Debug/net48/GeraXML.Tests.dll" -noappdomain -parallel none 2>&1 | tee "$tmp/xunit.log"
 linha=$(grep -E "Total: [0-9]+" "$tmp/xunit.log" | tail -1)
 total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$linha"); total=${total:-0}

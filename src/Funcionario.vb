@@ -20,7 +20,6 @@ Public Class Funcionario
     Public Property Processo As String
     Public Property RegimeJuridico As String
     Public Property FuncaoComissao As String
-    Public Property FUNCAO As String
     Public Property Descricao As String
     Public Property GERAAUDESP As String
     Public Property PROVIMENTO As Integer

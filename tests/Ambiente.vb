@@ -18,6 +18,18 @@ Public Module Ambiente
 
     Private fechador As Thread
 
+    ''' <summary>The main form the program's code works on (its default instance).</summary>
+    Public ReadOnly Property Tela As MdiPrincipal
+        Get
+            Return GeraXML.My.MyProject.Forms.MdiPrincipal
+        End Get
+    End Property
+
+    ''' <summary>Clicks the control as the user does.</summary>
+    Public Sub Clica(controle As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(controle, {EventArgs.Empty})
+    End Sub
+
     ''' <summary>
     ''' Saves the settings FrmConfiguracao would save, connects through CadSis.CONECTA_SQL, puts
     ''' the firm's month into AFPAI02 when absent and loads the entity's parameters.

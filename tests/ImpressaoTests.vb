@@ -11,16 +11,6 @@ Public Class ImpressaoTests
     Private Const Entidade As String = "PREFEITURA MUNICIPAL DE VILA NOVA"
     Private ReadOnly d1 As String = New Date(2020, 1, 10).ToShortDateString
 
-    Private Shared ReadOnly Property Tela As MdiPrincipal
-        Get
-            Return GeraXML.My.MyProject.Forms.MdiPrincipal
-        End Get
-    End Property
-
-    Private Shared Sub Clica(controle As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controle, {EventArgs.Empty})
-    End Sub
-
     ''' <summary>Reads mode 1 (Ato Normativo) of the firm as the read button does, from a CSV with these rows.</summary>
     Private Shared Sub LeAtos(firma As Integer, ParamArray linhas() As String)
         Ambiente.Prepara()

@@ -8,12 +8,6 @@ Imports System.Reflection
 ''' </summary>
 Public Class Modos15a23Tests
 
-    Private Shared ReadOnly Property Tela As MdiPrincipal
-        Get
-            Return GeraXML.My.MyProject.Forms.MdiPrincipal
-        End Get
-    End Property
-
     ''' <summary>Connects for the firm and month, clicks the mode's menu element and turns the source to the database.</summary>
     Private Shared Sub Prepara(firma As Integer, mes As Integer, elemento As String)
         Ambiente.Prepara()
@@ -23,10 +17,6 @@ Public Class Modos15a23Tests
         GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
         Clica(Tela.CSVButton)
         Assert.True(CadSis.SemCSV)
-    End Sub
-
-    Private Shared Sub Clica(controle As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controle, {EventArgs.Empty})
     End Sub
 
     Private Shared Function Contadores() As String

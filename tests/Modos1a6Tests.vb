@@ -13,13 +13,6 @@ Public Class Modos1a6Tests
     Private ReadOnly d3 As String = New Date(2022, 3, 12).ToShortDateString
     Private Const Entidade As String = "PREFEITURA MUNICIPAL DE VILA NOVA"
 
-    ''' <summary>The main form the program's code works on (its default instance).</summary>
-    Private Shared ReadOnly Property Tela As MdiPrincipal
-        Get
-            Return GeraXML.My.MyProject.Forms.MdiPrincipal
-        End Get
-    End Property
-
     Private Sub Prepara(modo As Integer, firma As Integer, Optional subModo As Integer = 1)
         Ambiente.Prepara()
         CadSis.CodFirma = firma
@@ -47,10 +40,6 @@ Public Class Modos1a6Tests
     Private Shared Function Conta(sql As String, Optional parametros As Object = Nothing) As Integer
         Return CInt(Ambiente.Escalar(sql, parametros))
     End Function
-
-    Private Shared Sub Clica(controle As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(controle, {EventArgs.Empty})
-    End Sub
 
     Private Sub Funcionario(firma As Integer, chapa As Integer, nome As String, cpf As String, Optional ativid As Integer = 0, Optional funcao As Integer = 0)
         Executa("INSERT INTO AFPAI09 (CODEMP,CODFIRMA,CHAPA,NOME,CPF) VALUES (1,@firma,@chapa,@nome,@cpf)", New With {firma, chapa, nome, cpf})

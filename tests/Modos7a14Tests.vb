@@ -16,12 +16,6 @@ Public Class Modos7a14Tests
         Threading.Thread.CurrentThread.CurrentCulture = cultura
     End Sub
 
-    Private Shared ReadOnly Property Tela As MdiPrincipal
-        Get
-            Return GeraXML.My.MyProject.Forms.MdiPrincipal
-        End Get
-    End Property
-
     ''' <summary>Connects for the firm and clicks the mode's menu element.</summary>
     Private Sub Prepara(firma As Integer, elemento As String)
         Ambiente.Prepara()
@@ -29,10 +23,6 @@ Public Class Modos7a14Tests
         CadSis.CodFirma = firma
         GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
         Tela.agruparFirmasCheckBox.Checked = False
-    End Sub
-
-    Private Shared Sub Clica(botao As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(botao, {EventArgs.Empty})
     End Sub
 
     Private Shared Function Linhas(Of T)() As List(Of T)

@@ -736,11 +736,11 @@ Partial Public Class MdiPrincipal
                 If agruparMovimentoCheckBox.Checked Then
                     resumoList = objPrincipal.RelatorioResumoFolhaOrdinaria()
                     ResumoFolhaOrdinariaBusiness.ArrumaGrid(resumoList)
-                    CadSis.AtualizaGrid(True, "Resumo da Folha Ordinária", "Movimento", "FGTS")
                 Else
                     sql = " AND codFirma = " & CadSis.CodFirma & " "
                     resumoFolhaOrdinariaList = objPrincipal.ResumoFolhaOrdinaria(sql)
                 End If
+                CadSis.AtualizaGrid(True, "Resumo da Folha Ordinária", "Movimento", "FGTS")
                 GerarButton.Enabled = False
                 ImprimirButton.Enabled = True
             Case 11

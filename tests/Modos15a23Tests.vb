@@ -1,17 +1,15 @@
-Imports System.Globalization
 Imports System.Reflection
 
 ''' <summary>
 ''' Modes 15, 17, 18, 19 and 23: admissions and selection processes of a firm of their own (150s),
 ''' read from the database by each mode's menu and read button, and the XML written with their
-''' values. pt-BR, as on the Brazilian Windows the program is made for.
+''' values.
 ''' </summary>
 Public Class Modos15a23Tests
 
     ''' <summary>Connects for the firm and month, clicks the mode's menu element and turns the source to the database.</summary>
     Private Shared Sub Prepara(firma As Integer, mes As Integer, elemento As String)
         Ambiente.Prepara()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
         CadSis.CodFirma = firma
         CadSis.Mes = mes
         GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})

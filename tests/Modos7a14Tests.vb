@@ -1,25 +1,15 @@
-Imports System.Globalization
 Imports System.Reflection
 
 ''' <summary>
 ''' Modes 7 and 9 to 14: payroll rows of a firm of their own (80s) read by each mode's menu and
 ''' read button, shown with their status, and the XML of modes 7, 11, 12 and 14 written with their
-''' values. The program is made for a Brazilian Windows (its readers compare dates written as
-''' dd/MM/yyyy text), so these tests run in pt-BR.
+''' values.
 ''' </summary>
 Public Class Modos7a14Tests
-    Implements IDisposable
-
-    Private ReadOnly cultura As CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Threading.Thread.CurrentThread.CurrentCulture = cultura
-    End Sub
 
     ''' <summary>Connects for the firm and clicks the mode's menu element.</summary>
     Private Sub Prepara(firma As Integer, elemento As String)
         Ambiente.Prepara()
-        Threading.Thread.CurrentThread.CurrentCulture = New CultureInfo("pt-BR")
         CadSis.CodFirma = firma
         GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
         Tela.agruparFirmasCheckBox.Checked = False

@@ -159,9 +159,9 @@ Public Class ConcursoPublicoTemporarioBusiness
                 concursoPublicoTemporario2.MesPrazoPrevistoPror = concursoPublicoTemp.MesPrazoPrevistoPror
                 concursoPublicoTemporario2.DiaPrazoPrevistoPror = concursoPublicoTemp.DiaPrazoPrevistoPror
 
-                ' If a date is null here, .Value throws and the catch below discards the whole
-                ' load. Converting to the short date string and back drops the time part:
-                ' 10/05/2023 14:30 becomes 10/05/2023 00:00.
+                ' Converting to the short date string and back drops the time part:
+                ' 10/05/2023 14:30 becomes 10/05/2023 00:00. The extension date is empty when the
+                ' contest was not extended.
                 concursoPublicoTemporario2.DataPublicacaoEdital = CDate(concursoPublicoTemp.DataPublicacaoEdital.Value.ToShortDateString)
                 concursoPublicoTemporario2.MeioPublicacaoEdital = concursoPublicoTemp.MeioPublicacaoEdital
                 concursoPublicoTemporario2.PermiteAtribPontoTitulo = concursoPublicoTemp.PermiteAtribPontoTitulo
@@ -184,7 +184,9 @@ Public Class ConcursoPublicoTemporarioBusiness
                 concursoPublicoTemporario2.MesdtPrazoProrrogValidade = concursoPublicoTemp.MesdtPrazoProrrogValidade
                 concursoPublicoTemporario2.DiadtPrazoProrrogValidade = concursoPublicoTemp.DiadtPrazoProrrogValidade
 
-                concursoPublicoTemporario2.DtPublicProrrogConcurso = CDate(concursoPublicoTemp.DtPublicProrrogConcurso.Value.ToShortDateString)
+                If concursoPublicoTemp.DtPublicProrrogConcurso.HasValue Then
+                    concursoPublicoTemporario2.DtPublicProrrogConcurso = CDate(concursoPublicoTemp.DtPublicProrrogConcurso.Value.ToShortDateString)
+                End If
 
                 concursoPublicoTemporario2.Image = My.Resources.warning
                 ' Every database row starts as pending, which is the state the XML export selects.

@@ -123,6 +123,18 @@ Public Class Modos15a23Tests
     End Sub
 
     <Fact>
+    Public Sub ConcursoPublicoTemporarioSemProrrogacaoMostraOClassificadoEGeraOXML()
+        Prepara(157, 12, "ConcursoPublicoTemporarioElement")
+        Funcao(157, 12, exercicio:=3)
+        Dim id = Concurso(157, "Concurso Público Temporário", 13)
+        Executa("UPDATE Concurso SET ProrrogadoData = NULL WHERE ID = @id", New With {id})
+        Admitido(157, 12, 1, "IARA LOPES", "99900011122", id)
+        Clica(Tela.LerCSVButton)
+        Assert.Equal("0/0/1/0", Contadores())
+        Assert.Contains("<lcl:nomeClassificado>IARA LOPES</lcl:nomeClassificado>", Gera("ConcursoPublicoTemporario", "ConcursoPublicoTemporarioXML"))
+    End Sub
+
+    <Fact>
     Public Sub ProcessoSeletivoSimplificadoGeraOXMLDoProcesso()
         Prepara(155, 3, "ProcessoSeletivoSimplificadoElement")
         Funcao(155, 3, exercicio:=1)

@@ -205,6 +205,7 @@ Public Class Modos7a14Tests
         Assert.Equal({1, 2, 3}, Linhas(Of Concessao)().Select(Function(x) x.Cargo))
         Clica(Tela.GerarButton)
         Assert.Equal(3, XML("ConcessaoXML").Split({"Nenhum reajuste concedido"}, StringSplitOptions.None).Length - 1)
+        Assert.DoesNotContain("Erro ao Gerar XML!", Mensagens)
 
         ' Amounts as typed, with no thousands separator in the XML, also when generated again.
         Dim reajuste As New Concessao With {.Cargo = 1, .Reajuste = True, .MesAtual = 3, .Indice = "IPCA", .ValorAnterior = "10000", .ValorAtual = "11000,5", .Legislacao = "Lei 1"}

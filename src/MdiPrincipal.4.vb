@@ -679,6 +679,8 @@ Partial Public Class MdiPrincipal
         End If
         BarraCarregamento.EditValue = 0
         CadSis.Total = 0
+        CadSis.dtErro = New DataTable
+        CadSis.dtInconsistentes = New DataTable
         pbLoading.Visible = True
         Application.DoEvents()
         Select Case CadSis.Modo
@@ -702,7 +704,10 @@ Partial Public Class MdiPrincipal
             Case 5
                 If CadSis.SubModo = 1 Then
                     lotacaoAgentePublicoList = objPrincipal.LerLotacaoAgentePublico()
-                    If lotacaoAgentePublicoList IsNot Nothing Then ImprimirButton.Enabled = True
+                    If lotacaoAgentePublicoList IsNot Nothing Then
+                        CadSis.AtualizaGrid(True, "Documento de Lotação de Agente Público", "Código", "Descrição")
+                        ImprimirButton.Enabled = True
+                    End If
                 Else
                     historicoAgentePublicoList = objPrincipal.HistoricoAgentePublico()
                     If historicoAgentePublicoList IsNot Nothing Then ImprimirButton.Enabled = True

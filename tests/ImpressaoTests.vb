@@ -65,6 +65,48 @@ Public Class ImpressaoTests
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Text.EndsWith(".mrt"))
     End Sub
 
+    ''' <summary>Clicks the mode's menu element as the user does.</summary>
+    Private Shared Sub Menu(elemento As String)
+        GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub CadaLeituraImprimeSoOsSeusErros()
+        Ambiente.Prepara()
+        CadSis.CodFirma = 174
+        Executa("INSERT INTO AFPAI06 (CODEMP,CODFIRMA,ANO,MES,CODFUN,DESCRICAO,GERAAUDESP,TIPOCADASTRO) VALUES (1,174,@ano,@mes,40,'VIGIA',1,2)", New With {.ano = AnoTeste, .mes = MesTeste})
+        Executa("INSERT INTO AFPAI09 (CODEMP,CODFIRMA,CHAPA,NOME,CPF) VALUES (1,174,1,'JOANA','45645645645')")
+        Executa("INSERT INTO AFPAI07 (CODEMP,CODFIRMA,ANO,MES,CHAPA,ATIVID,TIPMOVTO) VALUES (1,174,@ano,@mes,1,0,7)", New With {.ano = AnoTeste, .mes = MesTeste})
+        Menu("quadroPessoalElement")
+        Tela.agruparFirmasCheckBox.Checked = False
+        Clica(Tela.LerCSVButton)
+        Assert.Equal(1, CadSis.dtErro.Rows.Count)
+
+        Menu("aposentadoPensionistaElement")
+        Clica(Tela.LerCSVButton)
+        Clica(Tela.ImprimirButton)
+        Dim fontes = Relatorio("Documento de Aposentados e Pensionistas.mrt")
+        Assert.Equal("JOANA", fontes("Registros").Rows(0)("Nome"))
+        Assert.Equal(0, fontes("erros").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub LotacaoImprimeComOTituloDoDocumento()
+        Ambiente.Prepara()
+        CadSis.CodFirma = 175
+        Executa("INSERT INTO AFPAI06 (CODEMP,CODFIRMA,ANO,MES,CODFUN,DESCRICAO,GERAAUDESP,TIPOCADASTRO) VALUES (1,175,@ano,@mes,50,'MOTORISTA',1,2)", New With {.ano = AnoTeste, .mes = MesTeste})
+        Executa("INSERT INTO AFPAI09 (CODEMP,CODFIRMA,CHAPA,NOME,CPF) VALUES (1,175,1,'LUIS','78978978978')")
+        Executa("INSERT INTO AFPAI07 (CODEMP,CODFIRMA,ANO,MES,CHAPA,CGFUNCAO,ATIVID) VALUES (1,175,@ano,@mes,1,50,0)", New With {.ano = AnoTeste, .mes = MesTeste})
+        Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,175,1,50,1,@d,@d)", New With {.d = New Date(2020, 1, 10)})
+        Menu("lotacaoHistoricoElement")
+        Clica(Tela.CSVButton)
+        Clica(Tela.LerCSVButton)
+        Clica(Tela.ImprimirButton)
+        Dim fontes = Relatorio("Documento de Lotação de Agente Público.mrt")
+        Assert.Equal({"Documento de Lotação de Agente Público", "Código", "Descrição"}, fontes("Documento").Rows(0).ItemArray)
+        Assert.Equal(1, fontes("Registros").Rows.Count)
+    End Sub
+
     <Fact>
     Public Sub HistoricoDeLotacaoImprimeAsFuncoesSemHistorico()
         Ambiente.Prepara()

@@ -627,6 +627,12 @@ Partial Public Class MdiPrincipal
         lblInconsistentes.Visible = False
         lblPendentes.Visible = False
         lblEnviados.Visible = False
+        ' Hidden while the form was sized, these keep their design-time place under Mono: each
+        ' takes the place of its main counter.
+        lblInvalidosHistorico.Location = lblInvalidos.Location
+        lblInconsistentesHistorico.Location = lblInconsistentes.Location
+        lblPendentesHistorico.Location = lblPendentes.Location
+        lblEnviadoHistorico.Location = lblEnviados.Location
         lblInvalidosHistorico.Visible = True
         lblInconsistentesHistorico.Visible = True
         lblPendentesHistorico.Visible = True

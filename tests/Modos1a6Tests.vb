@@ -3,7 +3,7 @@ Imports System.Reflection
 ''' <summary>
 ''' Modes 1 to 6: a CSV made like the court's and the payroll rows give each record its status and
 ''' the counters on screen (dbPrincipal's readers), and Importar (dbPrincipal.Gravar*) writes the
-''' Inconsistente records and turns them Enviado. Each test works in a firm of its own (11 to 24), so
+''' Inconsistente records and turns them Enviado. Each test works in a firm of its own (11 to 25), so
 ''' that other tests' rows do not count.
 ''' </summary>
 Public Class Modos1a6Tests
@@ -223,6 +223,24 @@ Public Class Modos1a6Tests
 
         Call New dbPrincipal().HistoricoVagas()
         Assert.Equal("0/0/1/2", Contadores())
+    End Sub
+
+    <Fact>
+    Public Sub HistoricoDeVagasComCelulaVaziaNaoGravaEContinuaLegivel()
+        Prepara(3, 25, 2)
+        CargoFuncao(25, 602, "AGENTE", 2)
+        Executa("INSERT INTO HistoricoVagas (CODEMP,CODFIRMA,CODFUN,TIPOALTERACAO,ATO,DATA,DATAHISTORICO,VAGAS) VALUES (1,25,602,1,'',@d,@d,5)", New With {.d = New Date(2020, 1, 10)})
+        CSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
+            "Vila Nova;" & Entidade & ";602;AGENTE;Criação de vaga;5;" & d1 & ";Não;;;",
+            "Vila Nova;" & Entidade & ";602;AGENTE;Aumento de vaga;3;" & d3 & ";Não;;;")
+
+        Dim lista As List(Of HistoricoVaga) = New dbPrincipal().HistoricoVagas()
+        Call New dbPrincipal().GravarHistoricoVagas(lista)
+        Assert.Equal({"Erro ao salvar!"}, Mensagens)
+        Assert.Equal(1, Conta("SELECT COUNT(*) FROM HistoricoVagas WHERE CODFIRMA = 25"))
+
+        Call New dbPrincipal().HistoricoVagas()
+        Assert.Equal("0/1/0/1", Contadores())
     End Sub
 
     <Fact>

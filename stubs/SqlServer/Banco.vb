@@ -52,6 +52,11 @@ Public Class Banco
         conexao.CreateFunction("month", Function(x As Object) ParteData(x, Function(d) d.Month), True)
         conexao.CreateFunction("day", Function(x As Object) ParteData(x, Function(d) d.Day), True)
         conexao.CreateFunction("getdate", Function() DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", Inv), False)
+        ' The CHECK of each numeric column: error 245, as SQL Server, for a value that does not convert.
+        conexao.CreateFunction("tsql_converte", Function(valor As Object, tipo As String) As Boolean
+                                                    Converter(valor, TipoSql.Ler(tipo))
+                                                    Return True
+                                                End Function, True)
         conexao.CreateFunction("tsql_right", Function(s As Object, n As Object) As Object
                                                  If EhNulo(s) OrElse EhNulo(n) Then Return DBNull.Value
                                                  Dim texto = Convert.ToString(s, Inv)
@@ -167,6 +172,8 @@ Public Class Banco
         If m.Success Then Return New ErroSql(209, "Ambiguous column name '" & m.Groups(1).Value & "'." & detalhe)
         m = Regex.Match(ex.Message, "duplicate column name: ([^\s']+)")
         If m.Success Then Return New ErroSql(2705, "Column names in each table must be unique. Column name '" & m.Groups(1).Value & "' is specified more than once." & detalhe)
+        m = Regex.Match(ex.Message, "Conversion failed when converting .* to data type \w+\.")
+        If m.Success Then Return New ErroSql(245, m.Value)
         If ex.Message.Contains("syntax error") Then Return New ErroSql(102, "Incorrect syntax." & detalhe)
         Return New ErroSql(50000, ex.Message & detalhe)
     End Function

@@ -451,8 +451,8 @@ Public Class TSql
 
     ''' <summary>
     ''' CREATE TABLE / ALTER TABLE ADD: "int IDENTITY(1,1)" becomes "INTEGER PRIMARY KEY AUTOINCREMENT",
-    ''' "(max)" becomes "(-1)", and text columns get the TSQL collation (case-insensitive, trailing
-    ''' spaces ignored).
+    ''' "(max)" becomes "(-1)", text columns get the TSQL collation (case-insensitive, trailing
+    ''' spaces ignored) and numeric columns a CHECK that their values convert.
     ''' </summary>
     Private Sub ReescreverDdl(comando As List(Of Simbolo))
         If comando.Count > 2 AndAlso comando(0).E("CREATE") AndAlso comando(1).E("TABLE") Then
@@ -497,6 +497,9 @@ Public Class TSql
         ElseIf tipo IsNot Nothing AndAlso tipo.EhTexto Then
             col.Insert(fimTipo + 1, New Simbolo(TipoSimbolo.Nome, "COLLATE"))
             col.Insert(fimTipo + 2, New Simbolo(TipoSimbolo.Nome, "TSQL"))
+        ElseIf tipo IsNot Nothing AndAlso tipo.EhNumero Then
+            ' A value that does not convert to the type is refused on INSERT and UPDATE (Banco's tsql_converte).
+            col.Add(New Simbolo(TipoSimbolo.Operador, "CHECK (tsql_converte(" & Escrever(col.GetRange(0, 1)) & ", '" & Escrever(col.GetRange(tipoPos, fimTipo - tipoPos + 1)) & "'))"))
         End If
         Return col
     End Function

@@ -33,6 +33,11 @@ Public Class ImpressaoTests
         Return fontes
     End Function
 
+    ''' <summary>Clicks the mode's menu element as the user does.</summary>
+    Private Shared Sub Menu(elemento As String)
+        GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
+    End Sub
+
     <Fact>
     Public Sub ImprimeODocumentoDaLeituraEOsPendentes()
         LeAtos(171, "Vila Nova;" & Entidade & ";10;2020;Lei;" & d1 & ";" & d1,
@@ -59,15 +64,10 @@ Public Class ImpressaoTests
     Public Sub SemRegistrosOuSemPendentesNaoHaRelatorio()
         LeAtos(172, "Vila Nova;" & Entidade & ";10;2020;Lei;" & d1 & ";" & d1, "Vila Nova;" & Entidade & ";11;2021;Decreto;" & d1 & ";" & d1)
         Clica(Tela.lbcRegistrosPendentes)
-        GetType(MdiPrincipal).GetMethod("ConcursoPublicoEfetivoElement_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
+        Menu("ConcursoPublicoEfetivoElement")
         Clica(Tela.ImprimirButton)
         Assert.Equal({"Não há registros pendentes para imprimir!", "Não há registros para imprimir!"}, Mensagens)
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Text.EndsWith(".mrt"))
-    End Sub
-
-    ''' <summary>Clicks the mode's menu element as the user does.</summary>
-    Private Shared Sub Menu(elemento As String)
-        GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
     End Sub
 
     <Fact>

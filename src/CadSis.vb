@@ -65,7 +65,7 @@ Public Module CadSis
         Dim servidor As String = GetSetting("GeraXML", "CONFIG", "IP", "")
         If servidor = "" Then Return "CONFIG"
         StringConexao = "Data Source=" & servidor & ";Initial Catalog=" & GetSetting("GeraXML", "CONFIG", "BANCO", "") &
-            ";User ID=" & GetSetting("GeraXML", "CONFIG", "USUARIO", "") & ";Password=" & GetSetting("GeraXML", "CONFIG", "SENHA", "")
+            ";User ID=" & GetSetting("GeraXML", "CONFIG", "USUARIO", "") & ";Password=" & SenhaSalva()
         Try
             conn = New SqlConnection(StringConexao)
             conn.Open()
@@ -73,6 +73,19 @@ Public Module CadSis
             Return "OK"
         Catch ex As Exception
             Return "ERRADO"
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The password FrmConfiguracao saves protected for this user (ProtectedData). A password
+    ''' saved in plain text by an earlier version is used as it is.
+    ''' </summary>
+    Private Function SenhaSalva() As String
+        Dim senha As String = GetSetting("GeraXML", "CONFIG", "SENHA", "")
+        Try
+            Return System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(senha), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return senha
         End Try
     End Function
 

@@ -89,13 +89,12 @@ Partial Public Class MdiPrincipal
             Dim result As DialogResult = FlyoutDialog.Show(Me, action, properties, AddressOf canCloseFunc)
             If result = System.Windows.Forms.DialogResult.Yes Then
                 e.Cancel = False
+                ' The payroll panel is hidden only when the close is confirmed, so a cancelled
+                ' close leaves the current mode usable.
+                Me.folhaPainel.Visible = False
             Else
                 e.Cancel = True
             End If
-
-            ' This runs after the If, so the payroll panel is hidden whether the close was
-            ' confirmed or cancelled.
-            Me.folhaPainel.Visible = False
         End If
     End Sub
 

@@ -510,8 +510,8 @@ Partial Public Class MdiPrincipal
 
     ''' <summary>
     ''' Sets the data source (CSV or database) and the grouping checkboxes from CadSis.Modo. Every
-    ''' mode handler calls it after setting the mode. For modes 17 to 31 neither checkbox test below
-    ''' matches, so both checkboxes keep the visibility left by the previous mode.
+    ''' mode handler calls it after setting the mode. The CSV modes (1 to 5 and 15 to 31) hide both
+    ''' checkboxes.
     ''' </summary>
     Public Sub Habilita()
         ' Modes 6 to 14 start with the database as the source. Any other mode starts with CSV.
@@ -544,9 +544,10 @@ Partial Public Class MdiPrincipal
             CadSis.SemCSV = True
         Else
 
-            ' In this branch only modes 1 to 5 can match. Modes 10, 13 and 14 were handled above.
+            ' In this branch only modes 1 to 5 and 15 to 31 can match. Modes 10, 13 and 14 were
+            ' handled above.
             If CadSis.Modo = 1 Or CadSis.Modo = 2 Or CadSis.Modo = 3 Or CadSis.Modo = 4 Or CadSis.Modo = 5 Or _
-               CadSis.Modo = 10 Or CadSis.Modo = 13 Or CadSis.Modo = 14 Then
+               CadSis.Modo = 10 Or CadSis.Modo = 13 Or CadSis.Modo = 14 Or CadSis.Modo >= 15 Then
                 agruparFirmasCheckBox.Visible = False
                 agruparMovimentoCheckBox.Visible = False
 

@@ -125,7 +125,7 @@ Public Class dbPrincipal
                     Dim cargo = New CargoBusiness().VerificaCargo(registro.NomeCargoFuncao)
                     registro.CargoFuncao = cargo
                     If cargo = 0 Then
-                        MsgBox("O Cargo " & registro.CargoFuncao & " não foi encontrado!", vbCritical)
+                        MsgBox("O Cargo " & registro.NomeCargoFuncao & " não foi encontrado!", vbCritical)
                         gravaCargo = False
                         msgErro = "Cargo"
                         Exit Sub
@@ -497,8 +497,9 @@ Public Class dbPrincipal
     End Sub
 
     ''' <summary>
-    ''' Returns 1 for an empty AFPAI09, max(CHAPA) + 1 otherwise, and 0 if either query throws. The
-    ''' result is typed Object and is bound to an Int parameter by the caller.
+    ''' Returns 1 for an empty AFPAI09, max(CHAPA) + 1 otherwise. An error in either query is passed
+    ''' on to the caller, which stops the run. The result is typed Object and is bound to an Int
+    ''' parameter by the caller.
     ''' </summary>
     Public Function GeraCodigo()
         Try
@@ -525,7 +526,7 @@ Public Class dbPrincipal
                 Return 1
             End If
         Catch ex As Exception
-            Return 0
+            Throw
         End Try
     End Function
 
@@ -661,7 +662,9 @@ Public Class dbPrincipal
                 ' CadSis.Ano, Mes and CodFirma must be set beforehand. With no matching row
                 ' FirstOrDefault gives Nothing, the first member access throws, and only the
                 ' message is shown. Values assigned before the failing member stay in CadSis.
-                Dim vars = Dapper.SqlMapper.Query(conn, "select a2.codemp, a2.codfirma, a2.nomfirma, a.codigo, a.cadastroentidade as entidade,a.nomeEntidade,a.tipoEntidade, a.geraFirma, a.GeraFirmaVerba from afpai02 a2 inner join tbaudesp a on a2.codemp = a.codemp and a2.codfirma = a.codfirma where a2.ano = @ano and a2.mes = @mes and a2.codfirma = @firma", New With {.ano = CadSis.Ano, .mes = CadSis.Mes, .firma = CadSis.CodFirma}).FirstOrDefault()
+                ' CaminhoXSD is added to older tables first, as AudespForm does.
+                Call New AudespBusiness().AlteraTableTbAudesp()
+                Dim vars = Dapper.SqlMapper.Query(conn, "select a2.codemp, a2.codfirma, a2.nomfirma, a.codigo, a.cadastroentidade as entidade,a.nomeEntidade,a.tipoEntidade, a.geraFirma, a.GeraFirmaVerba, a.caminhoXSD from afpai02 a2 inner join tbaudesp a on a2.codemp = a.codemp and a2.codfirma = a.codfirma where a2.ano = @ano and a2.mes = @mes and a2.codfirma = @firma", New With {.ano = CadSis.Ano, .mes = CadSis.Mes, .firma = CadSis.CodFirma}).FirstOrDefault()
                 CadSis.CodEmp = vars.codemp
                 CadSis.CodFirma = vars.codfirma
                 CadSis.CodMunicipio = vars.codigo

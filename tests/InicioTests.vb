@@ -12,6 +12,18 @@ Public Class InicioTests
     End Sub
 
     <Fact>
+    Public Sub CarregaOCaminhoXSDDaEntidade()
+        Ambiente.Prepara()
+        Executa("UPDATE TbAudesp SET CaminhoXSD = 'C:\xsd' WHERE CODEMP = 1 AND CodFirma = 1")
+        Try
+            Call New dbPrincipal().CarregaVariaveis()
+            Assert.Equal("C:\xsd", CadSis.CaminhoXSD)
+        Finally
+            Executa("UPDATE TbAudesp SET CaminhoXSD = NULL WHERE CODEMP = 1 AND CodFirma = 1")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SemConfiguracaoPedeAConfiguracao()
         Ambiente.Prepara()
         Dim servidor As String = GetSetting("GeraXML", "CONFIG", "IP", "")

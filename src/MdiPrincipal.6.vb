@@ -534,9 +534,6 @@ Proximo:
                                     FolhaOrdinaria.Cargo = "N"
                                 End If
 
-                                Dim CodigoEntidadeFuncao = ""
-                                Dim CodigoMunicipioFuncao = ""
-
                                 If Not IsNothing(Funcionario.Entidade) Then
                                     FolhaOrdinaria.CodigoEntidadeFuncao = Funcionario.Entidade
                                 End If
@@ -545,7 +542,7 @@ Proximo:
                                     FolhaOrdinaria.CodigoMunicipioFuncao = Funcionario.Municipio
                                 End If
 
-                                If CodigoEntidadeFuncao = "" Or CodigoMunicipioFuncao = "" Then
+                                If FolhaOrdinaria.CodigoEntidadeFuncao = "" Or FolhaOrdinaria.CodigoMunicipioFuncao = "" Then
                                     FolhaOrdinaria.CodigoEntidadeFuncao = Entidade
                                     FolhaOrdinaria.CodigoMunicipioFuncao = Municipio
                                 End If

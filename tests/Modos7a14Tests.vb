@@ -80,6 +80,13 @@ Public Class Modos7a14Tests
         Tela.agruparFirmasCheckBox.Checked = True
         Clica(Tela.LerCSVButton)
         Assert.Equal(3, Linhas(Of FolhaOrdinaria)().Count)
+
+        ' Monthly only: the pensioner's monthly deductions, and her own entity and municipality.
+        Executa("UPDATE AFPAI07 SET Entidade = '777', Municipio = '5555' WHERE CODFIRMA = 81 AND CHAPA = 2")
+        Tela.agruparFirmasCheckBox.Checked = False
+        Tela.calculoRescisorioCheckBox.Checked = False
+        Clica(Tela.LerCSVButton)
+        Assert.Equal({"ANA 330 12345 6291", "BIA 150 777 5555"}, Linhas(Of FolhaOrdinaria)().Select(Function(x) $"{x.Nome} {CDec(x.Desconto):0} {x.CodigoEntidadeFuncao} {x.CodigoMunicipioFuncao}"))
     End Sub
 
     <Fact>

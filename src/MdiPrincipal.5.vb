@@ -613,10 +613,10 @@ next_record:
                         Dim desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(funcionario)
                         folha.Desconto = desconto
                     ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then
-                        Dim desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDesconto(funcionario)
+                        Dim desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(funcionario)
                         folha.Desconto = desconto
                     ElseIf decimoTerceiroCheckBox.Checked = True Then
-                        Dim desconto = New FolhaSuplementarBusiness().CalculoDecimoTerceiroDesconto(funcionario)
+                        Dim desconto = New FolhaSuplementarBusiness().CalculoDecimoTerceiroDescontoPensionista(funcionario)
                         folha.Desconto = desconto
                     End If
 

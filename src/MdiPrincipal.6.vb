@@ -633,7 +633,7 @@ Proximo:
                                     Dim Desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(Funcionario)
                                     FolhaOrdinaria.Desconto = Desconto
                                 ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                                    Dim Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDesconto(Funcionario)
+                                    Dim Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(Funcionario)
                                     FolhaOrdinaria.Desconto = Desconto
                                 End If
 

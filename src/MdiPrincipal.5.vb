@@ -198,7 +198,7 @@ Partial Public Class MdiPrincipal
                     ' checks, this time on the registry record.
                     Dim funcionarioBusca = New FolhaSuplementarBusiness().VerificaFuncionario(funcionario)
                     If funcionarioBusca IsNot Nothing Then
-                        If funcionario.PensaoJudicial = "S" Then
+                        If funcionarioBusca.PensaoJudicial = "S" Then
                             GoTo next_record
                         End If
                         If (IsNothing(funcionarioBusca.CPF) Or Not Len(funcionarioBusca.CPF) = 11) Then
@@ -389,10 +389,10 @@ Partial Public Class MdiPrincipal
                                 Exit Function
                             End If
                         Else
-                            MsgBox("Item " & funcionario.CODIGO & " não cadastrado!", MsgBoxStyle.Critical)
+                            MsgBox("Item " & verbasFolha.Codigo & " não cadastrado!", MsgBoxStyle.Critical)
                             Exit Function
                         End If
-                        If Now.ToString("dd/MM/yyyy") >= CDate("01/07/2020") Then
+                        If Now >= New Date(2020, 7, 1) Then
                             ' Each pairing is checked in both directions. Type 107 requires
                             ' classification 42, and classification 42 requires type 107. Type 123
                             ' pairs with classifications 31, 32, 36, 76 and 88. Type 124 pairs
@@ -689,7 +689,7 @@ next_record:
                             MsgBox("Item " & verbaPensionista.Codigo & " não cadastrado!", MsgBoxStyle.Critical)
                             Exit Function
                         End If
-                        If Now.ToString("dd/MM/yyyy") >= CDate("01/07/2020") Then
+                        If Now >= New Date(2020, 7, 1) Then
                             If verbaPensionista.TipoVerba = 107 Then
                                 If Not verbaPensionista.CODTAB = 42 Then
                                     MsgBox("Cadastro do Item: " & verbaPensionista.Codigo & " - " & verbaPensionista.Descricao & " inválido. " & vbCrLf & "Para Tipo de Verba (TCE-SP) :  " & verbaPensionista.TipoVerba & " - " & verbaPensionista.Descricao & ", a Classificação dever ser = 42 - Hora Extra." & vbCrLf & "É necessário corrigir, no cadastro do Item para que possam ser gerados os arquivos XML de Folha Suplementar.", MsgBoxStyle.Information)
@@ -784,6 +784,7 @@ next_pensionista:
 
             Return FolhaGridSuplementar
         Catch ex As Exception
+            MsgBox("Erro ao verificar a Folha Suplementar." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Critical)
             Return Nothing
         End Try
     End Function

@@ -16,7 +16,7 @@ Partial Public Class MdiPrincipal
     ''' Builds the grid rows for the chosen payroll type from two queries, staff first and then
     ''' pensioners and retirees, and validates each row. It returns the list only when every row
     ''' passes and no department history is missing. A validation failure, a shown history report or
-    ''' any exception all end the run and return Nothing, so the caller cannot tell them apart.
+    ''' any exception all end the run with a message and return Nothing.
     ''' </summary>
     Function VerificaFolhaOrdinaria(ByVal sql As String) As List(Of FolhaOrdinaria)
         Try
@@ -366,14 +366,13 @@ Partial Public Class MdiPrincipal
                                     End If
                                 End If
                             Else
-                                MsgBox($"Item " & Funcionario.CODIGO & " não cadastrado!", vbCritical + vbOKOnly)
+                                MsgBox($"Item " & verba.Codigo & " não cadastrado!", vbCritical + vbOKOnly)
                                 GoTo FolhaErro
 
                             End If
                             ' The overtime, vacation and leave checks below apply only once the
-                            ' current date reaches the cutoff in this comparison. Both strings are
-                            ' turned into Dates through the current culture's date parsing.
-                            If Date.Compare(Now.ToString("dd/MM/yyyy"), "01/07/2020") >= 0 Then
+                            ' current date reaches 1 July 2020.
+                            If Date.Compare(Now, New Date(2020, 7, 1)) >= 0 Then
                                 ' TipoVerba 107 and CODTAB 42 must go together in both directions.
                                 ' Either one without the other stops the run.
                                 If verba.TipoVerba = 107 Then ' Hora extra TCE-SP 
@@ -678,7 +677,7 @@ Proximo:
                                             GoTo FolhaErro
                                         End If
 
-                                        If Date.Compare(Now.ToString("dd/MM/yyyy"), "01/07/2020") >= 0 Then
+                                        If Date.Compare(Now, New Date(2020, 7, 1)) >= 0 Then
                                             If verba.TipoVerba = 107 Then ' Hora extra TCE-SP 
                                                 If Not verba.CODTAB = 42 Then
                                                     MsgBox("Cadastro do Item: " & verba.Codigo & " - " & verba.Descricao & " inválido. " & vbCrLf & "Para Tipo de Verba (TCE-SP) :  " & verba.TipoVerba & " - " & verba.Descricao & ", a Classificação dever ser = 42 - Hora Extra." & vbCrLf & "É necessário corrigir, no cadastro do Item para que possam ser gerados os arquivos XML de Folha Ordinária.", vbInformation + vbOKOnly)
@@ -798,6 +797,7 @@ ProximoPensionista:
             Return FolhaGrid
 
         Catch ex As Exception
+            MsgBox("Erro ao verificar a Folha Ordinária." & vbCrLf & vbCrLf & ex.Message, vbCritical + vbOKOnly)
             Return Nothing
         End Try
 ' Every GoTo FolhaErro lands here, outside the Try, and the function returns Nothing, so the run

@@ -338,10 +338,12 @@ Partial Public Class MdiPrincipal
                     ' it holds 14 rows per official. For example, 9 officials give 126 rows.
                     RemuneracaoGrid = New List(Of RemuneracaoAgentePoliticos)
                     RemuneracaoGrid.AddRange(listaimp)
+                    BarraCarregamento.EditValue += 1
                 Next
             End If
             Return RemuneracaoGrid
         Catch ex As Exception
+            MsgBox("Erro ao verificar a Remuneração dos Agentes Políticos." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Critical)
             Return Nothing
         End Try
     End Function

@@ -821,9 +821,9 @@ Public Class HistoricoLotacaoBusiness
               " AND H.DTEXERCICIO = L.DTEXERCICIO" &
               " AND H.TPREGISTRO = 2" &
               " LEFT JOIN AFPAI06 A6" &
-              " ON A6.CODEMP = L.CODEMP" &
-              " AND A6.CODFIRMA = L.CODFIRMA" &
-              " AND A6.CODFUN = L.FUNCAO" &
+              " ON A6.CODEMP = A7.CODEMP" &
+              " AND A6.CODFIRMA = A7.CODFIRMA" &
+              " AND A6.CODFUN = A7.CGFUNCAO" &
               " AND A6.ANO = A7.ANO" &
               " AND A6.MES = A7.MES" &
               " WHERE A7.CODEMP = " & CadSis.CodEmp & " AND" &

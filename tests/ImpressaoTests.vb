@@ -113,15 +113,16 @@ Public Class ImpressaoTests
         CadSis.CodFirma = 173
         CadSis.Modo = 5
         CadSis.SubModo = 2
-        Executa("INSERT INTO AFPAI09 (CODEMP,CODFIRMA,CHAPA,NOME,CPF) VALUES (1,173,1,'IVO','12312312312')")
-        Executa("INSERT INTO AFPAI07 (CODEMP,CODFIRMA,ANO,MES,CHAPA,CGFUNCAO,FUNCDESCR,ATIVID) VALUES (1,173,@ano,@mes,1,30,'VIGIA',0)", New With {.ano = AnoTeste, .mes = MesTeste})
+        Executa("INSERT INTO AFPAI09 (CODEMP,CODFIRMA,CHAPA,NOME,CPF) VALUES (1,173,1,'IVO','12312312312'), (1,173,2,'EVA','32132132132')")
+        Executa("INSERT INTO AFPAI07 (CODEMP,CODFIRMA,ANO,MES,CHAPA,CGFUNCAO,FUNCDESCR,ATIVID) VALUES (1,173,@ano,@mes,1,30,'VIGIA',0), (1,173,@ano,@mes,2,30,'VIGIA',0)", New With {.ano = AnoTeste, .mes = MesTeste})
         Executa("INSERT INTO AFPAI06 (CODEMP,CODFIRMA,ANO,MES,CODFUN,DESCRICAO,GERAAUDESP) VALUES (1,173,@ano,@mes,30,'VIGIA',1)", New With {.ano = AnoTeste, .mes = MesTeste})
         Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,173,1,30,1,@d,@d)", New With {.d = New Date(2020, 1, 10)})
 
         Clica(Tela.ImprimirButton)
-        Dim erro = Relatorio("registros_inconsistentesLotacaoHistorico.mrt")("erros").Rows.Cast(Of DataRow).Single()
-        Assert.Equal({"1", "IVO", "30", "VIGIA", "Faltando Hístórico"}, erro.ItemArray)
-        Assert.Equal({"Foram encontrados 1 erros!"}, Mensagens)
+        Dim erros = Relatorio("registros_inconsistentesLotacaoHistorico.mrt")("erros").Rows.Cast(Of DataRow).OrderBy(Function(r) r("Chapa")).ToList
+        Assert.Equal({"1", "IVO", "30", "VIGIA", "Faltando Hístórico"}, erros(0).ItemArray)
+        Assert.Equal({"2", "EVA", "30", "VIGIA", "Faltando Lotação, faltando Hístórico"}, erros(1).ItemArray)
+        Assert.Equal({"Foram encontrados 2 erros!"}, Mensagens)
     End Sub
 
 End Class

@@ -142,16 +142,16 @@ Public Class HistoricoLotacaoBusiness
 
                         Dim DataExercicio As String = ""
                         ' CDate parses with the current culture. An empty date became "N/A" above,
-                        ' which CDate cannot parse, so a single row with an empty date aborts the
-                        ' whole read. The "yyyy-MM-dd HH:mm:ss" text is what the count query
-                        ' compares against DTEXERCICIO, DTLOTACAO and DTHISTORICO.
-                        DataExercicio = CDate(horitoricoLotacao.DataExercicio).ToString("yyyy-MM-dd HH:mm:ss")
+                        ' which CDate cannot parse, so it stays "" and the row matches nothing. The
+                        ' "yyyy-MM-dd HH:mm:ss" text is what the count query compares against
+                        ' DTEXERCICIO, DTLOTACAO and DTHISTORICO.
+                        If horitoricoLotacao.DataExercicio <> "N/A" Then DataExercicio = CDate(horitoricoLotacao.DataExercicio).ToString("yyyy-MM-dd HH:mm:ss")
 
                         Dim DataLotacao As String = ""
-                        DataLotacao = CDate(horitoricoLotacao.DataLotacao).ToString("yyyy-MM-dd HH:mm:ss")
+                        If horitoricoLotacao.DataLotacao <> "N/A" Then DataLotacao = CDate(horitoricoLotacao.DataLotacao).ToString("yyyy-MM-dd HH:mm:ss")
 
                         Dim DataHistorico As String = ""
-                        DataHistorico = CDate(horitoricoLotacao.Data).ToString("yyyy-MM-dd HH:mm:ss")
+                        If horitoricoLotacao.Data <> "N/A" Then DataHistorico = CDate(horitoricoLotacao.Data).ToString("yyyy-MM-dd HH:mm:ss")
 
                         ' The function name wins over the position name. When both are "N/A",
                         ' Cargo stays "" and the count only matches rows whose DESCRICAO equals

@@ -44,8 +44,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
             While Not MyReader.EndOfData
                 ' Only MalformedLineException is handled per line. Any other exception aborts the
                 ' whole import through the outer Catch and returns Nothing. Examples are an
-                ' unparseable or "N/A" date, a non-numeric code, or a row with fewer than 11
-                ' fields.
+                ' unparseable date, a non-numeric code, or a row with fewer than 11 fields.
                 Try
 
                     Dim currentRow As String() = MyReader.ReadFields()
@@ -118,8 +117,9 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                         ' dataFormat is used only in the lookups below, while historicoVaga.Data
                         ' keeps the raw cell text. The "/" and ":" in the pattern are the current
                         ' culture's separators, and the text starts with a space. For example, a
-                        ' cell parsed as 15 March 2024 gives " 2024/03/15 00:00:00".
-                        Dim dataFormat As String = CDate(historicoVaga.Data).ToString(" yyyy/MM/dd HH:mm:ss")
+                        ' cell parsed as 15 March 2024 gives " 2024/03/15 00:00:00". An empty cell
+                        ' ("N/A") gives "", which matches no row.
+                        Dim dataFormat As String = If(historicoVaga.Data <> "N/A", CDate(historicoVaga.Data).ToString(" yyyy/MM/dd HH:mm:ss"), "")
 
                         Dim posicao As Integer
                         ' Codes may arrive as "code-name", and only the text before the first "-"
@@ -539,10 +539,10 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                         Erro += "Fundamento Legal"
                     End If
                 Else
-                    ' Fundamento is compared with a number, so a non-numeric value such as "N/A"
-                    ' from an empty cell throws, and the method returns False. Ato and Ano are
-                    ' required only when Fundamento is 1, and TipoNorma only when Modo is also 3.
-                    If Fundamento = 1 Then
+                    ' Fundamento is compared as text, so "N/A" from an empty cell or any other
+                    ' text is not 1. Ato and Ano are required only when Fundamento is 1, and
+                    ' TipoNorma only when Modo is also 3.
+                    If Fundamento = "1" Then
 
                         Ato = hcm.Ato
                         If Ato = "" Then

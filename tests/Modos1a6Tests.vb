@@ -3,7 +3,7 @@ Imports System.Reflection
 ''' <summary>
 ''' Modes 1 to 6: a CSV made like the court's and the payroll rows give each record its status and
 ''' the counters on screen (dbPrincipal's readers), and Importar (dbPrincipal.Gravar*) writes the
-''' Inconsistente records and turns them Enviado. Each test works in a firm of its own (11 to 25), so
+''' Inconsistente records and turns them Enviado. Each test works in a firm of its own (11 to 25, 56, 57), so
 ''' that other tests' rows do not count.
 ''' </summary>
 Public Class Modos1a6Tests
@@ -244,6 +244,18 @@ Public Class Modos1a6Tests
     End Sub
 
     <Fact>
+    Public Sub HistoricoDeVagasComDataOuFundamentoVazioLeTodasAsLinhas()
+        Prepara(3, 57, 2)
+        CSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
+            "Vila Nova;" & Entidade & ";603;AGENTE;Criação de vaga;5;;Não;;;",
+            "Vila Nova;" & Entidade & ";603;AGENTE;Aumento de vaga;3;" & d3 & ";;;;")
+
+        Call New dbPrincipal().HistoricoVagas()
+        Assert.Empty(Mensagens)
+        Assert.Equal("0/2/0/0", Contadores())
+    End Sub
+
+    <Fact>
     Public Sub HistoricoDeLotacaoLeComparaEImporta()
         Prepara(5, 20, 2)
         Executa("INSERT INTO TbAudesp (CODEMP,CodFirma,Codigo,NomeEntidade,TipoEntidade,CadastroEntidade,GeraFirma,GeraFirmaVerba) VALUES (1,20,6291,@e,1,12345,0,0)", New With {.e = Entidade})
@@ -263,6 +275,19 @@ Public Class Modos1a6Tests
         Call New dbPrincipal().GravarHistoricoAgentePublico(lista)
         Assert.Equal("0/0/1/2", Contadores())
         Assert.Equal(1, Conta("SELECT COUNT(*) FROM LOTACAOAGP WHERE CODFIRMA = 20 AND CHAPA = 3 AND FUNCAO = 700 AND TPREGISTRO = 2"))
+    End Sub
+
+    <Fact>
+    Public Sub HistoricoDeLotacaoComDataVaziaLeTodasAsLinhas()
+        Prepara(5, 56, 2)
+        Executa("INSERT INTO TbAudesp (CODEMP,CodFirma,Codigo,NomeEntidade,TipoEntidade,CadastroEntidade,GeraFirma,GeraFirmaVerba) VALUES (1,56,6291,@e,1,12345,0,0)", New With {.e = Entidade})
+        CSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função;Data;Situação",
+            "Vila Nova;" & Entidade & ";ANA;111.222.333-44;" & d1 & ";" & d1 & ";PROFESSOR;;;Ativo",
+            "Vila Nova;" & Entidade & ";BIA;222.333.444-55;" & d2 & ";" & d2 & ";PROFESSOR;;" & d2 & ";Ativo")
+
+        Call New dbPrincipal().HistoricoAgentePublico()
+        Assert.Empty(Mensagens)
+        Assert.Equal("0/2/0/0", Contadores())
     End Sub
 
     <Fact>

@@ -252,7 +252,7 @@ Public Class HistoricoLotacaoBusiness
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                     ' Only the malformed line is skipped. The progress bar still advances for it,
                     ' and reading continues with the next line.
-                    System.Diagnostics.Debugger.Break()
+                    If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                 End Try
 
                 ' DoEvents repaints the progress bar and lets other UI events run in the middle of

@@ -191,7 +191,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                     ' A malformed line is not added to the list, and the loop continues with the
                     ' next line.
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
                 End Try
                 ' The progress bar advances once per file line, header and skipped lines included.
                 Application.DoEvents()

@@ -260,6 +260,7 @@ Public Class HistoricoLotacaoBusiness
                 Application.DoEvents()
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            MyReader.Close()
 
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
@@ -441,7 +442,7 @@ Public Class HistoricoLotacaoBusiness
                 New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma, .ano = CadSis.Ano, .mes = CadSis.Mes}).ToList
 
             MdiPrincipal.BarraCarregamento.EditValue = 0
-            MdiPrincipal.BarraCarregamento.Properties.Maximum = historicoList.Count
+            MdiPrincipal.BarraCarregamento.Properties.Maximum = dataAgentes.Count
 
             For Each item In dataAgentes
 
@@ -673,7 +674,7 @@ Public Class HistoricoLotacaoBusiness
     ''' <summary>
     ''' Each call rebuilds CadSis.dtInconsistentes and CadSis.dtErro from scratch. Rows missing a
     ''' required field go to dtErro as Invalido, and remaining Status 1 rows go to dtInconsistentes.
-    ''' The function returns True on both paths, including after an exception.
+    ''' The function returns True, or False after an exception.
     ''' </summary>
     Public Function VerificaErro(ByVal historicoList As List(Of HistoricoLotacao)) As Boolean
         Try
@@ -790,7 +791,7 @@ Public Class HistoricoLotacaoBusiness
             Return True
         Catch ex As Exception
             MsgBox("Erro ao Verificar registros do Histórico de Lotação. Favor informar a EldeVan!", MsgBoxStyle.Critical)
-            Return True
+            Return False
         End Try
     End Function
 

@@ -197,6 +197,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                 Application.DoEvents()
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            MyReader.Close()
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
             Return historicoVagaList

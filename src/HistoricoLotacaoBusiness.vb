@@ -142,16 +142,16 @@ Public Class HistoricoLotacaoBusiness
 
                         Dim DataExercicio As String = ""
                         ' CDate parses with the current culture. An empty date became "N/A" above,
-                        ' which CDate cannot parse, so a single row with an empty date aborts the
-                        ' whole read. The "yyyy-MM-dd HH:mm:ss" text is what the count query
-                        ' compares against DTEXERCICIO, DTLOTACAO and DTHISTORICO.
-                        DataExercicio = CDate(horitoricoLotacao.DataExercicio).ToString("yyyy-MM-dd HH:mm:ss")
+                        ' which CDate cannot parse, so it stays "" and the row matches nothing. The
+                        ' "yyyy-MM-dd HH:mm:ss" text is what the count query compares against
+                        ' DTEXERCICIO, DTLOTACAO and DTHISTORICO.
+                        If horitoricoLotacao.DataExercicio <> "N/A" Then DataExercicio = CDate(horitoricoLotacao.DataExercicio).ToString("yyyy-MM-dd HH:mm:ss")
 
                         Dim DataLotacao As String = ""
-                        DataLotacao = CDate(horitoricoLotacao.DataLotacao).ToString("yyyy-MM-dd HH:mm:ss")
+                        If horitoricoLotacao.DataLotacao <> "N/A" Then DataLotacao = CDate(horitoricoLotacao.DataLotacao).ToString("yyyy-MM-dd HH:mm:ss")
 
                         Dim DataHistorico As String = ""
-                        DataHistorico = CDate(horitoricoLotacao.Data).ToString("yyyy-MM-dd HH:mm:ss")
+                        If horitoricoLotacao.Data <> "N/A" Then DataHistorico = CDate(horitoricoLotacao.Data).ToString("yyyy-MM-dd HH:mm:ss")
 
                         ' The function name wins over the position name. When both are "N/A",
                         ' Cargo stays "" and the count only matches rows whose DESCRICAO equals
@@ -252,7 +252,7 @@ Public Class HistoricoLotacaoBusiness
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                     ' Only the malformed line is skipped. The progress bar still advances for it,
                     ' and reading continues with the next line.
-                    System.Diagnostics.Debugger.Break()
+                    If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
                 End Try
 
                 ' DoEvents repaints the progress bar and lets other UI events run in the middle of
@@ -260,6 +260,7 @@ Public Class HistoricoLotacaoBusiness
                 Application.DoEvents()
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            MyReader.Close()
 
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
@@ -441,7 +442,7 @@ Public Class HistoricoLotacaoBusiness
                 New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma, .ano = CadSis.Ano, .mes = CadSis.Mes}).ToList
 
             MdiPrincipal.BarraCarregamento.EditValue = 0
-            MdiPrincipal.BarraCarregamento.Properties.Maximum = historicoList.Count
+            MdiPrincipal.BarraCarregamento.Properties.Maximum = dataAgentes.Count
 
             For Each item In dataAgentes
 
@@ -673,7 +674,7 @@ Public Class HistoricoLotacaoBusiness
     ''' <summary>
     ''' Each call rebuilds CadSis.dtInconsistentes and CadSis.dtErro from scratch. Rows missing a
     ''' required field go to dtErro as Invalido, and remaining Status 1 rows go to dtInconsistentes.
-    ''' The function returns True on both paths, including after an exception.
+    ''' The function returns True, or False after an exception.
     ''' </summary>
     Public Function VerificaErro(ByVal historicoList As List(Of HistoricoLotacao)) As Boolean
         Try
@@ -790,7 +791,7 @@ Public Class HistoricoLotacaoBusiness
             Return True
         Catch ex As Exception
             MsgBox("Erro ao Verificar registros do Histórico de Lotação. Favor informar a EldeVan!", MsgBoxStyle.Critical)
-            Return True
+            Return False
         End Try
     End Function
 
@@ -821,9 +822,9 @@ Public Class HistoricoLotacaoBusiness
               " AND H.DTEXERCICIO = L.DTEXERCICIO" &
               " AND H.TPREGISTRO = 2" &
               " LEFT JOIN AFPAI06 A6" &
-              " ON A6.CODEMP = L.CODEMP" &
-              " AND A6.CODFIRMA = L.CODFIRMA" &
-              " AND A6.CODFUN = L.FUNCAO" &
+              " ON A6.CODEMP = A7.CODEMP" &
+              " AND A6.CODFIRMA = A7.CODFIRMA" &
+              " AND A6.CODFUN = A7.CGFUNCAO" &
               " AND A6.ANO = A7.ANO" &
               " AND A6.MES = A7.MES" &
               " WHERE A7.CODEMP = " & CadSis.CodEmp & " AND" &

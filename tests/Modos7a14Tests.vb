@@ -105,6 +105,27 @@ Public Class Modos7a14Tests
     End Sub
 
     <Fact>
+    Public Sub FolhaSuplementarLeRescisoesEPensionistasDeOutraFirma()
+        ' Firms 92 and 93 in month 11, so that reading all firms finds only theirs.
+        Prepara(92, "folhaSuplementarElement")
+        Cadastros(92) : Cadastros(93)
+        Pessoa(92, 1, "LIA", "17171717171", 700, 70, tabela:="AFPAI20")
+        Pessoa(92, 2, "MIRO", "18181818181", 600, 60, tipmovto:=10, tabela:="AFPAI20")
+        Pessoa(93, 3, "NEIDE", "19191919191", 900, 90, tipmovto:=10)
+        For Each tabela In {"AFPAI03", "AFPAI06", "AFPAI07", "AFPAI12", "AFPAI20"} : Executa("UPDATE " & tabela & " SET MES = 11 WHERE CODFIRMA IN (92, 93)") : Next
+        CadSis.Mes = 11
+        Tela.agruparFirmasCheckBox.Checked = True
+        Dim valores = Function() Linhas(Of FolhaSuplementar)().Select(Function(x) $"{x.Nome} {CDec(x.Vencimento):0} {CDec(x.Desconto):0} {x.Pensionista}")
+
+        Tela.calculoMensalCheckBox.Checked = True : Tela.calculoRescisorioCheckBox.Checked = True
+        Clica(Tela.LerCSVButton)
+        Assert.Equal({"LIA 700 70 N", "MIRO 600 60 S", "NEIDE 900 90 S"}, valores())
+        Tela.calculoRescisorioCheckBox.Checked = False
+        Clica(Tela.LerCSVButton)
+        Assert.Equal({"NEIDE 900 90 S"}, valores())
+    End Sub
+
+    <Fact>
     Public Sub FolhaOrdinariaParaNoItemComTipoDeVerbaInvalido()
         Prepara(89, "folhaOrdinariaElement")
         Cadastros(89)

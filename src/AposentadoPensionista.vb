@@ -12,4 +12,6 @@ Public Class AposentadoPensionista
     Public Property CargoOrigem As String
     Public Property DataAdmissao As Object
     Public Property Status As Integer
+    ''' <summary>The firm of the AFPAI07 row; Update stamps the rows of each firm listed.</summary>
+    Public Property CodFirma As Integer
 End Class

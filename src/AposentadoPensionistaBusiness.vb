@@ -83,6 +83,8 @@ Public Class AposentadoPensionistaBusiness
         MdiPrincipal.CSVGridView.Columns("Status").OptionsColumn.AllowEdit = False
         MdiPrincipal.CSVGridView.Columns("Status").OptionsColumn.AllowMove = False
 
+        MdiPrincipal.CSVGridView.Columns("CodFirma").Visible = False
+
 
     End Sub
 
@@ -249,10 +251,6 @@ Public Class AposentadoPensionistaBusiness
             End If
 
             Dim bsnAposentadoPensionista As New AposentadoPensionistaBusiness
-            ' This stamps AudespPensao with today's date on the matching AFPAI07 rows. From then
-            ' on LerBase no longer returns them, even if a later check below aborts before the
-            ' file is written.
-            Dim atualizaStatus As Boolean = bsnAposentadoPensionista.Update(aposentadoPensionistaParaXML)
 
             For Each aposentadoPensionista In aposentadoPensionistaParaXML
 
@@ -461,6 +459,10 @@ Public Class AposentadoPensionistaBusiness
                     writer.Write(xmlBuilder.ToString())
                 End Using
 
+                ' Only now that the file is written are the rows stamped with today's date in
+                ' AudespPensao; from then on LerBase no longer returns them.
+                Dim atualizaStatus As Boolean = bsnAposentadoPensionista.Update(aposentadoPensionistaParaXML)
+
                 ' The XSD is looked up in the current user's profile. When it is absent, the file
                 ' is still written but goes unvalidated.
                 Dim caminhoXsdPadrao As String = "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\cadastroaposentados\AUDESP_CADASTRO_APOSENTADOS_PENSIONISTAS_" & CadSis.Ano & "_A.XSD"
@@ -534,15 +536,18 @@ Public Class AposentadoPensionistaBusiness
 
             Dim dataGerada As String = Now.ToString("yyyy-MM-dd")
 
-            ' The rows are selected by company, firm, year, month and movement types, not by the
-            ' entries in the list. The date is stored as a yyyy-MM-dd string. Any failure is
-            ' swallowed and reported only as False.
+            ' The rows are selected by company, year, month and movement types, once for each firm
+            ' of the entries in the list, as LerBase read them with or without the firm filter.
+            ' The date is stored as a yyyy-MM-dd string. A failure is shown and reported as False.
             banco.Execute("update AFPAI07 set AudespPensao = @DataGerada WHERE CODEMP = @CodEmp AND CODFIRMA = @CodFirma AND ANO = @Ano AND MES = @Mes and Ativid = 0 and (TipMovto = 6 or TipMovto = 7 or TipMovto = 9 or TipMovto = 10 or TipMovto = 17 or TipMovto = 18 or TipMovto = 19 or TipMovto = 21 or TipMovto = 23 or TipMovto = 24) and (AudespPensao is null)",
-                          New With {.DataGerada = dataGerada, .CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes})
+                          aposentadoList.Select(Function(x) x.CodFirma).Distinct.Select(Function(firma) New With {.DataGerada = dataGerada, .CodEmp = CadSis.CodEmp, .CodFirma = firma, .Ano = CadSis.Ano, .Mes = CadSis.Mes}))
 
             Return True
 
         Catch ex As Exception
+            MsgBox("Erro ao marcar os aposentados e pensionistas como gerados." + vbCrLf +
+                   "Favor informar a MILELOR Sistemas." + vbCrLf + vbCrLf +
+                   ex.Message, MsgBoxStyle.Critical)
             Return False
         End Try
 

@@ -176,6 +176,29 @@ Public Class Modos7a14Tests
     End Sub
 
     <Fact>
+    Public Sub AposentadoPensionistaMarcaAsFirmasListadasSoComOArquivoGerado()
+        ' Firms 90 and 91 in month 11, so that reading all firms finds only theirs.
+        Prepara(90, "aposentadoPensionistaElement")
+        Pessoa(90, 1, "JULIO", "2020202020", 0, 0, tipmovto:=7)
+        Pessoa(91, 1, "KARLA", "21212121212", 0, 0, tipmovto:=10)
+        Executa("UPDATE AFPAI07 SET MES = 11 WHERE CODFIRMA IN (90, 91)")
+        CadSis.Mes = 11
+        Tela.agruparFirmasCheckBox.Checked = True
+        Clica(Tela.LerCSVButton)
+        Clica(Tela.GerarButton)
+        Assert.Contains("CPF inválido: 2020202020. O CPF deve possuir 11 números.", Mensagens)
+        Clica(Tela.LerCSVButton)
+        Assert.Equal({"JULIO", "KARLA"}, Linhas(Of AposentadoPensionista)().Select(Function(x) x.Nome).OrderBy(Function(x) x))
+
+        Executa("UPDATE AFPAI09 SET CPF = '20202020202' WHERE CODFIRMA = 90")
+        Clica(Tela.LerCSVButton)
+        Clica(Tela.GerarButton)
+        Assert.Contains("<gen:Numero>21212121212</gen:Numero>", XML("AposentadoPensionistaXML"))
+        Clica(Tela.LerCSVButton)
+        Assert.Empty(Linhas(Of AposentadoPensionista)())
+    End Sub
+
+    <Fact>
     Public Sub ResumoDaFolhaSomaPorCargoEPorMovimento()
         Prepara(87, "resumoFolhaElement")
         Cadastros(87)

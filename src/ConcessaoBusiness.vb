@@ -153,16 +153,17 @@ Public Class ConcessaoBusiness
 
     Public Function GetTipoCargo()
         Try
-            Dim tipoCargo As Integer
-            ' With no matching row SingleOrDefault gives 0, which is not Nothing and matches
-            ' neither Case 6 nor Case 7 in LerBase, so no office is asked about. With more than
-            ' one row it throws and the Catch returns Nothing.
-            tipoCargo = Dapper.SqlMapper.Query(Of Integer)(banco, "SELECT CargoPolitico FROM AFPAI06 WHERE CODEMP = " & CadSis.CodEmp & " AND CODFIRMA = " & CadSis.CodFirma & " AND ANO = " & CadSis.Ano & " AND MES = " & CadSis.Mes & " AND (CARGOPOLITICO = 6 or CARGOPOLITICO = 7) and GeraAudesp = 1").SingleOrDefault
+            Dim tipoCargo As Integer?
+            ' With no matching row SingleOrDefault gives Nothing, and LerBase says that no office
+            ' was found. With more than one row, or a database error, it throws: the error is
+            ' shown and passed on, so LerBase returns Nothing without that message.
+            tipoCargo = Dapper.SqlMapper.Query(Of Integer?)(banco, "SELECT CargoPolitico FROM AFPAI06 WHERE CODEMP = " & CadSis.CodEmp & " AND CODFIRMA = " & CadSis.CodFirma & " AND ANO = " & CadSis.Ano & " AND MES = " & CadSis.Mes & " AND (CARGOPOLITICO = 6 or CARGOPOLITICO = 7) and GeraAudesp = 1").SingleOrDefault
 
             Return tipoCargo
 
         Catch ex As Exception
-            Return Nothing
+            MsgBox("Erro ao verificar o cargo político de gestor ou dirigente!" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
+            Throw
 
         End Try
     End Function
@@ -233,7 +234,7 @@ Public Class ConcessaoBusiness
                     End If
 
                     sb.AppendLine("        <reaj:ReajusteConcedido>")
-                    sb.AppendLine("            <reaj:IndiceConcedido>" & objCSV.Indice & "</reaj:IndiceConcedido>")
+                    sb.AppendLine("            <reaj:IndiceConcedido>" & System.Security.SecurityElement.Escape(objCSV.Indice) & "</reaj:IndiceConcedido>")
                     sb.AppendLine("            <reaj:MesReajuste>" & objCSV.MesAtual & "</reaj:MesReajuste>")
                     ' The XML carries a dot as decimal separator and no thousands separator, hence
                     ' the dots are dropped and the comma replaced. The list keeps the values as
@@ -242,7 +243,7 @@ Public Class ConcessaoBusiness
                     sb.AppendLine("            <reaj:ValorAnterior>" & valorAnterior & "</reaj:ValorAnterior>")
                     Dim valorAtual As String = Replace(Replace(dbPrincipal.FormatDecimal(objCSV.ValorAtual, 2), ".", ""), ",", ".")
                     sb.AppendLine("            <reaj:ValorAtual>" & valorAtual & "</reaj:ValorAtual>")
-                    sb.AppendLine("            <reaj:IdentificacaoAto>" & objCSV.Legislacao & "</reaj:IdentificacaoAto>")
+                    sb.AppendLine("            <reaj:IdentificacaoAto>" & System.Security.SecurityElement.Escape(objCSV.Legislacao) & "</reaj:IdentificacaoAto>")
                     sb.AppendLine("        </reaj:ReajusteConcedido>")
                     sb.AppendLine("    </reaj:ReajusteCargo>")
 

@@ -302,11 +302,12 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             ' Counts type 1 records whose return date is in a later year, or in the current year
             ' at or after the current month. With Mes = 3, a return in any month of the next year
             ' counts, a return in month 3 or later of this year counts, and one in month 2 does
-            ' not. COUNT always yields one row. On a database error the method returns Nothing
-            ' instead of a number.
+            ' not. COUNT always yields one row. On a database error the method shows a message and
+            ' returns Nothing instead of a number.
             afastamento = Dapper.SqlMapper.Query(Of Integer)(banco, "Select count(*) from AFPAI99 where codemp = @CodEmp and codfirma = @CodFirma and Tipo = 1 and ((year(retorno) > @Ano) or (month(retorno) >= @Mes and year(Retorno) = @Ano))", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes}).SingleOrDefault
             Return afastamento
         Catch ex As Exception
+            MsgBox("Erro ao verificar o afastamento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -337,6 +338,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim lista = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A6.Regime as RegimeJuridico, A7.FuncaoComissao, A6.Descricao, A6.GERAAUDESP, A6.PROVIMENTO, A6.CodigoTCE, A6.TIPOCADASTRO ,A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO as Banco FROM AFPAI12 A12 FULL JOIN AFPAI20 A20 ON A12.codemp = A20.codemp AND A12.Codfirma = A20.Codfirma AND A12.ano = A20.ano AND A12.mes = A20.mes AND A12.Chapa = A20.Chapa INNER JOIN AFPAI07 A7 ON ISNULL(A12.codemp, A20.codemp) = A7.codemp AND ISNULL(A12.codfirma, A20.codfirma) = A7.codfirma AND ISNULL(A12.ano, A20.ano) = A7.ano AND ISNULL(A12.mes, A20.mes) = A7.mes AND ISNULL(A12.chapa, A20.chapa) = A7.chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI06 A6 ON A6.CODEMP = A7.CODEMP AND A6.CODFIRMA = A7.CODFIRMA AND A6.ANO = A7.ANO AND A6.MES = A7.MES AND A6.CODFUN = A7.CGFUNCAO INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND A7.TipMovto <> 6 AND A7.TipMovto <> 10 WHERE A7.CODEMP = @CodEmp" & Replace(sql, "codFirma", "A7.codFirma") & "  AND A7.ano = @Ano AND A7.mes = @Mes AND ISNULL(A12.movto, A20.movto) = @Movto", parametros).ToList
             Return lista
         Catch ex As Exception
+            MsgBox("Erro ao consultar os funcionários!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -348,6 +350,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim lista = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A6.Regime as RegimeJuridico, A7.FuncaoComissao, A6.Descricao, A6.GERAAUDESP, A6.PROVIMENTO, A6.CodigoTCE, A6.TIPOCADASTRO, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO as Banco FROM AFPAI12 A12 INNER JOIN AFPAI07 A7 ON A12.codemp = A7.codemp AND A12.codfirma = A7.codfirma AND A12.ano = A7.ano AND A12.mes = A7.mes AND A12.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A9.CODEMP = A12.CODEMP AND A9.CODFIRMA = A12.CODFIRMA AND A9.CHAPA = A12.CHAPA INNER JOIN AFPAI06 A6 ON A6.CODEMP = A12.CODEMP AND A6.CODFIRMA = A12.CODFIRMA AND A6.ANO = A12.ANO AND A6.MES = A12.MES AND A6.CODFUN = A7.CGFUNCAO INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND A7.TipMovto <> 6 AND A7.TipMovto <> 10 WHERE A12.codemp = @CodEmp" & Replace(sql, "codFirma", "A12.codFirma") & " AND A12.ano = @Ano AND A12.mes = @Mes AND A12.movto = @Movto", parametros).ToList
             Return lista
         Catch ex As Exception
+            MsgBox("Erro ao consultar os funcionários!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -358,6 +361,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim lista = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A6.Regime as RegimeJuridico, A7.FuncaoComissao, A6.Descricao, A6.GERAAUDESP, A6.PROVIMENTO, A6.CodigoTCE, A6.TIPOCADASTRO, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO as Banco FROM AFPAI20 A20 INNER JOIN AFPAI07 A7 ON A20.codemp = A7.codemp AND A20.codfirma = A7.codfirma AND A20.ano = A7.ano AND A20.mes = A7.mes AND A20.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A9.CODEMP = A20.CODEMP AND A9.CODFIRMA = A20.CODFIRMA AND A9.CHAPA = A20.CHAPA INNER JOIN AFPAI06 A6 ON A6.CODEMP = A20.CODEMP AND A6.CODFIRMA = A20.CODFIRMA AND A6.ANO = A20.ANO AND A6.MES = A20.MES AND A6.CODFUN = A7.CGFUNCAO INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND A7.TipMovto <> 6 AND A7.TipMovto <> 10 WHERE A20.codemp = @CodEmp" & Replace(sql, "codFirma", "A20.codFirma") & " AND A20.ano = @Ano AND A20.mes = @Mes AND A20.movto = @Movto", parametros).ToList
             Return lista
         Catch ex As Exception
+            MsgBox("Erro ao consultar os funcionários!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -369,6 +373,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim lista = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A6.Descricao, A6.GERAAUDESP, A6.PROVIMENTO, A6.CodigoTCE, A6.TIPOCADASTRO, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, a6.Regime as RegimeJuridico FROM AFPAI16 A16 INNER JOIN AFPAI07 A7 ON A16.codemp = A7.codemp AND A16.codfirma = A7.codfirma AND A16.ano = A7.ano AND A16.mes = A7.mes AND A16.Chapa = A7.Chapa INNER JOIN AFPAI06 A6 ON A6.CODEMP = A16.CODEMP AND A6.CODFIRMA = A16.CODFIRMA AND A6.ANO = A16.ANO AND A6.MES = A16.MES AND A6.CODFUN = A7.CGFUNCAO INNER JOIN AFPAI09 A9 ON A9.CODEMP = A16.CODEMP AND A9.CODFIRMA = A16.CODFIRMA AND A9.CHAPA = A16.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND A7.TipMovto <> 6 AND A7.TipMovto <> 10 WHERE A16.codemp = @CodEmp" & Replace(sql, "codFirma", "A16.codFirma") & " AND A16.CODFIRMA = @CodFirma AND A16.ano = @Ano AND A16.mes = @Mes AND A16.movto = @Movto", parametros).ToList
             Return lista
         Catch ex As Exception
+            MsgBox("Erro ao consultar os funcionários!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -443,6 +448,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             somaTotal = vencimentoMensal + vencimentoRescisorio
             Return somaTotal
         Catch ex As Exception
+            MsgBox("Erro ao calcular o vencimento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -451,6 +457,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim vencimentoMensal = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM (Valvendes),0) FROM AFPAI12 A12 INNER JOIN AFPAI03 A3 ON A3.codemp = A12.codemp AND A3.CodFirma = A12.Codfirma AND A3.Ano = A12.Ano AND A3.Mes = A12.mes AND A3.CodVendes = A12.Codvendes WHERE A12.codemp = @CodEmp AND A12.codfirma = @CodFirma AND A12.ano = @Ano AND A12.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A12.CODVENDES < 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
             Return vencimentoMensal
         Catch ex As Exception
+            MsgBox("Erro ao calcular o vencimento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -459,6 +466,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim vencimentoRescisorio = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM (Valvendes),0) FROM AFPAI20 A20 INNER JOIN AFPAI03 A3 ON A3.codemp = A20.codemp AND A3.CodFirma = A20.Codfirma AND A3.Ano = A20.Ano AND A3.Mes = A20.mes AND A3.CodVendes = A20.Codvendes WHERE A20.codemp = @CodEmp AND A20.codfirma = @CodFirma AND A20.ano = @Ano AND A20.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A20.CODVENDES < 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
             Return vencimentoRescisorio
         Catch ex As Exception
+            MsgBox("Erro ao calcular o vencimento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -467,6 +475,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim decimoTerceiro = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI16 A16 INNER JOIN AFPAI03 A3 ON A3.codemp = A16.codemp AND A3.CodFirma = A16.Codfirma AND A3.Ano = A16.Ano AND A3.Mes = A16.mes AND A3.CodVendes = A16.Codvendes WHERE A16.codemp = @CodEmp AND A16.codfirma = @CodFirma AND A16.ano = @Ano AND A16.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A16.CODVENDES < 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
             Return decimoTerceiro
         Catch ex As Exception
+            MsgBox("Erro ao calcular o vencimento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -482,6 +491,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             somaTotal = descontoMensal + descontoRescisorio
             Return somaTotal
         Catch ex As Exception
+            MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -490,6 +500,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim descontoMensal = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM (Valvendes),0) FROM AFPAI12 A12 INNER JOIN AFPAI03 A3 ON A3.codemp = A12.codemp AND A3.CodFirma = A12.Codfirma AND A3.Ano = A12.Ano AND A3.Mes = A12.mes AND A3.CodVendes = A12.Codvendes WHERE A12.codemp = @CodEmp AND A12.codfirma = @CodFirma AND A12.ano = @Ano AND A12.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A12.CODVENDES >= 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
             Return descontoMensal
         Catch ex As Exception
+            MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -502,6 +513,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             restultado += descontoRescisorio
             Return restultado
         Catch ex As Exception
+            MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -512,6 +524,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             restultado += decimoTerceiro
             Return restultado
         Catch ex As Exception
+            MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -587,6 +600,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim CalculoMensalRescisorio = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI12 A12 FULL JOIN AFPAI20 A20 ON A12.codemp = A20.codemp AND A12.Codfirma = A20.Codfirma AND A12.ano = A20.ano AND A12.mes = A20.mes AND A12.Chapa = A20.Chapa INNER JOIN AFPAI07 A7 ON isnull(A12.codemp, A20.codemp) = A7.codemp AND isnull(A12.codfirma, A20.codfirma) = A7.codfirma AND isnull(A12.ano, A20.ano) = A7.ano AND isnull(A12.mes, A20.mes) = A7.mes AND isnull(A12.chapa, A20.chapa) = A7.chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A7.CODEMP = @CodEmp" & Replace(sql, " codFirma ", " A7.codFirma ") & " AND A7.ano = @Ano AND A7.mes = @Mes AND isnull(A12.movto, A20.movto) = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
             Return CalculoMensalRescisorio
         Catch ex As Exception
+            MsgBox("Erro ao consultar os pensionistas!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -596,6 +610,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim CalculoMensal = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A9.Especificar, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI12 A12 INNER JOIN AFPAI07 A7 ON A12.codemp = A7.codemp AND A12.codfirma = A7.codfirma AND A12.ano = A7.ano AND A12.mes = A7.mes AND A12.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A12.codemp = @CodEmp" & Replace(sql, " codFirma ", " A12.codFirma ") & " AND A12.ano = @Ano AND A12.mes = @Mes AND A12.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
             Return CalculoMensal
         Catch ex As Exception
+            MsgBox("Erro ao consultar os pensionistas!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -605,6 +620,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim CalculoRescisorio = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI20 A20 INNER JOIN AFPAI07 A7 ON A20.codemp = A7.codemp AND A20.codfirma = A7.codfirma AND A20.ano = A7.ano AND A20.mes = A7.mes AND A20.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A20.codemp = @CodEmp" & Replace(sql, " codFirma ", " A20.codFirma ") & " AND A20.ano = @Ano AND A20.mes = @Mes AND A20.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
             Return CalculoRescisorio
         Catch ex As Exception
+            MsgBox("Erro ao consultar os pensionistas!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -614,6 +630,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim CalculoDecimoTerceiro = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI16 A16 INNER JOIN AFPAI07 A7 ON A16.codemp = A7.codemp AND A16.codfirma = A7.codfirma AND A16.ano = A7.ano AND A16.mes = A7.mes AND A16.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A16.codemp = @CodEmp" & Replace(sql, " codFirma ", " A16.codFirma ") & " AND A16.ano = @Ano AND A16.mes = @Mes AND A16.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
             Return CalculoDecimoTerceiro
         Catch ex As Exception
+            MsgBox("Erro ao consultar os pensionistas!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -627,6 +644,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             somaTotal = vencimentoMensal + vencimentoRescisorio
             Return somaTotal
         Catch ex As Exception
+            MsgBox("Erro ao calcular o vencimento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -637,6 +655,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim vencimentoMensal = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI12 A12 INNER JOIN AFPAI03 A3 ON A3.codemp = A12.codemp AND A3.CodFirma = A12.Codfirma AND A3.Ano = A12.Ano AND A3.Mes = A12.mes AND A3.CodVendes = A12.Codvendes WHERE A12.codemp = @CodEmp AND A12.codfirma = @CodFirma AND A12.ano = @Ano AND A12.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A12.CODVENDES < 500 AND A3.GeraAudesp = 1", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
             Return vencimentoMensal
         Catch ex As Exception
+            MsgBox("Erro ao calcular o vencimento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -645,6 +664,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim vencimentoRescisorio = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI20 A20 INNER JOIN AFPAI03 A3 ON A3.codemp = A20.codemp AND A3.CodFirma = A20.Codfirma AND A3.Ano = A20.Ano AND A3.Mes = A20.mes AND A3.CodVendes = A20.Codvendes WHERE A20.codemp = @CodEmp AND A20.codfirma = @CodFirma AND A20.ano = @Ano AND A20.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A20.CODVENDES < 500 AND A3.GeraAudesp = 1", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
             Return vencimentoRescisorio
         Catch ex As Exception
+            MsgBox("Erro ao calcular o vencimento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -653,6 +673,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim decimoTerceiro = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI16 A16 INNER JOIN AFPAI03 A3 ON A3.codemp = A16.codemp AND A3.CodFirma = A16.Codfirma AND A3.Ano = A16.Ano AND A3.Mes = A16.mes AND A3.CodVendes = A16.Codvendes WHERE A16.codemp = @CodEmp AND A16.codfirma = @CodFirma AND A16.ano = @Ano AND A16.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A16.CODVENDES < 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
             Return decimoTerceiro
         Catch ex As Exception
+            MsgBox("Erro ao calcular o vencimento!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -668,6 +689,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             somaTotal = descontoMensal + descontoRescisorio
             Return somaTotal
         Catch ex As Exception
+            MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -676,6 +698,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             Dim descontoMensal = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI12 A12 INNER JOIN AFPAI03 A3 ON A3.codemp = A12.codemp AND A3.CodFirma = A12.Codfirma AND A3.Ano = A12.Ano AND A3.Mes = A12.mes AND A3.CodVendes = A12.Codvendes WHERE A12.codemp = @CodEmp AND A12.codfirma = @CodFirma AND A12.ano = @Ano AND A12.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A12.CODVENDES >= 500 AND A3.GeraAudesp = 1", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
             Return descontoMensal
         Catch ex As Exception
+            MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -688,6 +711,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             restultado += descontoRescisorio
             Return restultado
         Catch ex As Exception
+            MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function
@@ -698,6 +722,7 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             restultado += decimoTerceiro
             Return restultado
         Catch ex As Exception
+            MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
         Return Nothing
     End Function

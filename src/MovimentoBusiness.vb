@@ -24,8 +24,9 @@ Public Class MovimentoBusiness
                                            .ano = CadSis.Ano, .mes = CadSis.Mes}).ToList
             Return resWrite
         Catch ex As Exception
-            ' Any failure returns Nothing rather than an empty list, so callers must test for
-            ' Nothing.
+            ' Any failure is shown and returns Nothing rather than an empty list, so callers must
+            ' test for Nothing.
+            MsgBox("Erro ao verificar os movimentos da folha!" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
             Return Nothing
         End Try
     End Function

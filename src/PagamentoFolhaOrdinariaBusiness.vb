@@ -412,6 +412,7 @@ proximo:
 
             Return lista
         Catch ex As Exception
+            MsgBox("Erro ao carregar o pagamento da folha!" & vbCrLf & ex.Message, vbCritical)
             Return Nothing
         End Try
     End Function
@@ -423,6 +424,7 @@ proximo:
             Return folha
 
         Catch ex As Exception
+            MsgBox("Erro ao consultar os funcionários!" & vbCrLf & ex.Message, vbCritical)
             Return Nothing
         End Try
     End Function
@@ -436,6 +438,7 @@ proximo:
             Return folha
 
         Catch ex As Exception
+            MsgBox("Erro ao consultar os funcionários!" & vbCrLf & ex.Message, vbCritical)
             Return Nothing
         End Try
     End Function
@@ -448,6 +451,7 @@ proximo:
             Return folha
 
         Catch ex As Exception
+            MsgBox("Erro ao consultar os funcionários!" & vbCrLf & ex.Message, vbCritical)
             Return Nothing
         End Try
     End Function
@@ -461,6 +465,7 @@ proximo:
             Return folha
 
         Catch ex As Exception
+            MsgBox("Erro ao consultar os funcionários!" & vbCrLf & ex.Message, vbCritical)
             Return Nothing
         End Try
     End Function

@@ -120,7 +120,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
  "LEFT JOIN HistoricoVagas HV ON HV.Codfun = A6.CODFUN AND HV.CodEmp = A6.Codemp AND HV.CodFirma = A6.CODFIRMA AND HV.TipoAlteracao = 1 " &
  "WHERE A7.CODEMP = @CodEmp AND A7.CODFIRMA = @CodFirma AND A7.ANO = @Ano AND A7.MES = @Mes AND A7.ATIVID = 0 " &
  "AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL ) AND A6.ExercicioAtividade = 1 " &
- "AND YEAR (A7.DTAADMISSAO) = @Ano AND MONTH (A7.DTAADMISSAO) = @Mes AND C.TIPO = 'Processo Seletivo'",
+ "AND YEAR (A7.DTAADMISSAO) = @Ano AND MONTH (A7.DTAADMISSAO) = @Mes AND C.TIPO = 'Processo Seletivo Simplificado'",
  New With {.CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes}).ToList
 
             MdiPrincipal.BarraCarregamento.EditValue = 0

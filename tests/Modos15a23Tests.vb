@@ -138,7 +138,7 @@ Public Class Modos15a23Tests
     Public Sub ProcessoSeletivoSimplificadoGeraOXMLDoProcesso()
         Prepara(155, 3, "ProcessoSeletivoSimplificadoElement")
         Funcao(155, 3, exercicio:=1)
-        Admitido(155, 3, 1, "FABIO NUNES", "66677788899", Concurso(155, "Processo Seletivo", 10))
+        Admitido(155, 3, 1, "FABIO NUNES", "66677788899", Concurso(155, "Processo Seletivo Simplificado", 10))
         Clica(Tela.LerCSVButton)
         Assert.Equal("0/0/1/0", Contadores())
         Dim arquivo = Gera("ProcessoSeletivoSimplificado", "ProcessoSeletivoSimplificadoXML-10-2023")
@@ -146,6 +146,7 @@ Public Class Modos15a23Tests
                             "<ap:CodigoEntidadePrevista>" & CadSis.CodEntidade & "</ap:CodigoEntidadePrevista>", "<pss:dataPublicacaoEdital>2023-02-10</pss:dataPublicacaoEdital>"}
             Assert.Contains(trecho, arquivo)
         Next
+        Assert.DoesNotContain("prazoPrevistoProrrogacao", arquivo)
     End Sub
 
     <Fact>

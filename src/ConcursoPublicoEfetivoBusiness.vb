@@ -41,9 +41,9 @@ Public Class ConcursoPublicoEfetivoBusiness
                         concursoCsv.Municipio = cur(0)
                         concursoCsv.EntidadeDescricao = cur(1)
                         If cur(5) = "" Then
-
+                            erro = 0
                         Else
-
+                            erro = 1
                         End If
                         Application.DoEvents()
                         If erro = 0 Then

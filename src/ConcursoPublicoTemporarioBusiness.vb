@@ -45,8 +45,9 @@ Public Class ConcursoPublicoTemporarioBusiness
                             .Municipio = linha(0)
                             .EntidadeDescricao = linha(1)
                             If linha(5) = "" Then
+                                trava = 0
                             Else
-
+                                trava = 1
                             End If
                         End With
 

@@ -43,7 +43,9 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                         Obj.EntidadeDescricao = currentRow(1)
 
                         If currentRow(5) = "" Then
+                            Status = 0
                         Else
+                            Status = 1
                         End If
 
                         Application.DoEvents()

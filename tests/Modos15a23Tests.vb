@@ -134,6 +134,24 @@ Public Class Modos15a23Tests
         Assert.Contains("<lcl:nomeClassificado>IARA LOPES</lcl:nomeClassificado>", Gera("ConcursoPublicoTemporario", "ConcursoPublicoTemporarioXML"))
     End Sub
 
+    ''' <summary>The court's CSV of modes 18, 19 and 23: a row with its sixth field is Enviado, one without it Inconsistente.</summary>
+    <Fact>
+    Public Sub ProcessosDeSelecaoDoCSVSaoEnviadosOuInconsistentes()
+        Ambiente.Prepara()
+        Dim leituras As New List(Of Func(Of IEnumerable(Of Integer))) From {
+            Function() New ConcursoPublicoEfetivoBusiness().LerCSV().Select(Function(x) x.Status),
+            Function() New ConcursoPublicoTemporarioBusiness().LerCSV().Select(Function(x) x.Status),
+            Function() New ProcessoSeletivoSimplificadoBusiness().LerCSV().Select(Function(x) x.Status)}
+        For Each leitura In leituras
+            Tela.OpenFileDialog1.FileName = CriaCSV("Município;Entidade;Número;Ano;Descrição;Data", "Vila Nova;PREFEITURA;9;2023;CONCURSO;10/02/2023", "Vila Nova;PREFEITURA;9;2023;CONCURSO;")
+            Tela.BarraCarregamento.Properties.Maximum = 3
+            Tela.BarraCarregamento.EditValue = 0
+            CadSis.Total = 0
+            Assert.Equal({3, 1}, leitura())
+            Assert.Equal(1, CadSis.Total)
+        Next
+    End Sub
+
     <Fact>
     Public Sub ProcessoSeletivoSimplificadoGeraOXMLDoProcesso()
         Prepara(155, 3, "ProcessoSeletivoSimplificadoElement")

@@ -1084,9 +1084,9 @@ Public Class ConcursoPublicoTemporarioBusiness
                 Dim dtPublicProrrogConcursoString As String
                 Dim dtPublicProrrogConcurso As Date
 
-                Integer.TryParse(Convert.ToString(concursoBase.AnoPrazo), anoPrazoProrrogacao)
-                Integer.TryParse(Convert.ToString(concursoBase.MesPrazo), mesPrazoProrrogacao)
-                Integer.TryParse(Convert.ToString(concursoBase.DiaPrazo), diaPrazoProrrogacao)
+                Integer.TryParse(Convert.ToString(concursoBase.AnodtPrazoProrrogValidade), anoPrazoProrrogacao)
+                Integer.TryParse(Convert.ToString(concursoBase.MesdtPrazoProrrogValidade), mesPrazoProrrogacao)
+                Integer.TryParse(Convert.ToString(concursoBase.DiadtPrazoProrrogValidade), diaPrazoProrrogacao)
 
                 dtPublicProrrogConcursoString = Convert.ToString(concursoBase.DtPublicProrrogConcurso).Trim()
 
@@ -1094,7 +1094,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                     Date.TryParse(dtPublicProrrogConcursoString, dtPublicProrrogConcurso) AndAlso
                     dtPublicProrrogConcurso > Date.MinValue
 
-                possuiProrrogacao = False
+                possuiProrrogacao = possuiDataPublicacaoProrrogacao
 
                 If possuiProrrogacao Then
                     If anoPrazoProrrogacao = 0 AndAlso mesPrazoProrrogacao = 0 AndAlso diaPrazoProrrogacao = 0 Then

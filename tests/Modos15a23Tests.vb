@@ -117,7 +117,8 @@ Public Class Modos15a23Tests
         Assert.Equal("0/0/1/0", Contadores())
         Dim arquivo = Gera("ConcursoPublicoTemporario", "ConcursoPublicoTemporarioXML")
         For Each trecho In {"<ap:codigoFuncao>20</ap:codigoFuncao>", "<ap:anoPrazo>2025</ap:anoPrazo>", "<ap:mesPrazo>2</ap:mesPrazo>",
-                            "<lcl:nomeClassificado>ELISA MOTA</lcl:nomeClassificado>", "<cpt:numVagasCargoFuncao>5</cpt:numVagasCargoFuncao>"}
+                            "<lcl:nomeClassificado>ELISA MOTA</lcl:nomeClassificado>", "<cpt:numVagasCargoFuncao>5</cpt:numVagasCargoFuncao>",
+                            "<pro:dtPublicProrrogConcurso>2025-03-15</pro:dtPublicProrrogConcurso>"}
             Assert.Contains(trecho, arquivo)
         Next
     End Sub

@@ -71,6 +71,7 @@ Public Class ConcursoPublicoEfetivoBusiness
                 ' The bar advances once per line read, including skipped lines.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             Loop
+            leitor.Close()
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
             Return concursoPublicoEfetivoList

@@ -82,6 +82,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                 ' The bar advances once per record read, whether it was kept, skipped or failed.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            arquivo.Close()
             Application.DoEvents()
             ' The loading indicator is hidden only on the normal path. After a failure it keeps
             ' its current visibility.

@@ -33,7 +33,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
             While Not reader.EndOfData
                 Try
-                    ' An error on one row, such as one with fewer than two fields, drops only that
+                    ' An error on one row, such as one with fewer than six fields, drops only that
                     ' row. The loop then continues with the next line.
                     currentRow = reader.ReadFields()
                     If currentRow(0) <> "Cadastro de Processo Seletivo Simplificado" And currentRow(0) <> "Município" And currentRow(0) <> "" Then
@@ -78,6 +78,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                 ' in this method, so the range is whatever was set before the call.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            reader.Close()
 
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False

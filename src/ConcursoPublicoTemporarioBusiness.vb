@@ -45,8 +45,9 @@ Public Class ConcursoPublicoTemporarioBusiness
                             .Municipio = linha(0)
                             .EntidadeDescricao = linha(1)
                             If linha(5) = "" Then
+                                trava = 0
                             Else
-
+                                trava = 1
                             End If
                         End With
 
@@ -81,6 +82,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                 ' The bar advances once per record read, whether it was kept, skipped or failed.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            arquivo.Close()
             Application.DoEvents()
             ' The loading indicator is hidden only on the normal path. After a failure it keeps
             ' its current visibility.
@@ -1083,9 +1085,9 @@ Public Class ConcursoPublicoTemporarioBusiness
                 Dim dtPublicProrrogConcursoString As String
                 Dim dtPublicProrrogConcurso As Date
 
-                Integer.TryParse(Convert.ToString(concursoBase.AnoPrazo), anoPrazoProrrogacao)
-                Integer.TryParse(Convert.ToString(concursoBase.MesPrazo), mesPrazoProrrogacao)
-                Integer.TryParse(Convert.ToString(concursoBase.DiaPrazo), diaPrazoProrrogacao)
+                Integer.TryParse(Convert.ToString(concursoBase.AnodtPrazoProrrogValidade), anoPrazoProrrogacao)
+                Integer.TryParse(Convert.ToString(concursoBase.MesdtPrazoProrrogValidade), mesPrazoProrrogacao)
+                Integer.TryParse(Convert.ToString(concursoBase.DiadtPrazoProrrogValidade), diaPrazoProrrogacao)
 
                 dtPublicProrrogConcursoString = Convert.ToString(concursoBase.DtPublicProrrogConcurso).Trim()
 
@@ -1093,7 +1095,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                     Date.TryParse(dtPublicProrrogConcursoString, dtPublicProrrogConcurso) AndAlso
                     dtPublicProrrogConcurso > Date.MinValue
 
-                possuiProrrogacao = False
+                possuiProrrogacao = possuiDataPublicacaoProrrogacao
 
                 If possuiProrrogacao Then
                     If anoPrazoProrrogacao = 0 AndAlso mesPrazoProrrogacao = 0 AndAlso diaPrazoProrrogacao = 0 Then

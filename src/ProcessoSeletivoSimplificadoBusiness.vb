@@ -33,7 +33,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
             While Not reader.EndOfData
                 Try
-                    ' An error on one row, such as one with fewer than two fields, drops only that
+                    ' An error on one row, such as one with fewer than six fields, drops only that
                     ' row. The loop then continues with the next line.
                     currentRow = reader.ReadFields()
                     If currentRow(0) <> "Cadastro de Processo Seletivo Simplificado" And currentRow(0) <> "Município" And currentRow(0) <> "" Then
@@ -43,7 +43,9 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                         Obj.EntidadeDescricao = currentRow(1)
 
                         If currentRow(5) = "" Then
+                            Status = 0
                         Else
+                            Status = 1
                         End If
 
                         Application.DoEvents()
@@ -76,6 +78,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                 ' in this method, so the range is whatever was set before the call.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            reader.Close()
 
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
@@ -120,7 +123,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
  "LEFT JOIN HistoricoVagas HV ON HV.Codfun = A6.CODFUN AND HV.CodEmp = A6.Codemp AND HV.CodFirma = A6.CODFIRMA AND HV.TipoAlteracao = 1 " &
  "WHERE A7.CODEMP = @CodEmp AND A7.CODFIRMA = @CodFirma AND A7.ANO = @Ano AND A7.MES = @Mes AND A7.ATIVID = 0 " &
  "AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL ) AND A6.ExercicioAtividade = 1 " &
- "AND YEAR (A7.DTAADMISSAO) = @Ano AND MONTH (A7.DTAADMISSAO) = @Mes AND C.TIPO = 'Processo Seletivo'",
+ "AND YEAR (A7.DTAADMISSAO) = @Ano AND MONTH (A7.DTAADMISSAO) = @Mes AND C.TIPO = 'Processo Seletivo Simplificado'",
  New With {.CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes}).ToList
 
             MdiPrincipal.BarraCarregamento.EditValue = 0

@@ -117,7 +117,8 @@ Public Class Modos15a23Tests
         Assert.Equal("0/0/1/0", Contadores())
         Dim arquivo = Gera("ConcursoPublicoTemporario", "ConcursoPublicoTemporarioXML")
         For Each trecho In {"<ap:codigoFuncao>20</ap:codigoFuncao>", "<ap:anoPrazo>2025</ap:anoPrazo>", "<ap:mesPrazo>2</ap:mesPrazo>",
-                            "<lcl:nomeClassificado>ELISA MOTA</lcl:nomeClassificado>", "<cpt:numVagasCargoFuncao>5</cpt:numVagasCargoFuncao>"}
+                            "<lcl:nomeClassificado>ELISA MOTA</lcl:nomeClassificado>", "<cpt:numVagasCargoFuncao>5</cpt:numVagasCargoFuncao>",
+                            "<pro:dtPublicProrrogConcurso>2025-03-15</pro:dtPublicProrrogConcurso>"}
             Assert.Contains(trecho, arquivo)
         Next
     End Sub
@@ -134,11 +135,29 @@ Public Class Modos15a23Tests
         Assert.Contains("<lcl:nomeClassificado>IARA LOPES</lcl:nomeClassificado>", Gera("ConcursoPublicoTemporario", "ConcursoPublicoTemporarioXML"))
     End Sub
 
+    ''' <summary>The court's CSV of modes 18, 19 and 23: a row with its sixth field is Enviado, one without it Inconsistente.</summary>
+    <Fact>
+    Public Sub ProcessosDeSelecaoDoCSVSaoEnviadosOuInconsistentes()
+        Ambiente.Prepara()
+        Dim leituras As New List(Of Func(Of IEnumerable(Of Integer))) From {
+            Function() New ConcursoPublicoEfetivoBusiness().LerCSV().Select(Function(x) x.Status),
+            Function() New ConcursoPublicoTemporarioBusiness().LerCSV().Select(Function(x) x.Status),
+            Function() New ProcessoSeletivoSimplificadoBusiness().LerCSV().Select(Function(x) x.Status)}
+        For Each leitura In leituras
+            Tela.OpenFileDialog1.FileName = CriaCSV("Município;Entidade;Número;Ano;Descrição;Data", "Vila Nova;PREFEITURA;9;2023;CONCURSO;10/02/2023", "Vila Nova;PREFEITURA;9;2023;CONCURSO;")
+            Tela.BarraCarregamento.Properties.Maximum = 3
+            Tela.BarraCarregamento.EditValue = 0
+            CadSis.Total = 0
+            Assert.Equal({3, 1}, leitura())
+            Assert.Equal(1, CadSis.Total)
+        Next
+    End Sub
+
     <Fact>
     Public Sub ProcessoSeletivoSimplificadoGeraOXMLDoProcesso()
         Prepara(155, 3, "ProcessoSeletivoSimplificadoElement")
         Funcao(155, 3, exercicio:=1)
-        Admitido(155, 3, 1, "FABIO NUNES", "66677788899", Concurso(155, "Processo Seletivo", 10))
+        Admitido(155, 3, 1, "FABIO NUNES", "66677788899", Concurso(155, "Processo Seletivo Simplificado", 10))
         Clica(Tela.LerCSVButton)
         Assert.Equal("0/0/1/0", Contadores())
         Dim arquivo = Gera("ProcessoSeletivoSimplificado", "ProcessoSeletivoSimplificadoXML-10-2023")
@@ -146,6 +165,7 @@ Public Class Modos15a23Tests
                             "<ap:CodigoEntidadePrevista>" & CadSis.CodEntidade & "</ap:CodigoEntidadePrevista>", "<pss:dataPublicacaoEdital>2023-02-10</pss:dataPublicacaoEdital>"}
             Assert.Contains(trecho, arquivo)
         Next
+        Assert.DoesNotContain("prazoPrevistoProrrogacao", arquivo)
     End Sub
 
     <Fact>

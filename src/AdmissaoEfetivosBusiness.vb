@@ -182,9 +182,9 @@ Public Class AdmissaoEfetivosBusiness
                 admissaoEfetivos.CpfAdmitido = item.CpfAdmitido
                 admissaoEfetivos.nomeAdmitido = item.nomeAdmitido
                 admissaoEfetivos.PIS = item.PIS
-                ' A null admission date throws on .Value here. The whole load then ends in the
-                ' handler below and returns Nothing.
-                admissaoEfetivos.dataAdmissao = item.dataAdmissao.Value.ToShortDateString
+                ' A null admission date stays Nothing, and the XML check names that admitted
+                ' person.
+                If item.dataAdmissao IsNot Nothing Then admissaoEfetivos.dataAdmissao = item.dataAdmissao.Value.ToShortDateString
                 admissaoEfetivos.cpfResponsavelAdmissao = item.cpfResponsavelAdmissao
                 admissaoEfetivos.houveEntregaDeclaracaoBens = item.houveEntregaDeclaracaoBens
                 admissaoEfetivos.Image = My.Resources.warning

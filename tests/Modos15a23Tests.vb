@@ -74,6 +74,24 @@ Public Class Modos15a23Tests
     End Sub
 
     <Fact>
+    Public Sub AdmissaoEfetivosListaAdmitidoSemDataEMarcaEnviadoOQueOCSVEAFolhaTem()
+        Prepara(165, 4, "AdmissaoEfetivosElement")
+        Funcao(165, 4, exercicio:=1)
+        Admitido(165, 4, 1, "JOANA PIRES", "12312312312", Nothing)
+        Admitido(165, 4, 2, "KAIO REIS", "32132132132", Nothing)
+        Executa("UPDATE AFPAI07 SET DTAADMISSAO = NULL WHERE CODFIRMA = 165 AND CHAPA = 2")
+        Clica(Tela.LerCSVButton)
+        Assert.Empty(Mensagens)
+        Assert.Equal("0/0/2/0", Contadores())
+        ' The court's rows name the admitted person by CPF in the fourth field.
+        Tela.OpenFileDialog1.FileName = CriaCSV("Cadastro de Admissão Efetivos", "Município;Entidade;Nome;CPF;PIS;Data de Admissão",
+                                                "Vila Nova;PREFEITURA;JOANA PIRES;123.123.123-12;;02/04/2024", "Vila Nova;PREFEITURA;LUIS MELO;456.456.456-45;;02/04/2024")
+        Tela.BarraCarregamento.Properties.Maximum = 4
+        Assert.Equal({3, 1}, New AdmissaoEfetivosBusiness().LerCSV().Select(Function(a) a.Status))
+        Assert.Equal(1, CadSis.Total)
+    End Sub
+
+    <Fact>
     Public Sub ContratacaoSemProcessoSeletivoGeraOXMLComOFundamentoLegal()
         Prepara(152, 8, "TemporarioSemProcessoSeletivoElement")
         Funcao(152, 8, exercicio:=3, provimento:=5)
@@ -88,6 +106,18 @@ Public Class Modos15a23Tests
             Assert.Contains(trecho, arquivo)
         Next
         Assert.DoesNotContain("numeroDecreto", arquivo)
+    End Sub
+
+    <Fact>
+    Public Sub ContratacaoSemProcessoSeletivoMarcaEnviadoOQueOCSVEAFolhaTem()
+        Prepara(166, 8, "TemporarioSemProcessoSeletivoElement")
+        Admitido(166, 8, 1, "MARA SILVA", "78978978978", Nothing, semProcesso:=1)
+        Tela.OpenFileDialog1.FileName = CriaCSV("Cadastro de Contratação de Temporários sem Processo Seletivo", "Município;Entidade;Nome;CPF;PIS;Data de Início",
+                                                "Vila Nova;PREFEITURA;MARA SILVA;789.789.789-78;;02/08/2024", "Vila Nova;PREFEITURA;LUIS MELO;456.456.456-45;;02/08/2024")
+        Tela.BarraCarregamento.Properties.Maximum = 4
+        CadSis.Total = 0
+        Assert.Equal({3, 1}, New ContTempSemProcSelBusiness().LerCSV().Select(Function(c) c.Status))
+        Assert.Equal(1, CadSis.Total)
     End Sub
 
     <Fact>

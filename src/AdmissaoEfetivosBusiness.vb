@@ -407,23 +407,17 @@ Public Class AdmissaoEfetivosBusiness
 
     Public Function Insert(ByVal admissaoEfetivos As AdmissaoEfetivos) As Boolean
         Try
-            Dim des As String = ""
-            ' Stored as text in 24-hour form. Zero-padded year-first order sorts chronologically
-            ' as a string.
-            Dim datahora As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
-
             Dim parametros As New DynamicParameters(admissaoEfetivos)
             ' Dapper then sends only parameters named in the SQL text, so other AdmissaoEfetivos
             ' properties are not passed to the command.
             parametros.RemoveUnused = True
             parametros.Add("CodEmp", CadSis.CodEmp)
             parametros.Add("CodFirma", CadSis.CodFirma)
-            parametros.Add("Descricao", des)
-            parametros.Add("Usuario", CadSis.USUARIO)
-            parametros.Add("Maquina", Environment.MachineName)
-            parametros.Add("DataHora", datahora)
 
-            banco.Execute("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,Descricao,DataPublicacao,DataVigencia,Usuario,Maquina,DataHora) VALUES(@CodEmp,@CodFirma,@Numero,@Ano,@TipoNorma,@Descricao,@DataPublicacao,@DataVigencia,@Usuario,@Maquina,@DataHora)", parametros)
+            ' The admission goes to TrabalhadorAdmissao, where LerBase reads it: the register's
+            ' employee with the admitted CPF, and the selection process of that number and year.
+            ' Nothing is written, and False comes back, when the register lacks the CPF.
+            If banco.Execute("INSERT INTO TrabalhadorAdmissao (CODEMP,CODFIRMA,CHAPA,IdConcurso,houveEntregaDeclaracaoBens) SELECT A9.CODEMP,A9.CODFIRMA,A9.CHAPA,C.ID,@houveEntregaDeclaracaoBens FROM AFPAI09 A9 LEFT JOIN Concurso C ON C.CODEMP = A9.CODEMP AND C.CODFIRMA = A9.CODFIRMA AND C.NUMERO = @numeroProcessoSelecao AND C.ANO = @anoProcessoSelecao WHERE A9.CODEMP = @CodEmp AND A9.CODFIRMA = @CodFirma AND A9.CPF = @CpfAdmitido", parametros) = 0 Then Return False
 
             Return True
         Catch ex As Exception

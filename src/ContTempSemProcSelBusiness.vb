@@ -467,14 +467,15 @@ Public Class ContTempSemProcSelBusiness
 
     Public Function Insert(processo As ContTempSemProcSel) As Boolean
         Try
-            Dim Cabecalho As String = ""
-            ' The timestamp is sent as text in year/month/day, 24-hour form.
-            Dim data = Now.ToString("yyyy/MM/dd HH:mm:ss")
             Dim parametros As New DynamicParameters(processo)
-            parametros.Add("Usuario", If(CadSis.USUARIO, ""))
-            parametros.Add("Maquina", Environment.MachineName)
-            parametros.Add("DataHora", data)
-            banco.Execute("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,Descricao,DataPublicacao,DataVigencia,Usuario,Maquina,DataHora) VALUES(" & CadSis.CodEmp & "," & CadSis.CodFirma & ",@Numero,@Ano,@TipoNorma,'" & Cabecalho & "',@DataPublicacao,@DataVigencia,@Usuario,@Maquina,@DataHora)", parametros)
+            ' Only the parameters named in the statement are sent, so the record's Image is not.
+            parametros.RemoveUnused = True
+            parametros.Add("CodEmp", CadSis.CodEmp)
+            parametros.Add("CodFirma", CadSis.CodFirma)
+            ' The hire goes to TrabalhadorAdmissao, where LerBase reads it, for the register's
+            ' employee with the hired CPF. Nothing is written, and False comes back, when the
+            ' register lacks the CPF.
+            If banco.Execute("INSERT INTO TrabalhadorAdmissao (CODEMP,CODFIRMA,CHAPA,houveEntregaDeclaracaoBens,DataPrazoDeterminado,admissaoTemporariaSemProcessoSeletivo) SELECT CODEMP,CODFIRMA,CHAPA,@houveEntregaDeclaracaoBens,@dataTermino,1 FROM AFPAI09 WHERE CODEMP = @CodEmp AND CODFIRMA = @CodFirma AND CPF = @cpfContratado", parametros) = 0 Then Return False
             Return True
         Catch ex As Exception
             Return False

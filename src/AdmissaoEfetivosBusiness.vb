@@ -82,6 +82,7 @@ Public Class AdmissaoEfetivosBusiness
                 ' sits outside the inner handler so a failed row still moves the bar.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            MyReader.Close()
 
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False

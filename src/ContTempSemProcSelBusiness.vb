@@ -85,6 +85,7 @@ Public Class ContTempSemProcSelBusiness
                 ' to be read.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            abc.Close()
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
 

@@ -50,7 +50,11 @@ Public Class AdmissaoEfetivosBusiness
 
                         Application.DoEvents()
 
-                        Dim Des As Object
+                        ' Des is 1 when the payroll records the admission of the CPF in the fourth
+                        ' field (Município; Entidade; Nome; CPF, as in the court's other lists of
+                        ' people).
+                        Dim Des As Object = If(banco.Query(Of Integer)("SELECT COUNT (*) FROM TrabalhadorAdmissao T INNER JOIN AFPAI09 A9 ON T.CODEMP = A9.CODEMP AND T.CODFIRMA = A9.CODFIRMA AND T.CHAPA = A9.CHAPA WHERE A9.CODEMP = @CodEmp AND A9.CODFIRMA = @CodFirma AND A9.CPF = @CPF",
+                            New With {.CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .CPF = SomenteNumeros(currentRow(3))}).FirstOrDefault > 0, 1, 0)
                         If Des = 0 Then
                             admissaoEfetivos.Status = 1
                             admissaoEfetivos.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
@@ -78,6 +82,7 @@ Public Class AdmissaoEfetivosBusiness
                 ' sits outside the inner handler so a failed row still moves the bar.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            MyReader.Close()
 
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
@@ -182,9 +187,9 @@ Public Class AdmissaoEfetivosBusiness
                 admissaoEfetivos.CpfAdmitido = item.CpfAdmitido
                 admissaoEfetivos.nomeAdmitido = item.nomeAdmitido
                 admissaoEfetivos.PIS = item.PIS
-                ' A null admission date throws on .Value here. The whole load then ends in the
-                ' handler below and returns Nothing.
-                admissaoEfetivos.dataAdmissao = item.dataAdmissao.Value.ToShortDateString
+                ' A null admission date stays Nothing, and the XML check names that admitted
+                ' person.
+                If item.dataAdmissao IsNot Nothing Then admissaoEfetivos.dataAdmissao = item.dataAdmissao.Value.ToShortDateString
                 admissaoEfetivos.cpfResponsavelAdmissao = item.cpfResponsavelAdmissao
                 admissaoEfetivos.houveEntregaDeclaracaoBens = item.houveEntregaDeclaracaoBens
                 admissaoEfetivos.Image = My.Resources.warning
@@ -403,23 +408,17 @@ Public Class AdmissaoEfetivosBusiness
 
     Public Function Insert(ByVal admissaoEfetivos As AdmissaoEfetivos) As Boolean
         Try
-            Dim des As String = ""
-            ' Stored as text in 24-hour form. Zero-padded year-first order sorts chronologically
-            ' as a string.
-            Dim datahora As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
-
             Dim parametros As New DynamicParameters(admissaoEfetivos)
             ' Dapper then sends only parameters named in the SQL text, so other AdmissaoEfetivos
             ' properties are not passed to the command.
             parametros.RemoveUnused = True
             parametros.Add("CodEmp", CadSis.CodEmp)
             parametros.Add("CodFirma", CadSis.CodFirma)
-            parametros.Add("Descricao", des)
-            parametros.Add("Usuario", CadSis.USUARIO)
-            parametros.Add("Maquina", Environment.MachineName)
-            parametros.Add("DataHora", datahora)
 
-            banco.Execute("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,Descricao,DataPublicacao,DataVigencia,Usuario,Maquina,DataHora) VALUES(@CodEmp,@CodFirma,@Numero,@Ano,@TipoNorma,@Descricao,@DataPublicacao,@DataVigencia,@Usuario,@Maquina,@DataHora)", parametros)
+            ' The admission goes to TrabalhadorAdmissao, where LerBase reads it: the register's
+            ' employee with the admitted CPF, and the selection process of that number and year.
+            ' Nothing is written, and False comes back, when the register lacks the CPF.
+            If banco.Execute("INSERT INTO TrabalhadorAdmissao (CODEMP,CODFIRMA,CHAPA,IdConcurso,houveEntregaDeclaracaoBens) SELECT A9.CODEMP,A9.CODFIRMA,A9.CHAPA,C.ID,@houveEntregaDeclaracaoBens FROM AFPAI09 A9 LEFT JOIN Concurso C ON C.CODEMP = A9.CODEMP AND C.CODFIRMA = A9.CODFIRMA AND C.NUMERO = @numeroProcessoSelecao AND C.ANO = @anoProcessoSelecao WHERE A9.CODEMP = @CodEmp AND A9.CODFIRMA = @CodFirma AND A9.CPF = @CpfAdmitido", parametros) = 0 Then Return False
 
             Return True
         Catch ex As Exception

@@ -50,6 +50,11 @@ Public Class ContTempSemProcSelBusiness
                         Application.DoEvents()
 
                         'Recupera o status do ato
+                        ' Retorno is 1 when the payroll records the hire without selection process of
+                        ' the CPF in the fourth field (Município; Entidade; Nome; CPF, as in the
+                        ' court's other lists of people).
+                        Retorno = If(banco.Query(Of Integer)("SELECT COUNT (*) FROM TrabalhadorAdmissao T INNER JOIN AFPAI09 A9 ON T.CODEMP = A9.CODEMP AND T.CODFIRMA = A9.CODFIRMA AND T.CHAPA = A9.CHAPA WHERE A9.CODEMP = @CodEmp AND A9.CODFIRMA = @CodFirma AND A9.CPF = @CPF AND T.admissaoTemporariaSemProcessoSeletivo = 1",
+                            New With {.CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .CPF = SomenteNumeros(campos(3))}).FirstOrDefault > 0, 1, 0)
                         If Retorno = 0 Then '"Erro"
                             ' Status codes are 1 Inconsistent, 2 Pending and 3 Sent. The grid
                             ' ordering and the XML export both rely on these numbers.
@@ -80,6 +85,7 @@ Public Class ContTempSemProcSelBusiness
                 ' to be read.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
+            abc.Close()
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
 
@@ -462,14 +468,15 @@ Public Class ContTempSemProcSelBusiness
 
     Public Function Insert(processo As ContTempSemProcSel) As Boolean
         Try
-            Dim Cabecalho As String = ""
-            ' The timestamp is sent as text in year/month/day, 24-hour form.
-            Dim data = Now.ToString("yyyy/MM/dd HH:mm:ss")
             Dim parametros As New DynamicParameters(processo)
-            parametros.Add("Usuario", If(CadSis.USUARIO, ""))
-            parametros.Add("Maquina", Environment.MachineName)
-            parametros.Add("DataHora", data)
-            banco.Execute("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,Descricao,DataPublicacao,DataVigencia,Usuario,Maquina,DataHora) VALUES(" & CadSis.CodEmp & "," & CadSis.CodFirma & ",@Numero,@Ano,@TipoNorma,'" & Cabecalho & "',@DataPublicacao,@DataVigencia,@Usuario,@Maquina,@DataHora)", parametros)
+            ' Only the parameters named in the statement are sent, so the record's Image is not.
+            parametros.RemoveUnused = True
+            parametros.Add("CodEmp", CadSis.CodEmp)
+            parametros.Add("CodFirma", CadSis.CodFirma)
+            ' The hire goes to TrabalhadorAdmissao, where LerBase reads it, for the register's
+            ' employee with the hired CPF. Nothing is written, and False comes back, when the
+            ' register lacks the CPF.
+            If banco.Execute("INSERT INTO TrabalhadorAdmissao (CODEMP,CODFIRMA,CHAPA,houveEntregaDeclaracaoBens,DataPrazoDeterminado,admissaoTemporariaSemProcessoSeletivo) SELECT CODEMP,CODFIRMA,CHAPA,@houveEntregaDeclaracaoBens,@dataTermino,1 FROM AFPAI09 WHERE CODEMP = @CodEmp AND CODFIRMA = @CodFirma AND CPF = @cpfContratado", parametros) = 0 Then Return False
             Return True
         Catch ex As Exception
             Return False

@@ -50,11 +50,9 @@ Public Class AdmissaoEfetivosBusiness
 
                         Application.DoEvents()
 
-                        ' Des is 1 when the payroll records the admission of the CPF in the fourth
-                        ' field (Município; Entidade; Nome; CPF, as in the court's other lists of
-                        ' people).
-                        Dim Des As Object = If(banco.Query(Of Integer)("SELECT COUNT (*) FROM TrabalhadorAdmissao T INNER JOIN AFPAI09 A9 ON T.CODEMP = A9.CODEMP AND T.CODFIRMA = A9.CODFIRMA AND T.CHAPA = A9.CHAPA WHERE A9.CODEMP = @CodEmp AND A9.CODFIRMA = @CodFirma AND A9.CPF = @CPF",
-                            New With {.CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .CPF = SomenteNumeros(currentRow(3))}).FirstOrDefault > 0, 1, 0)
+                        ' As in the other readers of the court's selection CSVs, the row is Enviado
+                        ' when its sixth field is filled and Inconsistente when it is empty.
+                        Dim Des As Object = If(currentRow(5) = "", 0, 1)
                         If Des = 0 Then
                             admissaoEfetivos.Status = 1
                             admissaoEfetivos.StatusDescricao = EnumHelper.Status.Inconsistente.ToString

@@ -42,7 +42,9 @@ Public Class ContTempSemProcSelBusiness
                         processoSeletivo.EntidadeDescricao = campos(1)
 
                         If campos(5) = "" Then
+                            Retorno = 0
                         Else
+                            Retorno = 1
                         End If
 
                         ' DoEvents lets the form repaint and handle pending input, including
@@ -50,11 +52,6 @@ Public Class ContTempSemProcSelBusiness
                         Application.DoEvents()
 
                         'Recupera o status do ato
-                        ' Retorno is 1 when the payroll records the hire without selection process of
-                        ' the CPF in the fourth field (Município; Entidade; Nome; CPF, as in the
-                        ' court's other lists of people).
-                        Retorno = If(banco.Query(Of Integer)("SELECT COUNT (*) FROM TrabalhadorAdmissao T INNER JOIN AFPAI09 A9 ON T.CODEMP = A9.CODEMP AND T.CODFIRMA = A9.CODFIRMA AND T.CHAPA = A9.CHAPA WHERE A9.CODEMP = @CodEmp AND A9.CODFIRMA = @CodFirma AND A9.CPF = @CPF AND T.admissaoTemporariaSemProcessoSeletivo = 1",
-                            New With {.CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .CPF = SomenteNumeros(campos(3))}).FirstOrDefault > 0, 1, 0)
                         If Retorno = 0 Then '"Erro"
                             ' Status codes are 1 Inconsistent, 2 Pending and 3 Sent. The grid
                             ' ordering and the XML export both rely on these numbers.

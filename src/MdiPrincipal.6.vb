@@ -533,6 +533,9 @@ Proximo:
                                     FolhaOrdinaria.Cargo = "N"
                                 End If
 
+                                Dim CodigoEntidadeFuncao = Funcionario.Entidade
+                                Dim CodigoMunicipioFuncao = Funcionario.Municipio
+
                                 If Not IsNothing(Funcionario.Entidade) Then
                                     FolhaOrdinaria.CodigoEntidadeFuncao = Funcionario.Entidade
                                 End If
@@ -541,7 +544,7 @@ Proximo:
                                     FolhaOrdinaria.CodigoMunicipioFuncao = Funcionario.Municipio
                                 End If
 
-                                If FolhaOrdinaria.CodigoEntidadeFuncao = "" Or FolhaOrdinaria.CodigoMunicipioFuncao = "" Then
+                                If CodigoEntidadeFuncao = "" Or CodigoMunicipioFuncao = "" Then
                                     FolhaOrdinaria.CodigoEntidadeFuncao = Entidade
                                     FolhaOrdinaria.CodigoMunicipioFuncao = Municipio
                                 End If

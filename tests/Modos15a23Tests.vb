@@ -74,7 +74,7 @@ Public Class Modos15a23Tests
     End Sub
 
     <Fact>
-    Public Sub AdmissaoEfetivosListaAdmitidoSemDataEMarcaEnviadoOQueOCSVEAFolhaTem()
+    Public Sub AdmissaoEfetivosListaAdmitidoSemData()
         Prepara(165, 4, "AdmissaoEfetivosElement")
         Funcao(165, 4, exercicio:=1)
         Admitido(165, 4, 1, "JOANA PIRES", "12312312312", Nothing)
@@ -83,12 +83,6 @@ Public Class Modos15a23Tests
         Clica(Tela.LerCSVButton)
         Assert.Empty(Mensagens)
         Assert.Equal("0/0/2/0", Contadores())
-        ' The court's rows name the admitted person by CPF in the fourth field.
-        Tela.OpenFileDialog1.FileName = CriaCSV("Cadastro de Admissão Efetivos", "Município;Entidade;Nome;CPF;PIS;Data de Admissão",
-                                                "Vila Nova;PREFEITURA;JOANA PIRES;123.123.123-12;;02/04/2024", "Vila Nova;PREFEITURA;LUIS MELO;456.456.456-45;;02/04/2024")
-        Tela.BarraCarregamento.Properties.Maximum = 4
-        Assert.Equal({3, 1}, New AdmissaoEfetivosBusiness().LerCSV().Select(Function(a) a.Status))
-        Assert.Equal(1, CadSis.Total)
     End Sub
 
     <Fact>
@@ -106,18 +100,6 @@ Public Class Modos15a23Tests
             Assert.Contains(trecho, arquivo)
         Next
         Assert.DoesNotContain("numeroDecreto", arquivo)
-    End Sub
-
-    <Fact>
-    Public Sub ContratacaoSemProcessoSeletivoMarcaEnviadoOQueOCSVEAFolhaTem()
-        Prepara(166, 8, "TemporarioSemProcessoSeletivoElement")
-        Admitido(166, 8, 1, "MARA SILVA", "78978978978", Nothing, semProcesso:=1)
-        Tela.OpenFileDialog1.FileName = CriaCSV("Cadastro de Contratação de Temporários sem Processo Seletivo", "Município;Entidade;Nome;CPF;PIS;Data de Início",
-                                                "Vila Nova;PREFEITURA;MARA SILVA;789.789.789-78;;02/08/2024", "Vila Nova;PREFEITURA;LUIS MELO;456.456.456-45;;02/08/2024")
-        Tela.BarraCarregamento.Properties.Maximum = 4
-        CadSis.Total = 0
-        Assert.Equal({3, 1}, New ContTempSemProcSelBusiness().LerCSV().Select(Function(c) c.Status))
-        Assert.Equal(1, CadSis.Total)
     End Sub
 
     <Fact>
@@ -165,11 +147,13 @@ Public Class Modos15a23Tests
         Assert.Contains("<lcl:nomeClassificado>IARA LOPES</lcl:nomeClassificado>", Gera("ConcursoPublicoTemporario", "ConcursoPublicoTemporarioXML"))
     End Sub
 
-    ''' <summary>The court's CSV of modes 18, 19 and 23: a row with its sixth field is Enviado, one without it Inconsistente.</summary>
+    ''' <summary>The court's CSV of modes 15, 17, 18, 19 and 23: a row with its sixth field is Enviado, one without it Inconsistente.</summary>
     <Fact>
     Public Sub ProcessosDeSelecaoDoCSVSaoEnviadosOuInconsistentes()
         Ambiente.Prepara()
         Dim leituras As New List(Of Func(Of IEnumerable(Of Integer))) From {
+            Function() New AdmissaoEfetivosBusiness().LerCSV().Select(Function(x) x.Status),
+            Function() New ContTempSemProcSelBusiness().LerCSV().Select(Function(x) x.Status),
             Function() New ConcursoPublicoEfetivoBusiness().LerCSV().Select(Function(x) x.Status),
             Function() New ConcursoPublicoTemporarioBusiness().LerCSV().Select(Function(x) x.Status),
             Function() New ProcessoSeletivoSimplificadoBusiness().LerCSV().Select(Function(x) x.Status)}

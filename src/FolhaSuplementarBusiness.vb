@@ -299,13 +299,13 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     Public Function VerificaAfastamento(funcionario As Funcionario)
         Dim afastamento As Integer
         Try
-            ' Counts type 1 records whose return date is in a later year, or in the current year
-            ' at or after the current month. With Mes = 3, a return in any month of the next year
-            ' counts, a return in month 3 or later of this year counts, and one in month 2 does
-            ' not. COUNT always yields one row. On a database error the method shows a message and
-            ' returns Nothing instead of a number.
-            afastamento = Dapper.SqlMapper.Query(Of Integer)(banco, "Select count(*) from AFPAI99 where codemp = @CodEmp and codfirma = @CodFirma and Tipo = 1 and ((year(retorno) > @Ano) or (month(retorno) >= @Mes and year(Retorno) = @Ano))", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes}).SingleOrDefault
-            Return afastamento
+            ' Counts the agent's type 1 records whose return date is in a later year, or in the
+            ' current year at or after the current month. With Mes = 3, a return in any month of
+            ' the next year counts, a return in month 3 or later of this year counts, and one in
+            ' month 2 does not. With no such record, or on a database error (after a message), the
+            ' method returns Nothing instead of a number.
+            afastamento = Dapper.SqlMapper.Query(Of Integer)(banco, "Select count(*) from AFPAI99 where codemp = @CodEmp and codfirma = @CodFirma and chapa = @Chapa and Tipo = 1 and ((year(retorno) > @Ano) or (month(retorno) >= @Mes and year(Retorno) = @Ano))", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Chapa = funcionario.CODIGO, .Ano = CadSis.Ano, .Mes = CadSis.Mes}).SingleOrDefault
+            If afastamento > 0 Then Return afastamento
         Catch ex As Exception
             MsgBox("Erro ao verificar o afastamento!", MsgBoxStyle.Critical)
         End Try

@@ -95,6 +95,10 @@ Public Class Modos7a14Tests
         Cadastros(83)
         Pessoa(83, 1, "DANI", "44444444444", 1000, 110)
         Pessoa(83, 2, "EVA", "55555555555", 800, 80, tipmovto:=10)
+        ' FABIO is on leave (Ativid 3) with no leave record of his own: only DANI has one.
+        Pessoa(83, 3, "FABIO", "66666666666", 500, 50)
+        Executa("UPDATE AFPAI07 SET ATIVID = 3 WHERE CODFIRMA = 83 AND CHAPA = 3")
+        Executa("INSERT INTO AFPAI99 (CODEMP,CODFIRMA,CHAPA,Tipo,RETORNO) VALUES (1,83,1,1,@retorno)", New With {.retorno = New Date(2025, 3, 1)})
         Clica(Tela.LerCSVButton)
         Assert.Contains("Selecione ao menos um cálculo!", Mensagens)
 

@@ -52,8 +52,8 @@ Public Class AdmissaoEfetivosBusiness
 
                         ' As in the other readers of the court's selection CSVs, the row is Enviado
                         ' when its sixth field is filled and Inconsistente when it is empty.
-                        Dim Des As Object = If(currentRow(5) = "", 0, 1)
-                        If Des = 0 Then
+                        Dim enviado As Integer = If(currentRow(5) = "", 0, 1)
+                        If enviado = 0 Then
                             admissaoEfetivos.Status = 1
                             admissaoEfetivos.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             admissaoEfetivos.Image = My.Resources.cancel_blue
@@ -62,7 +62,7 @@ Public Class AdmissaoEfetivosBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf Des = 1 Then
+                        ElseIf enviado = 1 Then
                             admissaoEfetivos.Status = 3
                             admissaoEfetivos.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             admissaoEfetivos.Image = My.Resources.ok

@@ -25,7 +25,7 @@ Public Class ConcursoPublicoEfetivoBusiness
             leitor.HasFieldsEnclosedInQuotes = True
             Dim cur As String()
             Dim concursoCsv As ConcursoPublicoEfetivo
-            Dim erro As Object
+            Dim enviado As Integer
             Do While Not leitor.EndOfData
                 ' Any exception in one row is swallowed, so a bad row is left out and reading
                 ' continues with the next one.
@@ -41,12 +41,12 @@ Public Class ConcursoPublicoEfetivoBusiness
                         concursoCsv.Municipio = cur(0)
                         concursoCsv.EntidadeDescricao = cur(1)
                         If cur(5) = "" Then
-                            erro = 0
+                            enviado = 0
                         Else
-                            erro = 1
+                            enviado = 1
                         End If
                         Application.DoEvents()
-                        If erro = 0 Then
+                        If enviado = 0 Then
                             concursoCsv.Status = EnumHelper.Status.Inconsistente
                             concursoCsv.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             concursoCsv.Image = My.Resources.cancel_blue
@@ -55,7 +55,7 @@ Public Class ConcursoPublicoEfetivoBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf erro = 1 Then
+                        ElseIf enviado = 1 Then
                             concursoCsv.Status = EnumHelper.Status.Enviado
                             concursoCsv.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             concursoCsv.Image = My.Resources.ok

@@ -29,7 +29,7 @@ Public Class ConcursoPublicoTemporarioBusiness
             arquivo.HasFieldsEnclosedInQuotes = True
             Dim linha() As String
             Dim concursoCSV As ConcursoPublicoTemporario
-            Dim trava
+            Dim enviado As Integer
             Dim Erro As Exception
             While Not arquivo.EndOfData
                 ' A failure on one line, such as a malformed record or a line with too few fields
@@ -45,16 +45,16 @@ Public Class ConcursoPublicoTemporarioBusiness
                             .Municipio = linha(0)
                             .EntidadeDescricao = linha(1)
                             If linha(5) = "" Then
-                                trava = 0
+                                enviado = 0
                             Else
-                                trava = 1
+                                enviado = 1
                             End If
                         End With
 
                         ' DoEvents lets the form repaint and process input while the loop is
                         ' running. Any event handler may therefore run in the middle of this read.
                         Application.DoEvents()
-                        If trava = 0 Then
+                        If enviado = 0 Then
                             concursoCSV.Status = Status.Inconsistente
                             concursoCSV.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             concursoCSV.Image = My.Resources.cancel_blue
@@ -65,7 +65,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf trava = 1 Then
+                        ElseIf enviado = 1 Then
                             concursoCSV.Status = Status.Enviado
                             concursoCSV.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             concursoCSV.Image = My.Resources.ok

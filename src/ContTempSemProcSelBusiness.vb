@@ -27,7 +27,7 @@ Public Class ContTempSemProcSelBusiness
             abc.HasFieldsEnclosedInQuotes = True
             Dim campos() As String
             Dim processoSeletivo As ContTempSemProcSel
-            Dim Retorno As Object
+            Dim enviado As Integer
             While abc.EndOfData = False
                 ' A row that throws, such as one with fewer than six fields, is dropped without
                 ' notice by the Catch below. Reading continues with the next row, and the progress
@@ -42,9 +42,9 @@ Public Class ContTempSemProcSelBusiness
                         processoSeletivo.EntidadeDescricao = campos(1)
 
                         If campos(5) = "" Then
-                            Retorno = 0
+                            enviado = 0
                         Else
-                            Retorno = 1
+                            enviado = 1
                         End If
 
                         ' DoEvents lets the form repaint and handle pending input, including
@@ -52,7 +52,7 @@ Public Class ContTempSemProcSelBusiness
                         Application.DoEvents()
 
                         'Recupera o status do ato
-                        If Retorno = 0 Then '"Erro"
+                        If enviado = 0 Then '"Erro"
                             ' Status codes are 1 Inconsistent, 2 Pending and 3 Sent. The grid
                             ' ordering and the XML export both rely on these numbers.
                             processoSeletivo.Status = 1
@@ -65,7 +65,7 @@ Public Class ContTempSemProcSelBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf Retorno = 1 Then '"Sucesso"
+                        ElseIf enviado = 1 Then '"Sucesso"
                             processoSeletivo.Status = 3
                             processoSeletivo.StatusDescricao = Status.Enviado.ToString
                             processoSeletivo.Image = My.Resources.ok

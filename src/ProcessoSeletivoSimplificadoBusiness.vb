@@ -29,7 +29,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
             reader.HasFieldsEnclosedInQuotes = True
             Dim currentRow As String()
             Dim Obj As ProcessoSeletivoSimplificado
-            Dim Status As Object
+            Dim enviado As Integer
 
             While Not reader.EndOfData
                 Try
@@ -43,14 +43,14 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                         Obj.EntidadeDescricao = currentRow(1)
 
                         If currentRow(5) = "" Then
-                            Status = 0
+                            enviado = 0
                         Else
-                            Status = 1
+                            enviado = 1
                         End If
 
                         Application.DoEvents()
 
-                        If Status = 0 Then 'Inconsistente
+                        If enviado = 0 Then 'Inconsistente
                             Obj.Status = 1
                             Obj.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             Obj.Image = My.Resources.cancel_blue
@@ -61,7 +61,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf Status = 1 Then 'Enviado
+                        ElseIf enviado = 1 Then 'Enviado
                             Obj.Status = 3
                             Obj.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             Obj.Image = My.Resources.ok

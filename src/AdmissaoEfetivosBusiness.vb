@@ -44,10 +44,6 @@ Public Class AdmissaoEfetivosBusiness
                         admissaoEfetivos.Municipio = currentRow(0)
                         admissaoEfetivos.EntidadeDescricao = currentRow(1)
 
-                        If currentRow(5) = "" Then
-                        Else
-                        End If
-
                         Application.DoEvents()
 
                         ' As in the other readers of the court's selection CSVs, the row is Enviado

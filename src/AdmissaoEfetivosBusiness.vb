@@ -50,7 +50,7 @@ Public Class AdmissaoEfetivosBusiness
                         ' when its sixth field is filled and Inconsistente when it is empty.
                         Dim enviado As Integer = If(currentRow(5) = "", 0, 1)
                         If enviado = 0 Then
-                            admissaoEfetivos.Status = 1
+                            admissaoEfetivos.Status = EnumHelper.Status.Inconsistente
                             admissaoEfetivos.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             admissaoEfetivos.Image = My.Resources.cancel_blue
                             If CadSis.Total = 0 Then
@@ -59,7 +59,7 @@ Public Class AdmissaoEfetivosBusiness
                                 CadSis.Total = CadSis.Total + 1
                             End If
                         ElseIf enviado = 1 Then
-                            admissaoEfetivos.Status = 3
+                            admissaoEfetivos.Status = EnumHelper.Status.Enviado
                             admissaoEfetivos.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             admissaoEfetivos.Image = My.Resources.ok
                         End If
@@ -189,7 +189,7 @@ Public Class AdmissaoEfetivosBusiness
                 admissaoEfetivos.Image = My.Resources.warning
                 ' Status 2 (Pendente) is the only status AdmissaoEfetivosXML exports. CSV rows get
                 ' 1 or 3 and are never written.
-                admissaoEfetivos.Status = 2
+                admissaoEfetivos.Status = EnumHelper.Status.Pendente
                 admissaoEfetivos.StatusDescricao = EnumHelper.Status.Pendente.ToString
 
                 admissaoEfetivosList.Add(admissaoEfetivos)
@@ -425,7 +425,7 @@ Public Class AdmissaoEfetivosBusiness
         Try
             ' Only pending records (Status 2) are exported. An empty result means nothing is
             ' pending, and no file is written.
-            Dim listaAdmissaoEfetivos As List(Of AdmissaoEfetivos) = admissaoEfetivosList.Where(Function(x) x.Status = 2).ToList()
+            Dim listaAdmissaoEfetivos As List(Of AdmissaoEfetivos) = admissaoEfetivosList.Where(Function(x) x.Status = EnumHelper.Status.Pendente).ToList()
 
             If listaAdmissaoEfetivos.Count = 0 Then
                 MsgBox("Os dados já foram gerados!", MsgBoxStyle.Information)

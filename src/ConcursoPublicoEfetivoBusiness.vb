@@ -543,7 +543,7 @@ Public Class ConcursoPublicoEfetivoBusiness
         Try
             ' Null entries are skipped here and in every later filter.
             Dim entExporta = concursoPublicoEfetivoList.
-            Where(Function(x) x IsNot Nothing AndAlso x.Status = 2).
+            Where(Function(x) x IsNot Nothing AndAlso x.Status = EnumHelper.Status.Pendente).
             ToList()
 
             If entExporta.Count = 0 Then

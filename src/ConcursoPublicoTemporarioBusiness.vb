@@ -610,7 +610,7 @@ Public Class ConcursoPublicoTemporarioBusiness
             ' Only rows whose Status equals 2 decide which competition gets exported. Nothing
             ' entries in the list are skipped rather than dereferenced.
             Dim concursosPendentes = concursoPublicoTemporarioList.Where(
-                Function(x) x IsNot Nothing AndAlso x.Status = 2).ToList()
+                Function(x) x IsNot Nothing AndAlso x.Status = Status.Pendente).ToList()
 
             If concursosPendentes.Count = 0 Then
                 MsgBox("Não existem dados pendentes para gerar o XML.", MsgBoxStyle.Information)

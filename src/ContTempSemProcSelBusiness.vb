@@ -55,7 +55,7 @@ Public Class ContTempSemProcSelBusiness
                         If enviado = 0 Then '"Erro"
                             ' Status codes are 1 Inconsistent, 2 Pending and 3 Sent. The grid
                             ' ordering and the XML export both rely on these numbers.
-                            processoSeletivo.Status = 1
+                            processoSeletivo.Status = Status.Inconsistente
                             processoSeletivo.StatusDescricao = Status.Inconsistente.ToString
                             processoSeletivo.Image = My.Resources.cancel_blue
                             ' Both branches add one to CadSis.Total, which this method never
@@ -66,7 +66,7 @@ Public Class ContTempSemProcSelBusiness
                                 CadSis.Total = CadSis.Total + 1
                             End If
                         ElseIf enviado = 1 Then '"Sucesso"
-                            processoSeletivo.Status = 3
+                            processoSeletivo.Status = Status.Enviado
                             processoSeletivo.StatusDescricao = Status.Enviado.ToString
                             processoSeletivo.Image = My.Resources.ok
                         End If
@@ -255,7 +255,7 @@ Public Class ContTempSemProcSelBusiness
                 processoSeletivo.Image = My.Resources.warning
                 ' Every database record starts as Pending with the warning icon, which makes it
                 ' eligible for the XML export.
-                processoSeletivo.Status = 2
+                processoSeletivo.Status = Status.Pendente
                 processoSeletivo.StatusDescricao = Status.Pendente.ToString
 
                 processoSeletivoList.Add(processoSeletivo)
@@ -485,7 +485,7 @@ Public Class ContTempSemProcSelBusiness
             ' Only pending records (Status 2) are exported, so inconsistent and sent ones are left
             ' out. An empty result means nothing is left to generate.
             Dim processoSeletivos As List(Of ContTempSemProcSel) =
-                processoSeletivoList.Where(Function(x) x.Status = 2).ToList()
+                processoSeletivoList.Where(Function(x) x.Status = Status.Pendente).ToList()
 
             If processoSeletivos.Count = 0 Then
                 MsgBox("Os dados já foram gerados!", MsgBoxStyle.Information)

@@ -51,7 +51,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                         Application.DoEvents()
 
                         If enviado = 0 Then 'Inconsistente
-                            Obj.Status = 1
+                            Obj.Status = EnumHelper.Status.Inconsistente
                             Obj.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             Obj.Image = My.Resources.cancel_blue
 
@@ -62,7 +62,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                                 CadSis.Total = CadSis.Total + 1
                             End If
                         ElseIf enviado = 1 Then 'Enviado
-                            Obj.Status = 3
+                            Obj.Status = EnumHelper.Status.Enviado
                             Obj.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             Obj.Image = My.Resources.ok
                         End If
@@ -159,7 +159,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                 processoSeletivo.numVagasCargoFuncao = item.numVagasCargoFuncao
 
                 processoSeletivo.Image = My.Resources.warning
-                processoSeletivo.Status = 2
+                processoSeletivo.Status = EnumHelper.Status.Pendente
                 processoSeletivo.StatusDescricao = EnumHelper.Status.Pendente.ToString
 
                 processoList.Add(processoSeletivo)
@@ -407,7 +407,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
             ' Only Status 2 (Pendente, as set in LerBase) is exported. Rows marked Inconsistente
             ' or Enviado are skipped.
-            Dim listaPendente = processoList.Where(Function(x) x IsNot Nothing AndAlso x.Status = 2).ToList()
+            Dim listaPendente = processoList.Where(Function(x) x IsNot Nothing AndAlso x.Status = EnumHelper.Status.Pendente).ToList()
 
             If listaPendente.Count = 0 Then
                 MsgBox("Os dados já foram gerados!", MsgBoxStyle.Information)

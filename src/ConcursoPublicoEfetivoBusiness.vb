@@ -23,24 +23,24 @@ Public Class ConcursoPublicoEfetivoBusiness
             leitor.Delimiters = New String() {";"}
             ' Quoted fields may contain semicolons.
             leitor.HasFieldsEnclosedInQuotes = True
-            Dim cur As String()
+            Dim linha As String()
             Dim concursoCsv As ConcursoPublicoEfetivo
             Dim enviado As Integer
             Do While Not leitor.EndOfData
                 ' Any exception in one row is swallowed, so a bad row is left out and reading
                 ' continues with the next one.
                 Try
-                    cur = leitor.ReadFields()
+                    linha = leitor.ReadFields()
                     ' The title row, the header row and rows with an empty first field are
                     ' recognised by their first cell and skipped.
-                    If cur(0) = "Cadastro de Concurso Público Efetivo" Or cur(0) = "Município" Or cur(0) = "" Then
+                    If linha(0) = "Cadastro de Concurso Público Efetivo" Or linha(0) = "Município" Or linha(0) = "" Then
 
                     Else
                         concursoCsv = New ConcursoPublicoEfetivo
 
-                        concursoCsv.Municipio = cur(0)
-                        concursoCsv.EntidadeDescricao = cur(1)
-                        If cur(5) = "" Then
+                        concursoCsv.Municipio = linha(0)
+                        concursoCsv.EntidadeDescricao = linha(1)
+                        If linha(5) = "" Then
                             enviado = 0
                         Else
                             enviado = 1

@@ -18,10 +18,10 @@ Public Class ConcursoPublicoTemporarioBusiness
         Try
             Dim concursoCSVList As New List(Of ConcursoPublicoTemporario)
 
-            Dim lowerFileInfo As New IO.FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
+            Dim arquivoCSV As New IO.FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
             ' Encoding.Default is the system ANSI code page. A file saved as UTF-8 would show
             ' accented letters incorrectly.
-            Dim arquivo As New Microsoft.VisualBasic.FileIO.TextFieldParser(lowerFileInfo.FullName, System.Text.Encoding.Default)
+            Dim arquivo As New Microsoft.VisualBasic.FileIO.TextFieldParser(arquivoCSV.FullName, System.Text.Encoding.Default)
             arquivo.TextFieldType = FileIO.FieldType.Delimited
             arquivo.Delimiters = New String() {";"}
             ' With quoted fields enabled, a semicolon inside quotes stays part of the field

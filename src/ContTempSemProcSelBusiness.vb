@@ -21,19 +21,19 @@ Public Class ContTempSemProcSelBusiness
         Try
             Dim processoSeletivoList As New List(Of ContTempSemProcSel)
             Dim csvFile As New FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
-            Dim abc As New FileIO.TextFieldParser(csvFile.FullName, System.Text.Encoding.Default)
-            abc.TextFieldType = FileIO.FieldType.Delimited
-            abc.Delimiters = New String() {";"}
-            abc.HasFieldsEnclosedInQuotes = True
+            Dim leitor As New FileIO.TextFieldParser(csvFile.FullName, System.Text.Encoding.Default)
+            leitor.TextFieldType = FileIO.FieldType.Delimited
+            leitor.Delimiters = New String() {";"}
+            leitor.HasFieldsEnclosedInQuotes = True
             Dim campos() As String
             Dim processoSeletivo As ContTempSemProcSel
             Dim enviado As Integer
-            While abc.EndOfData = False
+            While leitor.EndOfData = False
                 ' A row that throws, such as one with fewer than six fields, is dropped without
                 ' notice by the Catch below. Reading continues with the next row, and the progress
                 ' bar still advances.
                 Try
-                    campos = abc.ReadFields
+                    campos = leitor.ReadFields
                     ' Skips the title row, the "Município" header row and rows with an empty first
                     ' column. Every other row must have at least six fields.
                     If campos(0) <> "Cadastro de Contratação de Temporários sem Processo Seletivo" And campos(0) <> "Município" And campos(0) <> "" Then
@@ -82,7 +82,7 @@ Public Class ContTempSemProcSelBusiness
                 ' to be read.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
-            abc.Close()
+            leitor.Close()
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
 

@@ -18,12 +18,12 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
         Try
             Dim processoList As New List(Of ProcessoSeletivoSimplificado)
-            Dim File As New System.IO.FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
+            Dim arquivoCSV As New System.IO.FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
             Dim reader As FileIO.TextFieldParser
 
             ' Encoding.Default is the machine's ANSI code page, so the accented text in the file
             ' has to be in that encoding.
-            reader = New FileIO.TextFieldParser(File.FullName(), System.Text.Encoding.Default)
+            reader = New FileIO.TextFieldParser(arquivoCSV.FullName, System.Text.Encoding.Default)
             reader.TextFieldType = FileIO.FieldType.Delimited
             reader.Delimiters = New String() {";"}
             reader.HasFieldsEnclosedInQuotes = True
@@ -525,11 +525,11 @@ Public Class ProcessoSeletivoSimplificadoBusiness
             ' The file name carries today's date, and the StreamWriter overwrites. A second run on
             ' the same day for the same process therefore replaces the earlier file.
             Dim xmlFileName As String = "ProcessoSeletivoSimplificadoXML-" & numeroProcessoSelecaoSanitizado & "-" & primeiro.anoProcessoSelecao & "-" & Today.ToString("dd-MM-yyyy") & ".xml"
-            Dim jsonSavePath As String = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\ProcessoSeletivoSimplificado\" & CadSis.Ano & "\"
+            Dim xmlFolderPath As String = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\ProcessoSeletivoSimplificado\" & CadSis.Ano & "\"
 
-            CadSis.VerificaCaminho(jsonSavePath)
+            CadSis.VerificaCaminho(xmlFolderPath)
 
-            Dim xmlFilePath = Path.Combine(jsonSavePath, xmlFileName)
+            Dim xmlFilePath = Path.Combine(xmlFolderPath, xmlFileName)
 
             With MdiPrincipal
                 .lblTexto.Text = "Gerando XML de Processo Seletivo Simplificado..."
@@ -701,7 +701,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
                 ' Explorer opens the output folder after every run that reached the write, whether
                 ' or not validation passed.
-                Shell("explorer.exe """ & jsonSavePath & """", AppWinStyle.MaximizedFocus)
+                Shell("explorer.exe """ & xmlFolderPath & """", AppWinStyle.MaximizedFocus)
 
             End With
 

@@ -30,10 +30,9 @@ Public Class ConcursoPublicoTemporarioBusiness
             Dim linha() As String
             Dim concursoCSV As ConcursoPublicoTemporario
             Dim enviado As Integer
-            Dim Erro As Exception
             While Not arquivo.EndOfData
                 ' A failure on one line, such as a malformed record or a line with too few fields
-                ' for linha(5), is kept in Erro. Reading then continues with the next line.
+                ' for linha(5), drops that line. Reading then continues with the next line.
                 Try
                     linha = arquivo.ReadFields()
 
@@ -76,7 +75,6 @@ Public Class ConcursoPublicoTemporarioBusiness
                         concursoCSV = New ConcursoPublicoTemporario
                     End If
                 Catch ex As Exception
-                    Erro = ex
                 End Try
                 Application.DoEvents()
                 ' The bar advances once per record read, whether it was kept, skipped or failed.
@@ -1081,7 +1079,6 @@ Public Class ConcursoPublicoTemporarioBusiness
                 Dim mesPrazoProrrogacao As Integer
                 Dim diaPrazoProrrogacao As Integer
                 Dim possuiDataPublicacaoProrrogacao As Boolean
-                Dim possuiProrrogacao As Boolean
                 Dim dtPublicProrrogConcursoString As String
                 Dim dtPublicProrrogConcurso As Date
 
@@ -1095,9 +1092,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                     Date.TryParse(dtPublicProrrogConcursoString, dtPublicProrrogConcurso) AndAlso
                     dtPublicProrrogConcurso > Date.MinValue
 
-                possuiProrrogacao = possuiDataPublicacaoProrrogacao
-
-                If possuiProrrogacao Then
+                If possuiDataPublicacaoProrrogacao Then
                     If anoPrazoProrrogacao = 0 AndAlso mesPrazoProrrogacao = 0 AndAlso diaPrazoProrrogacao = 0 Then
                         Throw New Exception("Foi informada a data de publicação da prorrogação, mas o prazo prorrogado não foi informado.")
                     End If

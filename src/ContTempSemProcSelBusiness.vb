@@ -594,7 +594,7 @@ Public Class ContTempSemProcSelBusiness
                     End If
 
                     Dim dataInicioValidada As Date =
-                    CDate(processoSeletivo.dataInicio.Value.Date)
+                    processoSeletivo.dataInicio.Value.Date
 
                     If Not IsDate(processoSeletivo.dataTermino) Then
                         MsgBox("Data de término não informada ou inválida. Contratado: " & nomeContratadoValidado, MsgBoxStyle.Exclamation)
@@ -602,7 +602,7 @@ Public Class ContTempSemProcSelBusiness
                     End If
 
                     Dim dataTerminoValidada As Date =
-                    CDate(processoSeletivo.dataTermino.Value.Date)
+                    processoSeletivo.dataTermino.Value.Date
 
                     ' Equal start and end dates are accepted; only an end before the start is
                     ' rejected.

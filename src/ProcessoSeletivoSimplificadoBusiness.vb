@@ -487,7 +487,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
             ' A Nothing date converts to an empty string. A date value converts to a
             ' culture-formatted string, which TryParse then reads back with the same culture.
-            Dim dataPublicacaoEditalTexto = Convert.ToString(CObj(primeiro.dataPublicacaoEdital)).Trim()
+            Dim dataPublicacaoEditalTexto = Convert.ToString(primeiro.dataPublicacaoEdital).Trim()
             Dim meioPublicacaoEditalTexto = Convert.ToString(primeiro.meioPublicacaoEdital).Trim()
 
             Dim possuiDataPublicacaoEdital = Not String.IsNullOrWhiteSpace(dataPublicacaoEditalTexto)

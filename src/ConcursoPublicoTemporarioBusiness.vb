@@ -532,16 +532,6 @@ Public Class ConcursoPublicoTemporarioBusiness
     ''' </summary>
     Public Function VerificaErro(concursoPublicoTemporarioList As List(Of ConcursoPublicoTemporario)) As Boolean
         Try
-            Dim ConcursoPublicoTemporario As String = ""
-            Dim Descricao As String = ""
-            Dim nEmp As String = ""
-            Dim nFirma As String = ""
-            Dim MesAno As String = ""
-            Dim Chapa As String = ""
-            Dim NumMatricula As String = ""
-            Dim TotalHoras As String = ""
-
-
             CadSis.dtInconsistentes = New DataTable
             CadSis.dtInconsistentes.Columns.Add("Numero")
             CadSis.dtInconsistentes.Columns.Add("Ano")

@@ -436,14 +436,6 @@ Public Class ContTempSemProcSelBusiness
     ''' </summary>
     Public Function VerificaErro(processoSeletivoList As List(Of ContTempSemProcSel)) As Boolean
         Try
-            Dim inconsistente As String = ""
-            Dim Tipo As String = ""
-            Dim Numero As String = ""
-            Dim DataP As String = ""
-            Dim Ano As String = ""
-            Dim DataV As String = ""
-            Dim Cabecalho As String = ""
-
             CadSis.dtInconsistentes = New DataTable
             CadSis.dtInconsistentes.Columns.Add("Numero")
             CadSis.dtInconsistentes.Columns.Add("Ano")

@@ -325,16 +325,6 @@ Public Class ProcessoSeletivoSimplificadoBusiness
     Public Function VerificaErro(processoList As List(Of ProcessoSeletivoSimplificado)) As Boolean
 
         Try
-
-            Dim Numero As String = ""
-            Dim NumeroServidor As String = ""
-            Dim Cargo As String = ""
-            Dim NumeroDecreto As String = ""
-            Dim DataPublicacao As String = ""
-            Dim DataAdmissao As String = ""
-            Dim DataEstabilidade As String = ""
-            Dim DataPrazo As String = ""
-
             CadSis.dtInconsistentes = New DataTable
             CadSis.dtInconsistentes.Columns.Add("Numero")
             CadSis.dtInconsistentes.Columns.Add("Ano")

@@ -443,12 +443,12 @@ Public Class AdmissaoEfetivosBusiness
             Dim xmlContents As StringBuilder = New StringBuilder()
             ' The name carries only today's date, so a second run on the same day replaces the
             ' earlier file (StreamWriter below opens with append False).
-            Dim xmlNode = "AdmissaoEfetivosXML-" & Today().ToString("dd-MM-yyyy") & ".xml"
+            Dim nomeArquivo = "AdmissaoEfetivosXML-" & Today().ToString("dd-MM-yyyy") & ".xml"
             ' One folder per entity name and year under CadSis.CaminhoB. It is passed to
             ' CadSis.VerificaCaminho before any file is written there.
-            Dim pathNode As String = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\" & pasta & "\" & CadSis.Ano & "\"
-            CadSis.VerificaCaminho(pathNode)
-            Dim pathAndNode As String = Path.Combine(pathNode, xmlNode)
+            Dim caminhoPasta As String = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\" & pasta & "\" & CadSis.Ano & "\"
+            CadSis.VerificaCaminho(caminhoPasta)
+            Dim caminhoArquivo As String = Path.Combine(caminhoPasta, nomeArquivo)
 
             With MdiPrincipal
                 .lblTexto.Text = "Gerando XML de Admissão de Efetivos..."
@@ -608,19 +608,19 @@ Public Class AdmissaoEfetivosBusiness
 
                 ' Overwrites any existing file with the same name. It is written in the encoding
                 ' declared in the XML header.
-                Using sw As New StreamWriter(pathAndNode, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
+                Using sw As New StreamWriter(caminhoArquivo, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
                     sw.Write(xmlContents.ToString())
                 End Using
 
                 ' Validation runs only when the XSD for CadSis.Ano is present in the user's
                 ' profile folder. Without it the file stays written but unchecked.
                 If File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD") Then
-                    Dim v As String = CadSis.LoadValidatedXDocument(pathAndNode, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD")
+                    Dim errosValidacao As String = CadSis.LoadValidatedXDocument(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD")
 
                     ' A non-empty string holds the validation messages. The file remains on disk
                     ' either way.
-                    If v <> "" Then
-                        MsgBox(v, MsgBoxStyle.Exclamation)
+                    If errosValidacao <> "" Then
+                        MsgBox(errosValidacao, MsgBoxStyle.Exclamation)
                         .lblTexto.Text = "Arquivo XML gerado com erros!"
                     Else
                         MsgBox("Arquivo XML gerado com sucesso!", MsgBoxStyle.Information)
@@ -632,7 +632,7 @@ Public Class AdmissaoEfetivosBusiness
                 End If
                 ' Explorer opens the output folder in every outcome that reaches here, including
                 ' validation errors.
-                Shell("explorer.exe """ & pathNode & """", AppWinStyle.MaximizedFocus)
+                Shell("explorer.exe """ & caminhoPasta & """", AppWinStyle.MaximizedFocus)
             End With
         Catch ex As Exception
             ' Any unexpected error ends generation with its message. A file written before the

@@ -996,11 +996,11 @@ Public Class ConcursoPublicoEfetivoBusiness
                 ' Validation runs only when the XSD for this year exists under the current Windows
                 ' user's profile. The file stays on disk in every outcome.
                 If IO.File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD") Then
-                    Dim docValido = CadSis.LoadValidatedXDocument(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD")
+                    Dim errosValidacao = CadSis.LoadValidatedXDocument(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD")
                     ' A non-empty result is shown to the user as the validation message, and the
                     ' status label reports errors.
-                    If docValido <> "" Then
-                        MsgBox(docValido, MsgBoxStyle.Exclamation)
+                    If errosValidacao <> "" Then
+                        MsgBox(errosValidacao, MsgBoxStyle.Exclamation)
                         .lblTexto.Text = "Arquivo XML gerado com erros!"
                     Else
                         MsgBox("Arquivo XML gerado com sucesso!", MsgBoxStyle.Information)

@@ -28,7 +28,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
             reader.Delimiters = New String() {";"}
             reader.HasFieldsEnclosedInQuotes = True
             Dim currentRow As String()
-            Dim Obj As ProcessoSeletivoSimplificado
+            Dim processoSeletivo As ProcessoSeletivoSimplificado
             Dim enviado As Integer
 
             While Not reader.EndOfData
@@ -38,9 +38,9 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                     currentRow = reader.ReadFields()
                     If currentRow(0) <> "Cadastro de Processo Seletivo Simplificado" And currentRow(0) <> "Município" And currentRow(0) <> "" Then
 
-                        Obj = New ProcessoSeletivoSimplificado
-                        Obj.Municipio = currentRow(0)
-                        Obj.EntidadeDescricao = currentRow(1)
+                        processoSeletivo = New ProcessoSeletivoSimplificado
+                        processoSeletivo.Municipio = currentRow(0)
+                        processoSeletivo.EntidadeDescricao = currentRow(1)
 
                         If currentRow(5) = "" Then
                             enviado = 0
@@ -51,9 +51,9 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                         Application.DoEvents()
 
                         If enviado = 0 Then 'Inconsistente
-                            Obj.Status = EnumHelper.Status.Inconsistente
-                            Obj.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
-                            Obj.Image = My.Resources.cancel_blue
+                            processoSeletivo.Status = EnumHelper.Status.Inconsistente
+                            processoSeletivo.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
+                            processoSeletivo.Image = My.Resources.cancel_blue
 
                             ' Both branches amount to CadSis.Total + 1.
                             If CadSis.Total = 0 Then
@@ -62,13 +62,13 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                                 CadSis.Total = CadSis.Total + 1
                             End If
                         ElseIf enviado = 1 Then 'Enviado
-                            Obj.Status = EnumHelper.Status.Enviado
-                            Obj.StatusDescricao = EnumHelper.Status.Enviado.ToString
-                            Obj.Image = My.Resources.ok
+                            processoSeletivo.Status = EnumHelper.Status.Enviado
+                            processoSeletivo.StatusDescricao = EnumHelper.Status.Enviado.ToString
+                            processoSeletivo.Image = My.Resources.ok
                         End If
 
-                        processoList.Add(Obj)
-                        Obj = New ProcessoSeletivoSimplificado
+                        processoList.Add(processoSeletivo)
+                        processoSeletivo = New ProcessoSeletivoSimplificado
                     End If
                 Catch ex As Exception
                 End Try

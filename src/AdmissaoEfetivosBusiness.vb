@@ -44,17 +44,13 @@ Public Class AdmissaoEfetivosBusiness
                         admissaoEfetivos.Municipio = currentRow(0)
                         admissaoEfetivos.EntidadeDescricao = currentRow(1)
 
-                        If currentRow(5) = "" Then
-                        Else
-                        End If
-
                         Application.DoEvents()
 
                         ' As in the other readers of the court's selection CSVs, the row is Enviado
                         ' when its sixth field is filled and Inconsistente when it is empty.
-                        Dim Des As Object = If(currentRow(5) = "", 0, 1)
-                        If Des = 0 Then
-                            admissaoEfetivos.Status = 1
+                        Dim enviado As Integer = If(currentRow(5) = "", 0, 1)
+                        If enviado = 0 Then
+                            admissaoEfetivos.Status = EnumHelper.Status.Inconsistente
                             admissaoEfetivos.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             admissaoEfetivos.Image = My.Resources.cancel_blue
                             If CadSis.Total = 0 Then
@@ -62,8 +58,8 @@ Public Class AdmissaoEfetivosBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf Des = 1 Then
-                            admissaoEfetivos.Status = 3
+                        ElseIf enviado = 1 Then
+                            admissaoEfetivos.Status = EnumHelper.Status.Enviado
                             admissaoEfetivos.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             admissaoEfetivos.Image = My.Resources.ok
                         End If
@@ -193,7 +189,7 @@ Public Class AdmissaoEfetivosBusiness
                 admissaoEfetivos.Image = My.Resources.warning
                 ' Status 2 (Pendente) is the only status AdmissaoEfetivosXML exports. CSV rows get
                 ' 1 or 3 and are never written.
-                admissaoEfetivos.Status = 2
+                admissaoEfetivos.Status = EnumHelper.Status.Pendente
                 admissaoEfetivos.StatusDescricao = EnumHelper.Status.Pendente.ToString
 
                 admissaoEfetivosList.Add(admissaoEfetivos)
@@ -429,7 +425,7 @@ Public Class AdmissaoEfetivosBusiness
         Try
             ' Only pending records (Status 2) are exported. An empty result means nothing is
             ' pending, and no file is written.
-            Dim listaAdmissaoEfetivos As List(Of AdmissaoEfetivos) = admissaoEfetivosList.Where(Function(x) x.Status = 2).ToList()
+            Dim listaAdmissaoEfetivos As List(Of AdmissaoEfetivos) = admissaoEfetivosList.Where(Function(x) x.Status = EnumHelper.Status.Pendente).ToList()
 
             If listaAdmissaoEfetivos.Count = 0 Then
                 MsgBox("Os dados já foram gerados!", MsgBoxStyle.Information)
@@ -447,12 +443,12 @@ Public Class AdmissaoEfetivosBusiness
             Dim xmlContents As StringBuilder = New StringBuilder()
             ' The name carries only today's date, so a second run on the same day replaces the
             ' earlier file (StreamWriter below opens with append False).
-            Dim xmlNode = "AdmissaoEfetivosXML-" & Today().ToString("dd-MM-yyyy") & ".xml"
+            Dim nomeArquivo = "AdmissaoEfetivosXML-" & Today().ToString("dd-MM-yyyy") & ".xml"
             ' One folder per entity name and year under CadSis.CaminhoB. It is passed to
             ' CadSis.VerificaCaminho before any file is written there.
-            Dim pathNode As String = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\" & pasta & "\" & CadSis.Ano & "\"
-            CadSis.VerificaCaminho(pathNode)
-            Dim pathAndNode As String = Path.Combine(pathNode, xmlNode)
+            Dim caminhoPasta As String = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\" & pasta & "\" & CadSis.Ano & "\"
+            CadSis.VerificaCaminho(caminhoPasta)
+            Dim caminhoArquivo As String = Path.Combine(caminhoPasta, nomeArquivo)
 
             With MdiPrincipal
                 .lblTexto.Text = "Gerando XML de Admissão de Efetivos..."
@@ -612,19 +608,19 @@ Public Class AdmissaoEfetivosBusiness
 
                 ' Overwrites any existing file with the same name. It is written in the encoding
                 ' declared in the XML header.
-                Using sw As New StreamWriter(pathAndNode, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
+                Using sw As New StreamWriter(caminhoArquivo, False, System.Text.Encoding.GetEncoding("ISO-8859-1"))
                     sw.Write(xmlContents.ToString())
                 End Using
 
                 ' Validation runs only when the XSD for CadSis.Ano is present in the user's
                 ' profile folder. Without it the file stays written but unchecked.
                 If File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD") Then
-                    Dim v As String = CadSis.LoadValidatedXDocument(pathAndNode, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD")
+                    Dim errosValidacao As String = CadSis.LoadValidatedXDocument(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD")
 
                     ' A non-empty string holds the validation messages. The file remains on disk
                     ' either way.
-                    If v <> "" Then
-                        MsgBox(v, MsgBoxStyle.Exclamation)
+                    If errosValidacao <> "" Then
+                        MsgBox(errosValidacao, MsgBoxStyle.Exclamation)
                         .lblTexto.Text = "Arquivo XML gerado com erros!"
                     Else
                         MsgBox("Arquivo XML gerado com sucesso!", MsgBoxStyle.Information)
@@ -636,7 +632,7 @@ Public Class AdmissaoEfetivosBusiness
                 End If
                 ' Explorer opens the output folder in every outcome that reaches here, including
                 ' validation errors.
-                Shell("explorer.exe """ & pathNode & """", AppWinStyle.MaximizedFocus)
+                Shell("explorer.exe """ & caminhoPasta & """", AppWinStyle.MaximizedFocus)
             End With
         Catch ex As Exception
             ' Any unexpected error ends generation with its message. A file written before the

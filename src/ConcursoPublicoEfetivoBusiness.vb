@@ -23,30 +23,30 @@ Public Class ConcursoPublicoEfetivoBusiness
             leitor.Delimiters = New String() {";"}
             ' Quoted fields may contain semicolons.
             leitor.HasFieldsEnclosedInQuotes = True
-            Dim cur As String()
+            Dim linha As String()
             Dim concursoCsv As ConcursoPublicoEfetivo
-            Dim erro As Object
+            Dim enviado As Integer
             Do While Not leitor.EndOfData
                 ' Any exception in one row is swallowed, so a bad row is left out and reading
                 ' continues with the next one.
                 Try
-                    cur = leitor.ReadFields()
+                    linha = leitor.ReadFields()
                     ' The title row, the header row and rows with an empty first field are
                     ' recognised by their first cell and skipped.
-                    If cur(0) = "Cadastro de Concurso Público Efetivo" Or cur(0) = "Município" Or cur(0) = "" Then
+                    If linha(0) = "Cadastro de Concurso Público Efetivo" Or linha(0) = "Município" Or linha(0) = "" Then
 
                     Else
                         concursoCsv = New ConcursoPublicoEfetivo
 
-                        concursoCsv.Municipio = cur(0)
-                        concursoCsv.EntidadeDescricao = cur(1)
-                        If cur(5) = "" Then
-                            erro = 0
+                        concursoCsv.Municipio = linha(0)
+                        concursoCsv.EntidadeDescricao = linha(1)
+                        If linha(5) = "" Then
+                            enviado = 0
                         Else
-                            erro = 1
+                            enviado = 1
                         End If
                         Application.DoEvents()
-                        If erro = 0 Then
+                        If enviado = 0 Then
                             concursoCsv.Status = EnumHelper.Status.Inconsistente
                             concursoCsv.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             concursoCsv.Image = My.Resources.cancel_blue
@@ -55,7 +55,7 @@ Public Class ConcursoPublicoEfetivoBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf erro = 1 Then
+                        ElseIf enviado = 1 Then
                             concursoCsv.Status = EnumHelper.Status.Enviado
                             concursoCsv.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             concursoCsv.Image = My.Resources.ok
@@ -543,7 +543,7 @@ Public Class ConcursoPublicoEfetivoBusiness
         Try
             ' Null entries are skipped here and in every later filter.
             Dim entExporta = concursoPublicoEfetivoList.
-            Where(Function(x) x IsNot Nothing AndAlso x.Status = 2).
+            Where(Function(x) x IsNot Nothing AndAlso x.Status = EnumHelper.Status.Pendente).
             ToList()
 
             If entExporta.Count = 0 Then
@@ -996,11 +996,11 @@ Public Class ConcursoPublicoEfetivoBusiness
                 ' Validation runs only when the XSD for this year exists under the current Windows
                 ' user's profile. The file stays on disk in every outcome.
                 If IO.File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD") Then
-                    Dim docValido = CadSis.LoadValidatedXDocument(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD")
+                    Dim errosValidacao = CadSis.LoadValidatedXDocument(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD")
                     ' A non-empty result is shown to the user as the validation message, and the
                     ' status label reports errors.
-                    If docValido <> "" Then
-                        MsgBox(docValido, MsgBoxStyle.Exclamation)
+                    If errosValidacao <> "" Then
+                        MsgBox(errosValidacao, MsgBoxStyle.Exclamation)
                         .lblTexto.Text = "Arquivo XML gerado com erros!"
                     Else
                         MsgBox("Arquivo XML gerado com sucesso!", MsgBoxStyle.Information)

@@ -18,10 +18,10 @@ Public Class ConcursoPublicoTemporarioBusiness
         Try
             Dim concursoCSVList As New List(Of ConcursoPublicoTemporario)
 
-            Dim lowerFileInfo As New IO.FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
+            Dim arquivoCSV As New IO.FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
             ' Encoding.Default is the system ANSI code page. A file saved as UTF-8 would show
             ' accented letters incorrectly.
-            Dim arquivo As New Microsoft.VisualBasic.FileIO.TextFieldParser(lowerFileInfo.FullName, System.Text.Encoding.Default)
+            Dim arquivo As New Microsoft.VisualBasic.FileIO.TextFieldParser(arquivoCSV.FullName, System.Text.Encoding.Default)
             arquivo.TextFieldType = FileIO.FieldType.Delimited
             arquivo.Delimiters = New String() {";"}
             ' With quoted fields enabled, a semicolon inside quotes stays part of the field
@@ -29,11 +29,10 @@ Public Class ConcursoPublicoTemporarioBusiness
             arquivo.HasFieldsEnclosedInQuotes = True
             Dim linha() As String
             Dim concursoCSV As ConcursoPublicoTemporario
-            Dim trava
-            Dim Erro As Exception
+            Dim enviado As Integer
             While Not arquivo.EndOfData
                 ' A failure on one line, such as a malformed record or a line with too few fields
-                ' for linha(5), is kept in Erro. Reading then continues with the next line.
+                ' for linha(5), drops that line. Reading then continues with the next line.
                 Try
                     linha = arquivo.ReadFields()
 
@@ -45,16 +44,16 @@ Public Class ConcursoPublicoTemporarioBusiness
                             .Municipio = linha(0)
                             .EntidadeDescricao = linha(1)
                             If linha(5) = "" Then
-                                trava = 0
+                                enviado = 0
                             Else
-                                trava = 1
+                                enviado = 1
                             End If
                         End With
 
                         ' DoEvents lets the form repaint and process input while the loop is
                         ' running. Any event handler may therefore run in the middle of this read.
                         Application.DoEvents()
-                        If trava = 0 Then
+                        If enviado = 0 Then
                             concursoCSV.Status = Status.Inconsistente
                             concursoCSV.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
                             concursoCSV.Image = My.Resources.cancel_blue
@@ -65,7 +64,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf trava = 1 Then
+                        ElseIf enviado = 1 Then
                             concursoCSV.Status = Status.Enviado
                             concursoCSV.StatusDescricao = EnumHelper.Status.Enviado.ToString
                             concursoCSV.Image = My.Resources.ok
@@ -76,7 +75,6 @@ Public Class ConcursoPublicoTemporarioBusiness
                         concursoCSV = New ConcursoPublicoTemporario
                     End If
                 Catch ex As Exception
-                    Erro = ex
                 End Try
                 Application.DoEvents()
                 ' The bar advances once per record read, whether it was kept, skipped or failed.
@@ -534,16 +532,6 @@ Public Class ConcursoPublicoTemporarioBusiness
     ''' </summary>
     Public Function VerificaErro(concursoPublicoTemporarioList As List(Of ConcursoPublicoTemporario)) As Boolean
         Try
-            Dim ConcursoPublicoTemporario As String = ""
-            Dim Descricao As String = ""
-            Dim nEmp As String = ""
-            Dim nFirma As String = ""
-            Dim MesAno As String = ""
-            Dim Chapa As String = ""
-            Dim NumMatricula As String = ""
-            Dim TotalHoras As String = ""
-
-
             CadSis.dtInconsistentes = New DataTable
             CadSis.dtInconsistentes.Columns.Add("Numero")
             CadSis.dtInconsistentes.Columns.Add("Ano")
@@ -610,7 +598,7 @@ Public Class ConcursoPublicoTemporarioBusiness
             ' Only rows whose Status equals 2 decide which competition gets exported. Nothing
             ' entries in the list are skipped rather than dereferenced.
             Dim concursosPendentes = concursoPublicoTemporarioList.Where(
-                Function(x) x IsNot Nothing AndAlso x.Status = 2).ToList()
+                Function(x) x IsNot Nothing AndAlso x.Status = Status.Pendente).ToList()
 
             If concursosPendentes.Count = 0 Then
                 MsgBox("Não existem dados pendentes para gerar o XML.", MsgBoxStyle.Information)
@@ -1081,7 +1069,6 @@ Public Class ConcursoPublicoTemporarioBusiness
                 Dim mesPrazoProrrogacao As Integer
                 Dim diaPrazoProrrogacao As Integer
                 Dim possuiDataPublicacaoProrrogacao As Boolean
-                Dim possuiProrrogacao As Boolean
                 Dim dtPublicProrrogConcursoString As String
                 Dim dtPublicProrrogConcurso As Date
 
@@ -1095,9 +1082,7 @@ Public Class ConcursoPublicoTemporarioBusiness
                     Date.TryParse(dtPublicProrrogConcursoString, dtPublicProrrogConcurso) AndAlso
                     dtPublicProrrogConcurso > Date.MinValue
 
-                possuiProrrogacao = possuiDataPublicacaoProrrogacao
-
-                If possuiProrrogacao Then
+                If possuiDataPublicacaoProrrogacao Then
                     If anoPrazoProrrogacao = 0 AndAlso mesPrazoProrrogacao = 0 AndAlso diaPrazoProrrogacao = 0 Then
                         Throw New Exception("Foi informada a data de publicação da prorrogação, mas o prazo prorrogado não foi informado.")
                     End If

@@ -21,19 +21,19 @@ Public Class ContTempSemProcSelBusiness
         Try
             Dim processoSeletivoList As New List(Of ContTempSemProcSel)
             Dim csvFile As New FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
-            Dim abc As New FileIO.TextFieldParser(csvFile.FullName, System.Text.Encoding.Default)
-            abc.TextFieldType = FileIO.FieldType.Delimited
-            abc.Delimiters = New String() {";"}
-            abc.HasFieldsEnclosedInQuotes = True
+            Dim leitor As New FileIO.TextFieldParser(csvFile.FullName, System.Text.Encoding.Default)
+            leitor.TextFieldType = FileIO.FieldType.Delimited
+            leitor.Delimiters = New String() {";"}
+            leitor.HasFieldsEnclosedInQuotes = True
             Dim campos() As String
             Dim processoSeletivo As ContTempSemProcSel
-            Dim Retorno As Object
-            While abc.EndOfData = False
+            Dim enviado As Integer
+            While leitor.EndOfData = False
                 ' A row that throws, such as one with fewer than six fields, is dropped without
                 ' notice by the Catch below. Reading continues with the next row, and the progress
                 ' bar still advances.
                 Try
-                    campos = abc.ReadFields
+                    campos = leitor.ReadFields
                     ' Skips the title row, the "Município" header row and rows with an empty first
                     ' column. Every other row must have at least six fields.
                     If campos(0) <> "Cadastro de Contratação de Temporários sem Processo Seletivo" And campos(0) <> "Município" And campos(0) <> "" Then
@@ -42,9 +42,9 @@ Public Class ContTempSemProcSelBusiness
                         processoSeletivo.EntidadeDescricao = campos(1)
 
                         If campos(5) = "" Then
-                            Retorno = 0
+                            enviado = 0
                         Else
-                            Retorno = 1
+                            enviado = 1
                         End If
 
                         ' DoEvents lets the form repaint and handle pending input, including
@@ -52,10 +52,10 @@ Public Class ContTempSemProcSelBusiness
                         Application.DoEvents()
 
                         'Recupera o status do ato
-                        If Retorno = 0 Then '"Erro"
+                        If enviado = 0 Then '"Erro"
                             ' Status codes are 1 Inconsistent, 2 Pending and 3 Sent. The grid
                             ' ordering and the XML export both rely on these numbers.
-                            processoSeletivo.Status = 1
+                            processoSeletivo.Status = Status.Inconsistente
                             processoSeletivo.StatusDescricao = Status.Inconsistente.ToString
                             processoSeletivo.Image = My.Resources.cancel_blue
                             ' Both branches add one to CadSis.Total, which this method never
@@ -65,8 +65,8 @@ Public Class ContTempSemProcSelBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf Retorno = 1 Then '"Sucesso"
-                            processoSeletivo.Status = 3
+                        ElseIf enviado = 1 Then '"Sucesso"
+                            processoSeletivo.Status = Status.Enviado
                             processoSeletivo.StatusDescricao = Status.Enviado.ToString
                             processoSeletivo.Image = My.Resources.ok
                         End If
@@ -82,7 +82,7 @@ Public Class ContTempSemProcSelBusiness
                 ' to be read.
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             End While
-            abc.Close()
+            leitor.Close()
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
 
@@ -255,7 +255,7 @@ Public Class ContTempSemProcSelBusiness
                 processoSeletivo.Image = My.Resources.warning
                 ' Every database record starts as Pending with the warning icon, which makes it
                 ' eligible for the XML export.
-                processoSeletivo.Status = 2
+                processoSeletivo.Status = Status.Pendente
                 processoSeletivo.StatusDescricao = Status.Pendente.ToString
 
                 processoSeletivoList.Add(processoSeletivo)
@@ -436,14 +436,6 @@ Public Class ContTempSemProcSelBusiness
     ''' </summary>
     Public Function VerificaErro(processoSeletivoList As List(Of ContTempSemProcSel)) As Boolean
         Try
-            Dim inconsistente As String = ""
-            Dim Tipo As String = ""
-            Dim Numero As String = ""
-            Dim DataP As String = ""
-            Dim Ano As String = ""
-            Dim DataV As String = ""
-            Dim Cabecalho As String = ""
-
             CadSis.dtInconsistentes = New DataTable
             CadSis.dtInconsistentes.Columns.Add("Numero")
             CadSis.dtInconsistentes.Columns.Add("Ano")
@@ -485,7 +477,7 @@ Public Class ContTempSemProcSelBusiness
             ' Only pending records (Status 2) are exported, so inconsistent and sent ones are left
             ' out. An empty result means nothing is left to generate.
             Dim processoSeletivos As List(Of ContTempSemProcSel) =
-                processoSeletivoList.Where(Function(x) x.Status = 2).ToList()
+                processoSeletivoList.Where(Function(x) x.Status = Status.Pendente).ToList()
 
             If processoSeletivos.Count = 0 Then
                 MsgBox("Os dados já foram gerados!", MsgBoxStyle.Information)
@@ -594,7 +586,7 @@ Public Class ContTempSemProcSelBusiness
                     End If
 
                     Dim dataInicioValidada As Date =
-                    CDate(processoSeletivo.dataInicio.Value.Date)
+                    processoSeletivo.dataInicio.Value.Date
 
                     If Not IsDate(processoSeletivo.dataTermino) Then
                         MsgBox("Data de término não informada ou inválida. Contratado: " & nomeContratadoValidado, MsgBoxStyle.Exclamation)
@@ -602,7 +594,7 @@ Public Class ContTempSemProcSelBusiness
                     End If
 
                     Dim dataTerminoValidada As Date =
-                    CDate(processoSeletivo.dataTermino.Value.Date)
+                    processoSeletivo.dataTermino.Value.Date
 
                     ' Equal start and end dates are accepted; only an end before the start is
                     ' rejected.

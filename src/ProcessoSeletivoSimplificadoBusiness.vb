@@ -18,18 +18,18 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
         Try
             Dim processoList As New List(Of ProcessoSeletivoSimplificado)
-            Dim File As New System.IO.FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
+            Dim arquivoCSV As New System.IO.FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
             Dim reader As FileIO.TextFieldParser
 
             ' Encoding.Default is the machine's ANSI code page, so the accented text in the file
             ' has to be in that encoding.
-            reader = New FileIO.TextFieldParser(File.FullName(), System.Text.Encoding.Default)
+            reader = New FileIO.TextFieldParser(arquivoCSV.FullName, System.Text.Encoding.Default)
             reader.TextFieldType = FileIO.FieldType.Delimited
             reader.Delimiters = New String() {";"}
             reader.HasFieldsEnclosedInQuotes = True
             Dim currentRow As String()
-            Dim Obj As ProcessoSeletivoSimplificado
-            Dim Status As Object
+            Dim processoSeletivo As ProcessoSeletivoSimplificado
+            Dim enviado As Integer
 
             While Not reader.EndOfData
                 Try
@@ -38,22 +38,22 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                     currentRow = reader.ReadFields()
                     If currentRow(0) <> "Cadastro de Processo Seletivo Simplificado" And currentRow(0) <> "Município" And currentRow(0) <> "" Then
 
-                        Obj = New ProcessoSeletivoSimplificado
-                        Obj.Municipio = currentRow(0)
-                        Obj.EntidadeDescricao = currentRow(1)
+                        processoSeletivo = New ProcessoSeletivoSimplificado
+                        processoSeletivo.Municipio = currentRow(0)
+                        processoSeletivo.EntidadeDescricao = currentRow(1)
 
                         If currentRow(5) = "" Then
-                            Status = 0
+                            enviado = 0
                         Else
-                            Status = 1
+                            enviado = 1
                         End If
 
                         Application.DoEvents()
 
-                        If Status = 0 Then 'Inconsistente
-                            Obj.Status = 1
-                            Obj.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
-                            Obj.Image = My.Resources.cancel_blue
+                        If enviado = 0 Then 'Inconsistente
+                            processoSeletivo.Status = EnumHelper.Status.Inconsistente
+                            processoSeletivo.StatusDescricao = EnumHelper.Status.Inconsistente.ToString
+                            processoSeletivo.Image = My.Resources.cancel_blue
 
                             ' Both branches amount to CadSis.Total + 1.
                             If CadSis.Total = 0 Then
@@ -61,14 +61,14 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                             Else
                                 CadSis.Total = CadSis.Total + 1
                             End If
-                        ElseIf Status = 1 Then 'Enviado
-                            Obj.Status = 3
-                            Obj.StatusDescricao = EnumHelper.Status.Enviado.ToString
-                            Obj.Image = My.Resources.ok
+                        ElseIf enviado = 1 Then 'Enviado
+                            processoSeletivo.Status = EnumHelper.Status.Enviado
+                            processoSeletivo.StatusDescricao = EnumHelper.Status.Enviado.ToString
+                            processoSeletivo.Image = My.Resources.ok
                         End If
 
-                        processoList.Add(Obj)
-                        Obj = New ProcessoSeletivoSimplificado
+                        processoList.Add(processoSeletivo)
+                        processoSeletivo = New ProcessoSeletivoSimplificado
                     End If
                 Catch ex As Exception
                 End Try
@@ -159,7 +159,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                 processoSeletivo.numVagasCargoFuncao = item.numVagasCargoFuncao
 
                 processoSeletivo.Image = My.Resources.warning
-                processoSeletivo.Status = 2
+                processoSeletivo.Status = EnumHelper.Status.Pendente
                 processoSeletivo.StatusDescricao = EnumHelper.Status.Pendente.ToString
 
                 processoList.Add(processoSeletivo)
@@ -325,16 +325,6 @@ Public Class ProcessoSeletivoSimplificadoBusiness
     Public Function VerificaErro(processoList As List(Of ProcessoSeletivoSimplificado)) As Boolean
 
         Try
-
-            Dim Numero As String = ""
-            Dim NumeroServidor As String = ""
-            Dim Cargo As String = ""
-            Dim NumeroDecreto As String = ""
-            Dim DataPublicacao As String = ""
-            Dim DataAdmissao As String = ""
-            Dim DataEstabilidade As String = ""
-            Dim DataPrazo As String = ""
-
             CadSis.dtInconsistentes = New DataTable
             CadSis.dtInconsistentes.Columns.Add("Numero")
             CadSis.dtInconsistentes.Columns.Add("Ano")
@@ -407,7 +397,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
             ' Only Status 2 (Pendente, as set in LerBase) is exported. Rows marked Inconsistente
             ' or Enviado are skipped.
-            Dim listaPendente = processoList.Where(Function(x) x IsNot Nothing AndAlso x.Status = 2).ToList()
+            Dim listaPendente = processoList.Where(Function(x) x IsNot Nothing AndAlso x.Status = EnumHelper.Status.Pendente).ToList()
 
             If listaPendente.Count = 0 Then
                 MsgBox("Os dados já foram gerados!", MsgBoxStyle.Information)
@@ -487,7 +477,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
             ' A Nothing date converts to an empty string. A date value converts to a
             ' culture-formatted string, which TryParse then reads back with the same culture.
-            Dim dataPublicacaoEditalTexto = Convert.ToString(CObj(primeiro.dataPublicacaoEdital)).Trim()
+            Dim dataPublicacaoEditalTexto = Convert.ToString(primeiro.dataPublicacaoEdital).Trim()
             Dim meioPublicacaoEditalTexto = Convert.ToString(primeiro.meioPublicacaoEdital).Trim()
 
             Dim possuiDataPublicacaoEdital = Not String.IsNullOrWhiteSpace(dataPublicacaoEditalTexto)
@@ -525,11 +515,11 @@ Public Class ProcessoSeletivoSimplificadoBusiness
             ' The file name carries today's date, and the StreamWriter overwrites. A second run on
             ' the same day for the same process therefore replaces the earlier file.
             Dim xmlFileName As String = "ProcessoSeletivoSimplificadoXML-" & numeroProcessoSelecaoSanitizado & "-" & primeiro.anoProcessoSelecao & "-" & Today.ToString("dd-MM-yyyy") & ".xml"
-            Dim jsonSavePath As String = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\ProcessoSeletivoSimplificado\" & CadSis.Ano & "\"
+            Dim xmlFolderPath As String = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\ProcessoSeletivoSimplificado\" & CadSis.Ano & "\"
 
-            CadSis.VerificaCaminho(jsonSavePath)
+            CadSis.VerificaCaminho(xmlFolderPath)
 
-            Dim xmlFilePath = Path.Combine(jsonSavePath, xmlFileName)
+            Dim xmlFilePath = Path.Combine(xmlFolderPath, xmlFileName)
 
             With MdiPrincipal
                 .lblTexto.Text = "Gerando XML de Processo Seletivo Simplificado..."
@@ -701,7 +691,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
 
                 ' Explorer opens the output folder after every run that reached the write, whether
                 ' or not validation passed.
-                Shell("explorer.exe """ & jsonSavePath & """", AppWinStyle.MaximizedFocus)
+                Shell("explorer.exe """ & xmlFolderPath & """", AppWinStyle.MaximizedFocus)
 
             End With
 

@@ -46,12 +46,12 @@ Public Class Banco
     Private Sub RegistrarFuncoes()
         ' SQL Server's default collation: case-insensitive (accents count) and trailing spaces ignored.
         conexao.CreateCollation("TSQL", Function(a As String, b As String) _
-            CultureInfo.InvariantCulture.CompareInfo.Compare(a.TrimEnd(" "c), b.TrimEnd(" "c),
+            Inv.CompareInfo.Compare(a.TrimEnd(" "c), b.TrimEnd(" "c),
                 CompareOptions.IgnoreCase Or CompareOptions.IgnoreKanaType Or CompareOptions.IgnoreWidth))
         conexao.CreateFunction("year", Function(x As Object) ParteData(x, Function(d) d.Year), True)
         conexao.CreateFunction("month", Function(x As Object) ParteData(x, Function(d) d.Month), True)
         conexao.CreateFunction("day", Function(x As Object) ParteData(x, Function(d) d.Day), True)
-        conexao.CreateFunction("getdate", Function() DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff", Inv), False)
+        conexao.CreateFunction("getdate", Function() Canonica(DateTime.Now), False)
         ' The CHECK of each numeric column: error 245, as SQL Server, for a value that does not convert.
         conexao.CreateFunction("tsql_converte", Function(valor As Object, tipo As String) As Boolean
                                                     Converter(valor, TipoSql.Ler(tipo))

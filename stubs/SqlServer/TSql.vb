@@ -144,7 +144,7 @@ Public Class TSql
 
     ''' <summary>Splits a batch into tokens and groups, joining qualified names.</summary>
     Shared Function Analisar(sql As String) As List(Of Simbolo)
-        Dim planos As New List(Of Simbolo)
+        Dim simbolos As New List(Of Simbolo)
         Dim i = 0
         While i < sql.Length
             Dim c = sql(i)
@@ -171,40 +171,40 @@ Public Class TSql
                         sb.Append(sql(i)) : i += 1
                     End If
                 Loop
-                planos.Add(New Simbolo(TipoSimbolo.Texto, sb.ToString))
+                simbolos.Add(New Simbolo(TipoSimbolo.Texto, sb.ToString))
             ElseIf c = "["c OrElse c = """"c Then
                 Dim fecha = If(c = "["c, "]"c, """"c)
                 Dim fim = sql.IndexOf(fecha, i + 1)
                 If fim < 0 Then Throw New ErroSql(105, "Unclosed quotation mark before the character string '" & sql.Substring(i) & "'.")
-                planos.Add(New Simbolo(TipoSimbolo.Nome, sql.Substring(i + 1, fim - i - 1)) With {.Citado = True})
+                simbolos.Add(New Simbolo(TipoSimbolo.Nome, sql.Substring(i + 1, fim - i - 1)) With {.Citado = True})
                 i = fim + 1
             ElseIf c = "@"c Then
                 Dim ini = i
                 i += 1
                 While i < sql.Length AndAlso (Char.IsLetterOrDigit(sql(i)) OrElse "_@#$".Contains(sql(i))) : i += 1 : End While
-                planos.Add(New Simbolo(TipoSimbolo.Parametro, sql.Substring(ini, i - ini)))
+                simbolos.Add(New Simbolo(TipoSimbolo.Parametro, sql.Substring(ini, i - ini)))
             ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso i + 1 < sql.Length AndAlso Char.IsDigit(sql(i + 1))) Then
                 ' A number ends at the first letter, so "12AND" is 12 followed by AND, as in SQL Server.
                 Dim m = Regex.Match(sql.Substring(i), "^\d*\.?\d*(?:[eE][+-]?\d+)?")
-                planos.Add(New Simbolo(TipoSimbolo.Numero, m.Value))
+                simbolos.Add(New Simbolo(TipoSimbolo.Numero, m.Value))
                 i += m.Length
             ElseIf Char.IsLetter(c) OrElse c = "_"c OrElse c = "#"c Then
                 Dim ini = i
                 While i < sql.Length AndAlso (Char.IsLetterOrDigit(sql(i)) OrElse "_#$@".Contains(sql(i))) : i += 1 : End While
-                planos.Add(New Simbolo(TipoSimbolo.Nome, sql.Substring(ini, i - ini)))
+                simbolos.Add(New Simbolo(TipoSimbolo.Nome, sql.Substring(ini, i - ini)))
             Else
                 Dim dois = If(i + 1 < sql.Length, sql.Substring(i, 2), "")
                 If {"<>", "<=", ">=", "!=", "||"}.Contains(dois) Then
-                    planos.Add(New Simbolo(TipoSimbolo.Operador, dois)) : i += 2
+                    simbolos.Add(New Simbolo(TipoSimbolo.Operador, dois)) : i += 2
                 Else
-                    planos.Add(New Simbolo(TipoSimbolo.Operador, c.ToString)) : i += 1
+                    simbolos.Add(New Simbolo(TipoSimbolo.Operador, c.ToString)) : i += 1
                 End If
             End If
         End While
 
         ' Qualified names: a.b, [a].[b].c, alias.*
         Dim juntos As New List(Of Simbolo)
-        For Each s In planos
+        For Each s In simbolos
             Dim n = juntos.Count
             If n >= 2 AndAlso juntos(n - 1).EOperador(".") AndAlso juntos(n - 2).Tipo = TipoSimbolo.Nome AndAlso
                (s.Tipo = TipoSimbolo.Nome OrElse s.EOperador("*")) Then
@@ -413,7 +413,7 @@ Public Class TSql
         Dim trecho = lista.GetRange(ini, fim - ini)
         If Not trecho.Any(Function(s) s.EOperador("+")) Then Return False
         Dim operandos = DividirEm(trecho, Function(s) s.EOperador("+"))
-        If Not operandos.Any(Function(o) o.Count > 0 AndAlso TextoOriginal(o)) Then Return False
+        If Not operandos.Any(Function(o) o.Count > 0 AndAlso EhOperandoTexto(o)) Then Return False
         For Each s In trecho
             If s.EOperador("+") Then s.Valor = "||"
         Next
@@ -428,7 +428,7 @@ Public Class TSql
     End Function
 
     ''' <summary>Tells a text operand after its own rewriting (CAST ... AS TEXT, tsql_right, a literal, a text column).</summary>
-    Private Function TextoOriginal(operando As List(Of Simbolo)) As Boolean
+    Private Function EhOperandoTexto(operando As List(Of Simbolo)) As Boolean
         If operando.Count = 2 AndAlso operando(0).E("CAST") AndAlso operando(1).Tipo = TipoSimbolo.Grupo Then
             Return operando(1).Filhos.LastOrDefault?.E("TEXT")
         End If

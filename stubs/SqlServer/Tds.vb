@@ -311,7 +311,7 @@ Public Class LeitorTds
                 Dim escala = Byte1()
                 Dim n = Byte1()
                 If n = 0 Then Return Nothing
-                Return Decimal_(Bytes(n), escala)
+                Return ValorDecimal(Bytes(n), escala)
             Case &H28 ' DATEN
                 Dim n = Byte1()
                 If n = 0 Then Return Nothing
@@ -357,7 +357,7 @@ Public Class LeitorTds
                     Case &H6A, &H6C
                         Byte1()
                         Dim escala = Byte1()
-                        v = Decimal_(Bytes(fim - Pos), escala)
+                        v = ValorDecimal(Bytes(fim - Pos), escala)
                     Case Else
                         Bytes(props)
                         v = Fixo(baseTipo, Bytes(fim - Pos))
@@ -385,7 +385,7 @@ Public Class LeitorTds
         Return b(0) Or (CInt(b(1)) << 8) Or (CInt(b(2)) << 16)
     End Function
 
-    Private Shared Function Decimal_(b As Byte(), escala As Integer) As Decimal
+    Private Shared Function ValorDecimal(b As Byte(), escala As Integer) As Decimal
         Dim magnitude As New BigInteger(b.Skip(1).Concat({CByte(0)}).ToArray)
         Dim d = CDec(magnitude) / CDec(Math.Pow(10, escala))
         Return If(b(0) = 1, d, -d)

@@ -17,24 +17,24 @@ Namespace Stimulsoft.Report
         ''' <summary>
         ''' O caminho do layout passado a Load.
         ''' </summary>
-        Public ReadOnly Property ReportFile As String
+        Private _arquivoLayout As String
 
         ''' <summary>
         ''' As fontes registradas por RegData, pelo nome, na ordem em que vieram.
         ''' </summary>
-        Public ReadOnly Property RegisteredData As New System.Collections.Specialized.OrderedDictionary(StringComparer.OrdinalIgnoreCase)
+        Private ReadOnly _fontes As New System.Collections.Specialized.OrderedDictionary(StringComparer.OrdinalIgnoreCase)
 
         Public ReadOnly Property Dictionary As New StiDictionary
 
         Public Sub Load(path As String)
-            _ReportFile = path
+            _arquivoLayout = path
         End Sub
 
         ''' <summary>
         ''' Registra uma fonte de dados: uma lista de objetos, uma DataTable ou um objeto só.
         ''' </summary>
         Public Sub RegData(name As String, data As Object)
-            RegisteredData(name) = data
+            _fontes(name) = data
         End Sub
 
         ''' <summary>
@@ -49,7 +49,7 @@ Namespace Stimulsoft.Report
         Public Sub Show()
             Dim janela As New Form With {.Text = NomeDoLayout(), .Size = New Size(900, 550), .StartPosition = FormStartPosition.CenterScreen}
             Dim abas As New TabControl With {.Dock = DockStyle.Fill}
-            For Each fonte As DictionaryEntry In RegisteredData
+            For Each fonte As DictionaryEntry In _fontes
                 Dim aba As New TabPage(CStr(fonte.Key))
                 aba.Controls.Add(New DataGridView With {
                     .Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False,
@@ -65,8 +65,8 @@ Namespace Stimulsoft.Report
         ''' aceita "\" e "/".
         ''' </summary>
         Private Function NomeDoLayout() As String
-            If ReportFile Is Nothing Then Return ""
-            Return ReportFile.Split("\"c, "/"c).Last()
+            If _arquivoLayout Is Nothing Then Return ""
+            Return _arquivoLayout.Split("\"c, "/"c).Last()
         End Function
 
         ''' <summary>

@@ -13,6 +13,9 @@ Public Module Ambiente
     Public Const AnoTeste As Integer = 2024
     Public Const MesTeste As Integer = 12
 
+    ''' <summary>The entity's name in the sample database (stubs/SqlServer/Exemplo.sql).</summary>
+    Public Const Entidade As String = "PREFEITURA MUNICIPAL DE VILA NOVA"
+
     ''' <summary>The text of each message (MsgBox) the program showed, in order.</summary>
     Public Mensagens As New List(Of String)
 
@@ -29,6 +32,19 @@ Public Module Ambiente
     Public Sub Clica(controle As Control)
         GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(controle, {EventArgs.Empty})
     End Sub
+
+    ''' <summary>Clicks the mode's menu element as the user does.</summary>
+    Public Sub Menu(elemento As String)
+        GetType(MdiPrincipal).GetMethod(elemento & "_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Inválidos/Inconsistentes/Pendentes/Enviados as the labels show them (in the history tab of modes 3 and 5, its own labels).</summary>
+    Public Function Contadores() As String
+        With Tela
+            If (CadSis.Modo = 3 Or CadSis.Modo = 5) And CadSis.SubModo = 2 Then Return String.Join("/", .lblInvalidosHistorico.Text, .lblInconsistentesHistorico.Text, .lblPendentesHistorico.Text, .lblEnviadoHistorico.Text)
+            Return String.Join("/", .lblInvalidos.Text, .lblInconsistentes.Text, .lblPendentes.Text, .lblEnviados.Text)
+        End With
+    End Function
 
     ''' <summary>
     ''' Saves the settings FrmConfiguracao would save, connects through CadSis.CONECTA_SQL, puts
@@ -76,6 +92,13 @@ Public Module Ambiente
         IO.File.WriteAllLines(arquivo, linhas, System.Text.Encoding.Default)
         Return arquivo
     End Function
+
+    ''' <summary>Chooses a CSV with these lines as OpenFileDialog1 would, with the bar sized to its lines.</summary>
+    Public Sub EscolheCSV(ParamArray linhas() As String)
+        Tela.OpenFileDialog1.FileName = CriaCSV(linhas)
+        Tela.BarraCarregamento.Properties.Maximum = linhas.Length
+        Tela.BarraCarregamento.EditValue = 0
+    End Sub
 
     ''' <summary>
     ''' Closes, from a thread of its own, every modal window the program opens (MsgBox, InputBox,

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Printing: Imprimir and the "Registros Pendentes" label register, in the report window, the firm,
 ''' the title of the last read and its records (all, or the pending ones), with the errors found;
@@ -8,7 +6,6 @@ Imports System.Reflection
 ''' </summary>
 Public Class ImpressaoTests
 
-    Private Const Entidade As String = "PREFEITURA MUNICIPAL DE VILA NOVA"
     Private ReadOnly d1 As String = New Date(2020, 1, 10).ToShortDateString
 
     ''' <summary>Reads mode 1 (Ato Normativo) of the firm as the read button does, from a CSV with these rows.</summary>
@@ -19,8 +16,7 @@ Public Class ImpressaoTests
         CadSis.SubModo = 1
         CadSis.SemCSV = False
         Executa("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,DataPublicacao,DataVigencia) VALUES (1,@firma,10,2020,6,@d,@d), (1,@firma,11,2021,3,@d,@d)", New With {firma, .d = New Date(2020, 1, 10)})
-        Tela.OpenFileDialog1.FileName = Ambiente.CriaCSV({"Município;Entidade;Número;Ano;Tipo de Norma;Data de Publicação;Data de Vigência"}.Concat(linhas).ToArray)
-        Tela.BarraCarregamento.Properties.Maximum = linhas.Length + 1
+        EscolheCSV({"Município;Entidade;Número;Ano;Tipo de Norma;Data de Publicação;Data de Vigência"}.Concat(linhas).ToArray)
         Call New dbPrincipal().AtoNormativo()
     End Sub
 
@@ -32,11 +28,6 @@ Public Class ImpressaoTests
         janela.Close()
         Return fontes
     End Function
-
-    ''' <summary>Clicks the mode's menu element as the user does.</summary>
-    Private Shared Sub Menu(elemento As String)
-        GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
-    End Sub
 
     <Fact>
     Public Sub ImprimeODocumentoDaLeituraEOsPendentes()

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Modes 15, 17, 18, 19 and 23: admissions and selection processes of a firm of their own (150s),
 ''' read from the database by each mode's menu and read button, and the XML written with their
@@ -12,14 +10,10 @@ Public Class Modos15a23Tests
         Ambiente.Prepara()
         CadSis.CodFirma = firma
         CadSis.Mes = mes
-        GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
+        Menu(elemento)
         Clica(Tela.CSVButton)
         Assert.True(CadSis.SemCSV)
     End Sub
-
-    Private Shared Function Contadores() As String
-        Return String.Join("/", Tela.lblInvalidos.Text, Tela.lblInconsistentes.Text, Tela.lblPendentes.Text, Tela.lblEnviados.Text)
-    End Function
 
     ''' <summary>Clicks Gerar XML and returns the file the generator wrote today in its folder ("" when none).</summary>
     Private Shared Function Gera(pasta As String, arquivo As String) As String
@@ -158,9 +152,7 @@ Public Class Modos15a23Tests
             Function() New ConcursoPublicoTemporarioBusiness().LerCSV().Select(Function(x) x.Status),
             Function() New ProcessoSeletivoSimplificadoBusiness().LerCSV().Select(Function(x) x.Status)}
         For Each leitura In leituras
-            Tela.OpenFileDialog1.FileName = CriaCSV("Município;Entidade;Número;Ano;Descrição;Data", "Vila Nova;PREFEITURA;9;2023;CONCURSO;10/02/2023", "Vila Nova;PREFEITURA;9;2023;CONCURSO;")
-            Tela.BarraCarregamento.Properties.Maximum = 3
-            Tela.BarraCarregamento.EditValue = 0
+            EscolheCSV("Município;Entidade;Número;Ano;Descrição;Data", "Vila Nova;PREFEITURA;9;2023;CONCURSO;10/02/2023", "Vila Nova;PREFEITURA;9;2023;CONCURSO;")
             CadSis.Total = 0
             Assert.Equal({3, 1}, leitura())
             Assert.Equal(1, CadSis.Total)

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Modes 1 to 6: a CSV made like the court's and the payroll rows give each record its status and
 ''' the counters on screen (dbPrincipal's readers), and Importar (dbPrincipal.Gravar*) writes the
@@ -11,7 +9,6 @@ Public Class Modos1a6Tests
     Private ReadOnly d1 As String = New Date(2020, 1, 10).ToShortDateString
     Private ReadOnly d2 As String = New Date(2021, 2, 11).ToShortDateString
     Private ReadOnly d3 As String = New Date(2022, 3, 12).ToShortDateString
-    Private Const Entidade As String = "PREFEITURA MUNICIPAL DE VILA NOVA"
 
     Private Sub Prepara(modo As Integer, firma As Integer, Optional subModo As Integer = 1)
         Ambiente.Prepara()
@@ -21,21 +18,6 @@ Public Class Modos1a6Tests
         CadSis.SemCSV = False
         CadSis.Total = 0
     End Sub
-
-    ''' <summary>Chooses the CSV as OpenFileDialog1 would, with the bar sized to its lines.</summary>
-    Private Sub CSV(ParamArray linhas() As String)
-        Tela.OpenFileDialog1.FileName = Ambiente.CriaCSV(linhas)
-        Tela.BarraCarregamento.Properties.Maximum = linhas.Length
-        Tela.BarraCarregamento.EditValue = 0
-    End Sub
-
-    ''' <summary>Inválidos/Inconsistentes/Pendentes/Enviados as the labels show them.</summary>
-    Private Function Contadores() As String
-        With Tela
-            If CadSis.SubModo = 2 Then Return String.Join("/", .lblInvalidosHistorico.Text, .lblInconsistentesHistorico.Text, .lblPendentesHistorico.Text, .lblEnviadoHistorico.Text)
-            Return String.Join("/", .lblInvalidos.Text, .lblInconsistentes.Text, .lblPendentes.Text, .lblEnviados.Text)
-        End With
-    End Function
 
     Private Shared Function Conta(sql As String, Optional parametros As Object = Nothing) As Integer
         Return CInt(Ambiente.Escalar(sql, parametros))
@@ -56,7 +38,7 @@ Public Class Modos1a6Tests
         Prepara(1, 11)
         Executa("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,DataPublicacao,DataVigencia) VALUES (1,11,10,2020,6,@d,@d)", New With {.d = New Date(2020, 1, 10)})
         Executa("INSERT INTO AtosNormativo (CODEMP,CODFIRMA,Numero,Ano,Tipo,DataPublicacao,DataVigencia) VALUES (1,11,11,2021,3,@d,@d)", New With {.d = New Date(2021, 2, 11)})
-        CSV("Atos Normativos;;;;;;", "Município;Entidade;Número;Ano;Tipo de Norma;Data de Publicação;Data de Vigência",
+        EscolheCSV("Atos Normativos;;;;;;", "Município;Entidade;Número;Ano;Tipo de Norma;Data de Publicação;Data de Vigência",
             "Vila Nova;" & Entidade & ";10;2020;Lei;" & d1 & ";" & d1,
             "Vila Nova;" & Entidade & ";12;2022;Decreto;" & d3 & ";" & d3,
             "Vila Nova;" & Entidade & ";13;2022;Portaria;" & d3 & ";")
@@ -81,7 +63,7 @@ Public Class Modos1a6Tests
         Funcionario(12, 1, "ANA", "11122233344")
         Funcionario(12, 2, "BRUNO", "22233344455")
         Executa("UPDATE AFPAI09 SET DTNASC = @d, SEXO = 'M', NACRAIS = 10, INSTRAIS = '9' WHERE CODFIRMA = 12 AND CHAPA = 2", New With {.d = New Date(1990, 5, 1)})
-        CSV("Agentes Públicos;;;;;;;;;", "Município;Entidade;Nome;CPF;PIS;Data de Nascimento;Sexo;Nacionalidade;Escolaridade;Especialidade",
+        EscolheCSV("Agentes Públicos;;;;;;;;;", "Município;Entidade;Nome;CPF;PIS;Data de Nascimento;Sexo;Nacionalidade;Escolaridade;Especialidade",
             "Vila Nova;" & Entidade & ";ANA;111.222.333-44;1;" & d1 & ";Feminino;10;9;",
             "Vila Nova;" & Entidade & ";CARLA;333.444.555-66;2;" & d2 & ";Feminino;10 - Brasileira;9 - Superior;Direito",
             "Vila Nova;" & Entidade & ";DANI;444.555.666-77;3;;Feminino;10;9;")
@@ -100,7 +82,7 @@ Public Class Modos1a6Tests
         Prepara(3, 13)
         CargoFuncao(13, 100, "PROFESSOR", 2, "5100")
         CargoFuncao(13, 101, "MOTORISTA", 2)
-        CSV("Cargos;;;", "Município;Entidade;Código;Nome",
+        EscolheCSV("Cargos;;;", "Município;Entidade;Código;Nome",
             "Vila Nova;" & Entidade & ";5100-Professor;PROFESSOR",
             "Vila Nova;" & Entidade & ";102;VIGIA",
             "Vila Nova;" & Entidade & ";103;")
@@ -117,7 +99,7 @@ Public Class Modos1a6Tests
     Public Sub CargoCadastradoComoFuncaoSoMudaSeConfirmado()
         Prepara(3, 14)
         CargoFuncao(14, 104, "ASSESSOR", 1)
-        CSV("Município;Entidade;Código;Nome", "Vila Nova;" & Entidade & ";104;ASSESSOR")
+        EscolheCSV("Município;Entidade;Código;Nome", "Vila Nova;" & Entidade & ";104;ASSESSOR")
         Dim lista As List(Of Cargo) = New dbPrincipal().Cargos()
         Assert.Equal("0/1/0/0", Contadores())
 
@@ -137,7 +119,7 @@ Public Class Modos1a6Tests
         Prepara(4, 15)
         CargoFuncao(15, 200, "DIRETOR", 1)
         CargoFuncao(15, 201, "CHEFE", 1)
-        CSV("Funções;;;", "Município;Entidade;Código;Nome",
+        EscolheCSV("Funções;;;", "Município;Entidade;Código;Nome",
             "Vila Nova;" & Entidade & ";200;DIRETOR",
             "Vila Nova;" & Entidade & ";202;COORDENADOR",
             "Vila Nova;" & Entidade & ";;SECRETARIO")
@@ -154,7 +136,7 @@ Public Class Modos1a6Tests
     Public Sub FuncaoJaCadastradaNaFolhaParaAImportacao()
         Prepara(4, 16)
         CargoFuncao(16, 203, "ENGENHEIRO", 2)
-        CSV("Município;Entidade;Código;Nome", "Vila Nova;" & Entidade & ";203;ENGENHEIRO")
+        EscolheCSV("Município;Entidade;Código;Nome", "Vila Nova;" & Entidade & ";203;ENGENHEIRO")
         Dim lista As List(Of Funcao) = New dbPrincipal().Funcao()
         Assert.Equal("0/1/0/0", Contadores())
 
@@ -173,7 +155,7 @@ Public Class Modos1a6Tests
         Funcionario(17, 3, "CAIO", "33344455566", funcao:=300)
         Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,17,1,300,1,@d,@d)", New With {.d = New Date(2020, 1, 10)})
         Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO) VALUES (1,17,2,300,1,@d,@d)", New With {.d = New Date(2021, 2, 11)})
-        CSV("Lotação de Agentes Públicos;;;;;;;", "Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função",
+        EscolheCSV("Lotação de Agentes Públicos;;;;;;;", "Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função",
             "Vila Nova;" & Entidade & ";ANA;111.222.333-44;" & d1 & ";" & d1 & ";PROFESSOR;",
             "Vila Nova;" & Entidade & ";CAIO;333.444.555-66;" & d3 & ";" & d3 & ";PROFESSOR;",
             "Vila Nova;" & Entidade & ";DANI;444.555.666-77;" & d3 & ";;PROFESSOR;")
@@ -193,7 +175,7 @@ Public Class Modos1a6Tests
     Public Sub LotacaoSemChapaNaoImporta()
         Prepara(5, 18)
         CargoFuncao(18, 301, "PROFESSOR", 2)
-        CSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função",
+        EscolheCSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função",
             "Vila Nova;" & Entidade & ";EDU;555.666.777-88;" & d1 & ";" & d1 & ";PROFESSOR;")
         Dim lista As List(Of LotacaoAgentePublico) = New dbPrincipal().LerLotacaoAgentePublico()
         Assert.Equal("0/1/0/0", Contadores())
@@ -210,7 +192,7 @@ Public Class Modos1a6Tests
         CargoFuncao(19, 601, "GUARDA", 2)
         Executa("INSERT INTO HistoricoVagas (CODEMP,CODFIRMA,CODFUN,TIPOALTERACAO,ATO,DATA,DATAHISTORICO,VAGAS) VALUES (1,19,600,1,'',@d,@d,5)", New With {.d = New Date(2020, 1, 10)})
         Executa("INSERT INTO HistoricoVagas (CODEMP,CODFIRMA,CODFUN,TIPOALTERACAO,ATO,DATA,DATAHISTORICO,VAGAS) VALUES (1,19,601,1,'',@d,@d,2)", New With {.d = New Date(2021, 2, 11)})
-        CSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
+        EscolheCSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
             "Vila Nova;" & Entidade & ";600;AGENTE;Criação de vaga;5;" & d1 & ";Não;;;",
             "Vila Nova;" & Entidade & ";600;AGENTE;Aumento de vaga;3;" & d3 & ";Sim;10;2022;Lei")
 
@@ -230,7 +212,7 @@ Public Class Modos1a6Tests
         Prepara(3, 25, 2)
         CargoFuncao(25, 602, "AGENTE", 2)
         Executa("INSERT INTO HistoricoVagas (CODEMP,CODFIRMA,CODFUN,TIPOALTERACAO,ATO,DATA,DATAHISTORICO,VAGAS) VALUES (1,25,602,1,'',@d,@d,5)", New With {.d = New Date(2020, 1, 10)})
-        CSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
+        EscolheCSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
             "Vila Nova;" & Entidade & ";602;AGENTE;Criação de vaga;5;" & d1 & ";Não;;;",
             "Vila Nova;" & Entidade & ";602;AGENTE;Aumento de vaga;3;" & d3 & ";Não;;;")
 
@@ -246,7 +228,7 @@ Public Class Modos1a6Tests
     <Fact>
     Public Sub HistoricoDeVagasComDataOuFundamentoVazioLeTodasAsLinhas()
         Prepara(3, 57, 2)
-        CSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
+        EscolheCSV("Município;Entidade;Código do Cargo;Nome do Cargo;Alteração;Quantidade;Data;Fundamento Legal;Ato;Ano;Tipo de Norma",
             "Vila Nova;" & Entidade & ";603;AGENTE;Criação de vaga;5;;Não;;;",
             "Vila Nova;" & Entidade & ";603;AGENTE;Aumento de vaga;3;" & d3 & ";;;;")
 
@@ -265,7 +247,7 @@ Public Class Modos1a6Tests
         Funcionario(20, 3, "CAIO", "33344455566", funcao:=700)
         Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO,DTHISTORICO,SITUACAO) VALUES (1,20,1,700,2,@d,@d,@d,1)", New With {.d = New Date(2020, 1, 10)})
         Executa("INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO,DTHISTORICO,SITUACAO) VALUES (1,20,2,700,2,@d,@d,@d,1)", New With {.d = New Date(2021, 2, 11)})
-        CSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função;Data;Situação",
+        EscolheCSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função;Data;Situação",
             "Vila Nova;" & Entidade & ";ANA;111.222.333-44;" & d1 & ";" & d1 & ";PROFESSOR;;" & d1 & ";Ativo",
             "Vila Nova;" & Entidade & ";CAIO;333.444.555-66;" & d3 & ";" & d3 & ";PROFESSOR;;" & d3 & ";Ativo")
 
@@ -281,7 +263,7 @@ Public Class Modos1a6Tests
     Public Sub HistoricoDeLotacaoComDataVaziaLeTodasAsLinhas()
         Prepara(5, 56, 2)
         Executa("INSERT INTO TbAudesp (CODEMP,CodFirma,Codigo,NomeEntidade,TipoEntidade,CadastroEntidade,GeraFirma,GeraFirmaVerba) VALUES (1,56,6291,@e,1,12345,0,0)", New With {.e = Entidade})
-        CSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função;Data;Situação",
+        EscolheCSV("Município;Entidade;Nome;CPF;Data de Exercício;Data de Lotação;Cargo;Função;Data;Situação",
             "Vila Nova;" & Entidade & ";ANA;111.222.333-44;" & d1 & ";" & d1 & ";PROFESSOR;;;Ativo",
             "Vila Nova;" & Entidade & ";BIA;222.333.444-55;" & d2 & ";" & d2 & ";PROFESSOR;;" & d2 & ";Ativo")
 

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Modes 7 and 9 to 14: payroll rows of a firm of their own (80s) read by each mode's menu and
 ''' read button, shown with their status, and the XML of modes 7, 11, 12 and 14 written with their
@@ -11,16 +9,12 @@ Public Class Modos7a14Tests
     Private Sub Prepara(firma As Integer, elemento As String)
         Ambiente.Prepara()
         CadSis.CodFirma = firma
-        GetType(MdiPrincipal).GetMethod(elemento & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Tela, {Nothing, EventArgs.Empty})
+        Menu(elemento)
         Tela.agruparFirmasCheckBox.Checked = False
     End Sub
 
     Private Shared Function Linhas(Of T)() As List(Of T)
         Return CType(Tela.CSVGridControl.DataSource, List(Of T))
-    End Function
-
-    Private Shared Function Contadores() As String
-        Return String.Join("/", Tela.lblInvalidos.Text, Tela.lblInconsistentes.Text, Tela.lblPendentes.Text, Tela.lblEnviados.Text)
     End Function
 
     ''' <summary>The newest XML file whose name holds parte, under CadSis.CaminhoB.</summary>

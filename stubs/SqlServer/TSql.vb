@@ -33,12 +33,12 @@ Public Class Simbolo
         Me.Valor = valor
     End Sub
 
-    Function E(palavra As String) As Boolean
+    Function Eh(palavra As String) As Boolean
         Return Tipo = TipoSimbolo.Nome AndAlso Not Citado AndAlso Qualificador.Count = 0 AndAlso
             String.Equals(Valor, palavra, StringComparison.OrdinalIgnoreCase)
     End Function
 
-    Function EOperador(op As String) As Boolean
+    Function EhOperador(op As String) As Boolean
         Return Tipo = TipoSimbolo.Operador AndAlso Valor = op
     End Function
 
@@ -206,8 +206,8 @@ Public Class TSql
         Dim juntos As New List(Of Simbolo)
         For Each s In simbolos
             Dim n = juntos.Count
-            If n >= 2 AndAlso juntos(n - 1).EOperador(".") AndAlso juntos(n - 2).Tipo = TipoSimbolo.Nome AndAlso
-               (s.Tipo = TipoSimbolo.Nome OrElse s.EOperador("*")) Then
+            If n >= 2 AndAlso juntos(n - 1).EhOperador(".") AndAlso juntos(n - 2).Tipo = TipoSimbolo.Nome AndAlso
+               (s.Tipo = TipoSimbolo.Nome OrElse s.EhOperador("*")) Then
                 Dim nome = juntos(n - 2)
                 juntos.RemoveAt(n - 1)
                 nome.Qualificador.Add(nome.Valor)
@@ -222,12 +222,12 @@ Public Class TSql
         Dim pilha As New Stack(Of List(Of Simbolo))
         Dim atual As New List(Of Simbolo)
         For Each s In juntos
-            If s.EOperador("(") Then
+            If s.EhOperador("(") Then
                 Dim g As New Simbolo(TipoSimbolo.Grupo, "")
                 atual.Add(g)
                 pilha.Push(atual)
                 atual = g.Filhos
-            ElseIf s.EOperador(")") Then
+            ElseIf s.EhOperador(")") Then
                 If pilha.Count = 0 Then Throw New ErroSql(102, "Incorrect syntax near ')'.")
                 atual = pilha.Pop()
             Else
@@ -242,7 +242,7 @@ Public Class TSql
     Shared Function Escrever(lista As List(Of Simbolo)) As String
         Dim sb As New StringBuilder
         For Each s In lista
-            If sb.Length > 0 AndAlso Not s.EOperador(",") Then sb.Append(" "c)
+            If sb.Length > 0 AndAlso Not s.EhOperador(",") Then sb.Append(" "c)
             Select Case s.Tipo
                 Case TipoSimbolo.Grupo
                     sb.Append("(").Append(Escrever(s.Filhos)).Append(")")
@@ -286,7 +286,7 @@ Public Class TSql
     ''' <summary>Translates one batch into its statements (split at ";").</summary>
     Function Traduzir(lote As String) As List(Of Traducao)
         Dim traducoes As New List(Of Traducao)
-        For Each comando In DividirEm(Analisar(lote), Function(s) s.EOperador(";"))
+        For Each comando In DividirEm(Analisar(lote), Function(s) s.EhOperador(";"))
             If comando.Count > 0 Then traducoes.Add(TraduzirComando(comando))
         Next
         Return traducoes
@@ -297,18 +297,18 @@ Public Class TSql
         aliases = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         RegistrarTabelas(comando)
         Dim primeiro = comando(0)
-        If primeiro.E("SELECT") Then
+        If primeiro.Eh("SELECT") Then
             t.Comando = &HC1
             t.Colunas = ColunasDoSelect(comando)
-        ElseIf primeiro.E("INSERT") Then
+        ElseIf primeiro.Eh("INSERT") Then
             t.Comando = &HC3
-        ElseIf primeiro.E("UPDATE") Then
+        ElseIf primeiro.Eh("UPDATE") Then
             t.Comando = &HC5
-        ElseIf primeiro.E("DELETE") Then
+        ElseIf primeiro.Eh("DELETE") Then
             t.Comando = &HC4
-        ElseIf primeiro.E("CREATE") AndAlso comando.Count > 1 AndAlso comando(1).E("DATABASE") Then
+        ElseIf primeiro.Eh("CREATE") AndAlso comando.Count > 1 AndAlso comando(1).Eh("DATABASE") Then
             t.Ignorar = True
-        ElseIf primeiro.E("CREATE") OrElse primeiro.E("ALTER") OrElse primeiro.E("DROP") Then
+        ElseIf primeiro.Eh("CREATE") OrElse primeiro.Eh("ALTER") OrElse primeiro.Eh("DROP") Then
             t.Ddl = True
             ReescreverDdl(comando)
         End If
@@ -337,21 +337,21 @@ Public Class TSql
                     Dim data = Banco.DataCanonica(s.Valor)
                     If data IsNot Nothing Then s.Valor = data
             End Select
-            If chamada AndAlso s.E("ISNULL") Then
+            If chamada AndAlso s.Eh("ISNULL") Then
                 s.Valor = "ifnull"
-            ElseIf chamada AndAlso s.E("RIGHT") Then
+            ElseIf chamada AndAlso s.Eh("RIGHT") Then
                 s.Valor = "tsql_right"
-            ElseIf chamada AndAlso s.E("DATEDIFF") Then
+            ElseIf chamada AndAlso s.Eh("DATEDIFF") Then
                 s.Valor = "tsql_datediff"
                 Dim unidade = lista(i + 1).Filhos.FirstOrDefault
                 If unidade IsNot Nothing AndAlso unidade.Tipo = TipoSimbolo.Nome Then
                     unidade.Tipo = TipoSimbolo.Texto
                     unidade.Qualificador.Clear()
                 End If
-            ElseIf chamada AndAlso s.E("CONVERT") Then
+            ElseIf chamada AndAlso s.Eh("CONVERT") Then
                 ' CONVERT(type, x [, style]) -> CAST(x AS TEXT|INTEGER|REAL); a text CAST keeps TEXT
                 ' affinity, so comparing it with a number works as in SQL Server.
-                Dim args = DividirEm(lista(i + 1).Filhos, Function(x) x.EOperador(","))
+                Dim args = DividirEm(lista(i + 1).Filhos, Function(x) x.EhOperador(","))
                 Dim tipo = TipoSql.Ler(Escrever(args(0)))
                 Dim alvo = If(tipo Is Nothing, Nothing, If(tipo.EhTexto, "TEXT", If({"int", "bigint", "smallint", "tinyint", "bit"}.Contains(tipo.Nome), "INTEGER", If(tipo.EhNumero, "REAL", Nothing))))
                 Dim corpo = If(args.Count > 1, args(1), New List(Of Simbolo))
@@ -364,7 +364,7 @@ Public Class TSql
                     corpo.Add(New Simbolo(TipoSimbolo.Nome, alvo))
                     lista(i + 1).Filhos = corpo
                 End If
-            ElseIf s.E("TOP") AndAlso i + 1 < lista.Count AndAlso i > 0 AndAlso (lista(i - 1).E("SELECT") OrElse lista(i - 1).E("DISTINCT")) Then
+            ElseIf s.Eh("TOP") AndAlso i + 1 < lista.Count AndAlso i > 0 AndAlso (lista(i - 1).Eh("SELECT") OrElse lista(i - 1).Eh("DISTINCT")) Then
                 ' SELECT TOP n ... -> SELECT ... LIMIT n (at the end of the same query)
                 Dim n = lista(i + 1)
                 If n.Tipo = TipoSimbolo.Grupo Then n = n.Filhos(0)
@@ -390,7 +390,7 @@ Public Class TSql
             Dim fronteira = i = lista.Count
             If Not fronteira Then
                 Dim s = lista(i)
-                If s.E("CASE") Then
+                If s.Eh("CASE") Then
                     i = FimDoCase(lista, i) + 1
                     Continue While
                 End If
@@ -411,11 +411,11 @@ Public Class TSql
 
     Private Function EncadearTexto(lista As List(Of Simbolo), ini As Integer, fim As Integer) As Boolean
         Dim trecho = lista.GetRange(ini, fim - ini)
-        If Not trecho.Any(Function(s) s.EOperador("+")) Then Return False
-        Dim operandos = DividirEm(trecho, Function(s) s.EOperador("+"))
+        If Not trecho.Any(Function(s) s.EhOperador("+")) Then Return False
+        Dim operandos = DividirEm(trecho, Function(s) s.EhOperador("+"))
         If Not operandos.Any(Function(o) o.Count > 0 AndAlso EhOperandoTexto(o)) Then Return False
         For Each s In trecho
-            If s.EOperador("+") Then s.Valor = "||"
+            If s.EhOperador("+") Then s.Valor = "||"
         Next
         trecho.Add(New Simbolo(TipoSimbolo.Nome, "AS"))
         trecho.Add(New Simbolo(TipoSimbolo.Nome, "TEXT"))
@@ -429,10 +429,10 @@ Public Class TSql
 
     ''' <summary>Tells a text operand after its own rewriting (CAST ... AS TEXT, tsql_right, a literal, a text column).</summary>
     Private Function EhOperandoTexto(operando As List(Of Simbolo)) As Boolean
-        If operando.Count = 2 AndAlso operando(0).E("CAST") AndAlso operando(1).Tipo = TipoSimbolo.Grupo Then
-            Return operando(1).Filhos.LastOrDefault?.E("TEXT")
+        If operando.Count = 2 AndAlso operando(0).Eh("CAST") AndAlso operando(1).Tipo = TipoSimbolo.Grupo Then
+            Return operando(1).Filhos.LastOrDefault?.Eh("TEXT")
         End If
-        If operando.Count = 2 AndAlso operando(0).E("tsql_right") Then Return True
+        If operando.Count = 2 AndAlso operando(0).Eh("tsql_right") Then Return True
         Dim tipo = Inferir(operando)
         Return tipo IsNot Nothing AndAlso tipo.EhTexto
     End Function
@@ -440,8 +440,8 @@ Public Class TSql
     Private Shared Function FimDoCase(lista As List(Of Simbolo), ini As Integer) As Integer
         Dim nivel = 0
         For i = ini To lista.Count - 1
-            If lista(i).E("CASE") Then nivel += 1
-            If lista(i).E("END") Then
+            If lista(i).Eh("CASE") Then nivel += 1
+            If lista(i).Eh("END") Then
                 nivel -= 1
                 If nivel = 0 Then Return i
             End If
@@ -455,38 +455,38 @@ Public Class TSql
     ''' spaces ignored) and numeric columns a CHECK that their values convert.
     ''' </summary>
     Private Sub ReescreverDdl(comando As List(Of Simbolo))
-        If comando.Count > 2 AndAlso comando(0).E("CREATE") AndAlso comando(1).E("TABLE") Then
+        If comando.Count > 2 AndAlso comando(0).Eh("CREATE") AndAlso comando(1).Eh("TABLE") Then
             Dim definicao = comando.FirstOrDefault(Function(s) s.Tipo = TipoSimbolo.Grupo)
             If definicao Is Nothing Then Return
-            Dim colunas = DividirEm(definicao.Filhos, Function(s) s.EOperador(","))
+            Dim colunas = DividirEm(definicao.Filhos, Function(s) s.EhOperador(","))
             definicao.Filhos.Clear()
             For Each col In colunas
                 If definicao.Filhos.Count > 0 Then definicao.Filhos.Add(New Simbolo(TipoSimbolo.Operador, ","))
                 definicao.Filhos.AddRange(ReescreverColuna(col))
             Next
-        ElseIf comando.Count > 3 AndAlso comando(0).E("ALTER") AndAlso comando(1).E("TABLE") AndAlso comando(3).E("ADD") Then
+        ElseIf comando.Count > 3 AndAlso comando(0).Eh("ALTER") AndAlso comando(1).Eh("TABLE") AndAlso comando(3).Eh("ADD") Then
             Dim col = ReescreverColuna(comando.GetRange(4, comando.Count - 4))
             comando.RemoveRange(4, comando.Count - 4)
-            If col.Count > 0 AndAlso Not col(0).E("COLUMN") Then comando.Add(New Simbolo(TipoSimbolo.Nome, "COLUMN"))
+            If col.Count > 0 AndAlso Not col(0).Eh("COLUMN") Then comando.Add(New Simbolo(TipoSimbolo.Nome, "COLUMN"))
             comando.AddRange(col)
         End If
     End Sub
 
     Private Shared Function ReescreverColuna(col As List(Of Simbolo)) As List(Of Simbolo)
-        If col.Count < 2 OrElse {"CONSTRAINT", "PRIMARY", "UNIQUE", "FOREIGN", "CHECK"}.Any(Function(p) col(0).E(p)) Then Return col
+        If col.Count < 2 OrElse {"CONSTRAINT", "PRIMARY", "UNIQUE", "FOREIGN", "CHECK"}.Any(Function(p) col(0).Eh(p)) Then Return col
         Dim tipoPos = 1
         Dim fimTipo = tipoPos
         If fimTipo + 1 < col.Count AndAlso col(fimTipo + 1).Tipo = TipoSimbolo.Grupo Then
             fimTipo += 1
             For Each s In col(fimTipo).Filhos
-                If s.E("MAX") Then
+                If s.Eh("MAX") Then
                     s.Tipo = TipoSimbolo.Numero
                     s.Valor = "-1"
                 End If
             Next
         End If
         Dim tipo = TipoSql.Ler(col(tipoPos).Valor)
-        Dim identidade = col.FindIndex(Function(s) s.E("IDENTITY"))
+        Dim identidade = col.FindIndex(Function(s) s.Eh("IDENTITY"))
         If identidade > 0 Then
             col.RemoveAt(identidade)
             If identidade < col.Count AndAlso col(identidade).Tipo = TipoSimbolo.Grupo Then col.RemoveAt(identidade)
@@ -514,13 +514,13 @@ Public Class TSql
             Dim s = lista(i)
             If s.Tipo = TipoSimbolo.Grupo Then
                 RegistrarTabelas(s.Filhos)
-            ElseIf (s.E("FROM") OrElse s.E("JOIN") OrElse s.E("UPDATE") OrElse s.E("INTO")) AndAlso i + 1 < lista.Count AndAlso lista(i + 1).Tipo = TipoSimbolo.Nome Then
+            ElseIf (s.Eh("FROM") OrElse s.Eh("JOIN") OrElse s.Eh("UPDATE") OrElse s.Eh("INTO")) AndAlso i + 1 < lista.Count AndAlso lista(i + 1).Tipo = TipoSimbolo.Nome Then
                 Dim tabela = lista(i + 1).NomeTabela
                 aliases(tabela) = tabela
                 Dim j = i + 2
-                If j < lista.Count AndAlso lista(j).E("AS") Then j += 1
+                If j < lista.Count AndAlso lista(j).Eh("AS") Then j += 1
                 If j < lista.Count AndAlso lista(j).Tipo = TipoSimbolo.Nome AndAlso lista(j).Qualificador.Count = 0 AndAlso
-                   (lista(j).Citado OrElse Not (Fronteiras.Contains(lista(j).Valor) OrElse lista(j).E("WITH") OrElse lista(j).E("SET"))) Then
+                   (lista(j).Citado OrElse Not (Fronteiras.Contains(lista(j).Valor) OrElse lista(j).Eh("WITH") OrElse lista(j).Eh("SET"))) Then
                     aliases(lista(j).Valor) = tabela
                 End If
             End If
@@ -530,16 +530,16 @@ Public Class TSql
     ''' <summary>The columns of the outer SELECT: the alias, or the column name as the query spells it, or "".</summary>
     Private Function ColunasDoSelect(comando As List(Of Simbolo)) As List(Of ColunaSql)
         Dim i = 1
-        If i < comando.Count AndAlso (comando(i).E("DISTINCT") OrElse comando(i).E("ALL")) Then i += 1
-        If i < comando.Count AndAlso comando(i).E("TOP") Then i += 2
-        Dim fim = comando.FindIndex(i, Function(s) s.E("FROM") OrElse s.E("INTO"))
+        If i < comando.Count AndAlso (comando(i).Eh("DISTINCT") OrElse comando(i).Eh("ALL")) Then i += 1
+        If i < comando.Count AndAlso comando(i).Eh("TOP") Then i += 2
+        Dim fim = comando.FindIndex(i, Function(s) s.Eh("FROM") OrElse s.Eh("INTO"))
         If fim < 0 Then fim = comando.Count
         Dim tabelasDoFrom As New List(Of String)
         For j = fim To comando.Count - 2
-            If (comando(j).E("FROM") OrElse comando(j).E("JOIN")) AndAlso comando(j + 1).Tipo = TipoSimbolo.Nome Then tabelasDoFrom.Add(comando(j + 1).NomeTabela)
+            If (comando(j).Eh("FROM") OrElse comando(j).Eh("JOIN")) AndAlso comando(j + 1).Tipo = TipoSimbolo.Nome Then tabelasDoFrom.Add(comando(j + 1).NomeTabela)
         Next
         Dim colunas As New List(Of ColunaSql)
-        For Each item In DividirEm(comando.GetRange(i, fim - i), Function(s) s.EOperador(","))
+        For Each item In DividirEm(comando.GetRange(i, fim - i), Function(s) s.EhOperador(","))
             If item.Count = 0 Then Return Nothing
             Dim ultimo = item(item.Count - 1)
             If item.Count = 1 AndAlso ultimo.Valor = "*" Then
@@ -553,7 +553,7 @@ Public Class TSql
             End If
             Dim nome = ""
             Dim expressao = item
-            If item.Count >= 3 AndAlso item(item.Count - 2).E("AS") AndAlso (ultimo.Tipo = TipoSimbolo.Nome OrElse ultimo.Tipo = TipoSimbolo.Texto) Then
+            If item.Count >= 3 AndAlso item(item.Count - 2).Eh("AS") AndAlso (ultimo.Tipo = TipoSimbolo.Nome OrElse ultimo.Tipo = TipoSimbolo.Texto) Then
                 nome = ultimo.Valor
                 expressao = item.GetRange(0, item.Count - 2)
             ElseIf item.Count >= 2 AndAlso ultimo.Tipo = TipoSimbolo.Nome AndAlso ultimo.Qualificador.Count = 0 AndAlso
@@ -612,19 +612,19 @@ Public Class TSql
 
     Private Function InferirOperando(op As List(Of Simbolo)) As TipoSql
         Dim s = op(0)
-        If s.E("CASE") Then
+        If s.Eh("CASE") Then
             ' The type of the first THEN (or ELSE) value that has one.
             Dim nivel = 0
             Dim ini = -1
             For i = 0 To op.Count - 1
-                If op(i).E("CASE") Then nivel += 1
-                If op(i).E("END") Then nivel -= 1
-                If nivel = 1 AndAlso (op(i).E("THEN") OrElse op(i).E("ELSE")) Then
+                If op(i).Eh("CASE") Then nivel += 1
+                If op(i).Eh("END") Then nivel -= 1
+                If nivel = 1 AndAlso (op(i).Eh("THEN") OrElse op(i).Eh("ELSE")) Then
                     ini = i + 1
-                ElseIf ini >= 0 AndAlso nivel <= 1 AndAlso (op(i).E("WHEN") OrElse op(i).E("ELSE") OrElse op(i).E("END")) Then
+                ElseIf ini >= 0 AndAlso nivel <= 1 AndAlso (op(i).Eh("WHEN") OrElse op(i).Eh("ELSE") OrElse op(i).Eh("END")) Then
                     Dim tipo = Inferir(op.GetRange(ini, i - ini))
                     If tipo IsNot Nothing Then Return tipo
-                    ini = If(op(i).E("ELSE"), i + 1, -1)
+                    ini = If(op(i).Eh("ELSE"), i + 1, -1)
                 End If
             Next
             Return Nothing
@@ -639,7 +639,7 @@ Public Class TSql
                 End If
                 Return New TipoSql("int")
             Case TipoSimbolo.Grupo
-                If s.Filhos.Count > 0 AndAlso s.Filhos(0).E("SELECT") Then
+                If s.Filhos.Count > 0 AndAlso s.Filhos(0).Eh("SELECT") Then
                     Dim cols = ColunasDoSelect(s.Filhos)
                     Return If(cols Is Nothing OrElse cols.Count = 0, Nothing, cols(0).Tipo)
                 End If
@@ -648,14 +648,14 @@ Public Class TSql
                 If op.Count > 1 AndAlso op(1).Tipo = TipoSimbolo.Grupo AndAlso s.Qualificador.Count = 0 Then
                     Return InferirFuncao(s.Valor.ToUpperInvariant, op(1).Filhos)
                 End If
-                If s.E("NULL") Then Return Nothing
+                If s.Eh("NULL") Then Return Nothing
                 Return TipoDaColuna(s)
         End Select
         Return Nothing
     End Function
 
     Private Function InferirFuncao(nome As String, argumentos As List(Of Simbolo)) As TipoSql
-        Dim args = DividirEm(argumentos, Function(x) x.EOperador(","))
+        Dim args = DividirEm(argumentos, Function(x) x.EhOperador(","))
         Select Case nome
             Case "COUNT", "YEAR", "MONTH", "DAY", "DATEDIFF", "TSQL_DATEDIFF", "LEN", "DATEPART", "CHARINDEX"
                 Return New TipoSql("int")
@@ -677,7 +677,7 @@ Public Class TSql
             Case "CONVERT"
                 Return TipoSql.Ler(Escrever(args(0)))
             Case "CAST"
-                Dim posAs = argumentos.FindLastIndex(Function(x) x.E("AS"))
+                Dim posAs = argumentos.FindLastIndex(Function(x) x.Eh("AS"))
                 Return If(posAs < 0, Nothing, TipoSql.Ler(Escrever(argumentos.GetRange(posAs + 1, argumentos.Count - posAs - 1))))
             Case "RIGHT", "TSQL_RIGHT", "LEFT", "SUBSTRING", "LTRIM", "RTRIM", "REPLACE", "UPPER", "LOWER", "STR"
                 Return New TipoSql("nvarchar", tamanho:=4000)

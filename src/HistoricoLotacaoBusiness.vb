@@ -225,7 +225,7 @@ Public Class HistoricoLotacaoBusiness
                         ' Both branches add one, so CadSis.Total counts inconsistent rows. LerCSV
                         ' never resets it, so it keeps accumulating across reads.
                         If Contagem = 0 Then
-                            horitoricoLotacao.Status = 1
+                            horitoricoLotacao.Status = EnumHelper.Status.Inconsistente
                             horitoricoLotacao.StatusDescricao = EnumHelper.Status.Inconsistente.ToString()
                             horitoricoLotacao.Image = My.Resources.cancel_blue
                             If CadSis.Total = 0 Then
@@ -235,7 +235,7 @@ Public Class HistoricoLotacaoBusiness
                             End If
 
                         Else
-                            horitoricoLotacao.Status = 3
+                            horitoricoLotacao.Status = EnumHelper.Status.Enviado
                             horitoricoLotacao.StatusDescricao = EnumHelper.Status.Enviado.ToString()
                             horitoricoLotacao.Image = My.Resources.ok
 
@@ -485,7 +485,7 @@ Public Class HistoricoLotacaoBusiness
                     item.Municipio = CadSis.CodMunicipio
                     item.Entidade = CadSis.NomeEntidade
                     item.CodEntidade = CadSis.CodEntidade
-                    item.Status = 2
+                    item.Status = EnumHelper.Status.Pendente
                     item.StatusDescricao = EnumHelper.Status.Pendente.ToString()
 
                     historicoList.Add(item)
@@ -761,7 +761,7 @@ Public Class HistoricoLotacaoBusiness
                     linha("Descricao") = item.NomeAgente
                     linha("Erro") = Campos
 
-                    item.Status = 0
+                    item.Status = EnumHelper.Status.Invalido
                     item.StatusDescricao = EnumHelper.Status.Invalido.ToString()
 
                     ' Campos is cleared only here, but this branch runs whenever Campos is
@@ -769,7 +769,7 @@ Public Class HistoricoLotacaoBusiness
                     Campos = ""
                     CadSis.dtErro.Rows.Add(linha)
 
-                ElseIf item.Status = 1 Then
+                ElseIf item.Status = EnumHelper.Status.Inconsistente Then
 
                     Dim linha As DataRow = CadSis.dtInconsistentes.NewRow
 

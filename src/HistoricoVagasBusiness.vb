@@ -372,7 +372,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
         MdiPrincipal.HistoricoGridControl.DataSource = historicoVagaList.OrderBy(Function(x) x.Status).ThenBy(Function(x) CInt(x.CodigoCargo)).ToList
         MdiPrincipal.HistoricoGridView.Columns("Image").Caption = " "
         MdiPrincipal.HistoricoGridView.Columns("Image").Width = 25
-        MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowEdit = 0
+        MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowEdit = False
         MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowGroup = DevExpress.Utils.DefaultBoolean.False
         MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowIncrementalSearch = False
         MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowMove = False
@@ -387,85 +387,85 @@ Public Class HistoricoVagasBusiness : Inherits Connection
         MdiPrincipal.HistoricoGridView.Columns("Municipio").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("Municipio").Width = 100
         MdiPrincipal.HistoricoGridView.Columns("Municipio").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("Municipio").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Municipio").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Municipio").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Municipio").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").Width = 100
         MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").Width = 100
         MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").Caption = "Código"
         MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").Width = 100
-        MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").Caption = "Código TCE"
         MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").Width = 100
-        MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("NomeCargo").Caption = "Cargo"
         MdiPrincipal.HistoricoGridView.Columns("NomeCargo").Width = 400
-        MdiPrincipal.HistoricoGridView.Columns("NomeCargo").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("NomeCargo").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("NomeCargo").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("NomeCargo").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Alteracao").Caption = "Alteração"
         MdiPrincipal.HistoricoGridView.Columns("Alteracao").Width = 200
-        MdiPrincipal.HistoricoGridView.Columns("Alteracao").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Alteracao").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Alteracao").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Alteracao").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Quantidade").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("Quantidade").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("Quantidade").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("Quantidade").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Quantidade").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Quantidade").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Quantidade").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Data").Caption = "Data"
         MdiPrincipal.HistoricoGridView.Columns("Data").Width = 200
-        MdiPrincipal.HistoricoGridView.Columns("Data").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Data").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Data").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Data").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Fundamento").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("Fundamento").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("Fundamento").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("Fundamento").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Fundamento").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Fundamento").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Fundamento").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Ato").Caption = "Ato"
         MdiPrincipal.HistoricoGridView.Columns("Ato").Width = 180
-        MdiPrincipal.HistoricoGridView.Columns("Ato").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Ato").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Ato").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Ato").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Ano").Caption = "Ano"
         MdiPrincipal.HistoricoGridView.Columns("Ano").Width = 150
-        MdiPrincipal.HistoricoGridView.Columns("Ano").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Ano").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Ano").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Ano").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("TipoNorma").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("TipoNorma").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("TipoNorma").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("TipoNorma").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("TipoNorma").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("TipoNorma").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("TipoNorma").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Status").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("Status").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("Status").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("Status").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Status").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Status").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Status").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").OptionsColumn.AllowMove = False
 
     End Sub
 

@@ -284,23 +284,23 @@ Public Class HistoricoVagasBusiness : Inherits Connection
             MdiPrincipal.BarraCarregamento.Properties.Maximum = historicoVagas.Count
 
 
-            For Each hcm As HistoricoVaga In historicoVagas
+            For Each historicoVaga As HistoricoVaga In historicoVagas
                 ' Database dates are turned into short date text so they can be compared with the
                 ' file's date text.
-                If Convert.ToString(hcm.Data) <> "" Then
-                    hcm.Data = CDate(hcm.Data).ToShortDateString
+                If Convert.ToString(historicoVaga.Data) <> "" Then
+                    historicoVaga.Data = CDate(historicoVaga.Data).ToShortDateString
                 End If
 
                 'Verifica se o Registro existe para a Entidade POR Codigo do Cargo
                 If CadSis.CodEmp = 15 Then
                     ' For CodEmp 15 the codes are compared as text, so "045" and "45" differ. The
                     ' branch below compares them as integers.
-                    Dim hcmTce = ""
+                    Dim codigo = ""
 
-                    If IsNothing(hcm.CodigoTCE) OrElse hcm.CodigoTCE = "" Then
-                        hcmTce = hcm.CodigoCargo
+                    If IsNothing(historicoVaga.CodigoTCE) OrElse historicoVaga.CodigoTCE = "" Then
+                        codigo = historicoVaga.CodigoCargo
                     Else
-                        hcmTce = hcm.CodigoTCE
+                        codigo = historicoVaga.CodigoTCE
                     End If
 
 
@@ -310,19 +310,19 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     ' culture, e.g. "15/03/2024" under a day-first culture. Unmatched rows are
                     ' added to historicoVagaList, so later database rows with the same key are
                     ' treated as present and added only once.
-                    Dim hcmCnt = historicoVagaList.Where(Function(x) ((x.CodigoCargo = hcmTce And x.NomeEntidade.ToUpper = CadSis.NomeEntidade.ToUpper) And x.Alteracao = hcm.Alteracao And Convert.ToString(x.Data) = Convert.ToString(hcm.Data))).Count
+                    Dim cont = historicoVagaList.Where(Function(x) ((x.CodigoCargo = codigo And x.NomeEntidade.ToUpper = CadSis.NomeEntidade.ToUpper) And x.Alteracao = historicoVaga.Alteracao And Convert.ToString(x.Data) = Convert.ToString(historicoVaga.Data))).Count
 
-                    If hcmCnt = 0 Then
-                        hcm.Image = My.Resources.warning
-                        hcm.Municipio = CadSis.CodMunicipio
-                        hcm.CodigoEntidade = CadSis.CodEntidade
-                        hcm.NomeEntidade = CadSis.NomeEntidade
+                    If cont = 0 Then
+                        historicoVaga.Image = My.Resources.warning
+                        historicoVaga.Municipio = CadSis.CodMunicipio
+                        historicoVaga.CodigoEntidade = CadSis.CodEntidade
+                        historicoVaga.NomeEntidade = CadSis.NomeEntidade
                         ' The database ATO column becomes 1 when it holds any text and 0
                         ' otherwise, matching the "1"/"0" codes set during import.
-                        hcm.Fundamento = IIf(Convert.ToString(hcm.Fundamento) <> "", 1, 0)
-                        hcm.Status = EnumHelper.Status.Pendente
-                        hcm.StatusDescricao = EnumHelper.Status.Pendente.ToString
-                        historicoVagaList.Add(hcm)
+                        historicoVaga.Fundamento = IIf(Convert.ToString(historicoVaga.Fundamento) <> "", 1, 0)
+                        historicoVaga.Status = EnumHelper.Status.Pendente
+                        historicoVaga.StatusDescricao = EnumHelper.Status.Pendente.ToString
+                        historicoVagaList.Add(historicoVaga)
 
                     End If
                 End If
@@ -330,16 +330,16 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                 If CadSis.CodEmp <> 15 Then
                     ' CInt throws on a non-numeric code, which sends LerBase to its Catch and
                     ' returns Nothing.
-                    Dim hcmCnt = historicoVagaList.Where(Function(x) ((CInt(x.CodigoCargo) = CInt(IIf(String.IsNullOrEmpty(hcm.CodigoTCE), hcm.CodigoCargo, hcm.CodigoTCE)) And x.NomeEntidade.ToUpper = CadSis.NomeEntidade.ToUpper) And x.Alteracao = hcm.Alteracao And Convert.ToString(x.Data) = Convert.ToString(hcm.Data))).Count
-                    If hcmCnt = 0 Then
-                        hcm.Image = My.Resources.warning
-                        hcm.Municipio = CadSis.CodMunicipio
-                        hcm.CodigoEntidade = CadSis.CodEntidade
-                        hcm.NomeEntidade = CadSis.NomeEntidade
-                        hcm.Fundamento = IIf(Convert.ToString(hcm.Fundamento) <> "", 1, 0)
-                        hcm.Status = EnumHelper.Status.Pendente
-                        hcm.StatusDescricao = EnumHelper.Status.Pendente.ToString
-                        historicoVagaList.Add(hcm)
+                    Dim cont = historicoVagaList.Where(Function(x) ((CInt(x.CodigoCargo) = CInt(IIf(String.IsNullOrEmpty(historicoVaga.CodigoTCE), historicoVaga.CodigoCargo, historicoVaga.CodigoTCE)) And x.NomeEntidade.ToUpper = CadSis.NomeEntidade.ToUpper) And x.Alteracao = historicoVaga.Alteracao And Convert.ToString(x.Data) = Convert.ToString(historicoVaga.Data))).Count
+                    If cont = 0 Then
+                        historicoVaga.Image = My.Resources.warning
+                        historicoVaga.Municipio = CadSis.CodMunicipio
+                        historicoVaga.CodigoEntidade = CadSis.CodEntidade
+                        historicoVaga.NomeEntidade = CadSis.NomeEntidade
+                        historicoVaga.Fundamento = IIf(Convert.ToString(historicoVaga.Fundamento) <> "", 1, 0)
+                        historicoVaga.Status = EnumHelper.Status.Pendente
+                        historicoVaga.StatusDescricao = EnumHelper.Status.Pendente.ToString
+                        historicoVagaList.Add(historicoVaga)
                     End If
                 End If
 
@@ -504,8 +504,8 @@ Public Class HistoricoVagasBusiness : Inherits Connection
             CadSis.dtErro.Columns.Add("Descricao")
             CadSis.dtErro.Columns.Add("Erro")
 
-            For Each hcm As HistoricoVaga In historicoVagasList
-                Cargo = hcm.Alteracao
+            For Each historicoVaga As HistoricoVaga In historicoVagasList
+                Cargo = historicoVaga.Alteracao
                 If Cargo = "" Then
                     If Erro <> "" Then
                         Erro += ", Tipo de Alteração"
@@ -514,7 +514,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     End If
                 End If
 
-                Quantidade = hcm.Quantidade
+                Quantidade = historicoVaga.Quantidade
                 If Quantidade = "" Then
                     If Erro <> "" Then
                         Erro += ", Quantidade de Vagas"
@@ -523,7 +523,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     End If
                 End If
 
-                Data = hcm.Data
+                Data = historicoVaga.Data
                 If Data = "" Then
                     If Erro <> "" Then
                         Erro += ", Data"
@@ -532,7 +532,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     End If
                 End If
 
-                Fundamento = hcm.Fundamento
+                Fundamento = historicoVaga.Fundamento
                 If Fundamento = "" Then
                     If Erro <> "" Then
                         Erro += ", Fundamento Legal"
@@ -545,7 +545,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     ' TipoNorma only when Modo is also 3.
                     If Fundamento = "1" Then
 
-                        Ato = hcm.Ato
+                        Ato = historicoVaga.Ato
                         If Ato = "" Then
                             If Erro <> "" Then
                                 Erro += ", Ato Normativo"
@@ -554,7 +554,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                             End If
                         End If
 
-                        Ano = hcm.Ano
+                        Ano = historicoVaga.Ano
                         If Ano = "" Then
                             If Erro <> "" Then
                                 Erro += ", Ano do Ato"
@@ -564,7 +564,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                         End If
 
                         If CadSis.Modo = 3 Then
-                            Tipo = hcm.TipoNorma
+                            Tipo = historicoVaga.TipoNorma
                             If Tipo = "" Then
                                 If Erro <> "" Then
                                     Erro += ", Tipo de Norma"
@@ -579,29 +579,29 @@ Public Class HistoricoVagasBusiness : Inherits Connection
 
                 If Erro <> "" Then
                     Dim rowerro As DataRow = CadSis.dtErro.NewRow()
-                    rowerro("Codigo") = hcm.CodigoCargo
-                    rowerro("Descricao") = hcm.NomeCargo
+                    rowerro("Codigo") = historicoVaga.CodigoCargo
+                    rowerro("Descricao") = historicoVaga.NomeCargo
 
                     rowerro("Erro") = Erro
 
-                    hcm.Status = EnumHelper.Status.Invalido
-                    hcm.StatusDescricao = EnumHelper.Status.Invalido.ToString
+                    historicoVaga.Status = EnumHelper.Status.Invalido
+                    historicoVaga.StatusDescricao = EnumHelper.Status.Invalido.ToString
                     ' Erro accumulates across the checks for one row. It must be cleared here, or
                     ' the next row would inherit this row's messages.
                     Erro = ""
                     CadSis.dtErro.Rows.Add(rowerro)
                 Else
-                    If hcm.Status = EnumHelper.Status.Inconsistente Then
+                    If historicoVaga.Status = EnumHelper.Status.Inconsistente Then
                         Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                        rowCrto("Codigo") = hcm.CodigoCargo
-                        rowCrto("Nome") = hcm.NomeCargo
-                        rowCrto("Alteracao") = hcm.Alteracao
-                        rowCrto("Quantidade") = hcm.Quantidade
-                        rowCrto("Data") = hcm.Data
-                        rowCrto("Fundamento") = hcm.Fundamento
-                        rowCrto("Numero") = hcm.Ato
-                        rowCrto("Ano") = hcm.Ano
-                        rowCrto("Tipo") = hcm.TipoNorma
+                        rowCrto("Codigo") = historicoVaga.CodigoCargo
+                        rowCrto("Nome") = historicoVaga.NomeCargo
+                        rowCrto("Alteracao") = historicoVaga.Alteracao
+                        rowCrto("Quantidade") = historicoVaga.Quantidade
+                        rowCrto("Data") = historicoVaga.Data
+                        rowCrto("Fundamento") = historicoVaga.Fundamento
+                        rowCrto("Numero") = historicoVaga.Ato
+                        rowCrto("Ano") = historicoVaga.Ano
+                        rowCrto("Tipo") = historicoVaga.TipoNorma
 
                         CadSis.dtInconsistentes.Rows.Add(rowCrto)
                     End If

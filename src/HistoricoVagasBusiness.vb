@@ -479,8 +479,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
         Try
 
 
-            Dim Codigo As String = ""
-            Dim Cargo As String = ""
+            Dim TipoAlteracao As String = ""
             Dim Quantidade As String = ""
             Dim Data As String = ""
             Dim Fundamento As String = ""
@@ -505,8 +504,8 @@ Public Class HistoricoVagasBusiness : Inherits Connection
             CadSis.dtErro.Columns.Add("Erro")
 
             For Each historicoVaga As HistoricoVaga In historicoVagasList
-                Cargo = historicoVaga.Alteracao
-                If Cargo = "" Then
+                TipoAlteracao = historicoVaga.Alteracao
+                If TipoAlteracao = "" Then
                     If Erro <> "" Then
                         Erro += ", Tipo de Alteração"
                     Else

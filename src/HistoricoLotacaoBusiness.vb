@@ -946,10 +946,10 @@ Public Class HistoricoLotacaoBusiness
             ' This is the same TPREGISTRO that LerCSV and LerBase read. Rows inserted here
             ' therefore count as already sent on the next comparison.
             Dim tipo As Integer = 2
-            Dim Inclusao As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
-            ' Despite its name, DTHistorico holds the current time and fills DTINCLUSAO. The
-            ' entry's own history date is DTHistoricoLotacao.
-            Dim DTHistorico As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
+            Dim DataHora As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
+            ' DTInclusao fills DTINCLUSAO and DataHora the DataHora column, both with the current
+            ' time. The entry's own history date is DTHistoricoLotacao.
+            Dim DTInclusao As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
             ' CDate parses with the current culture. Pending rows carry short dates produced under
             ' that same culture, so they parse back to the same day.
             Dim DTHistoricoLotacao As String = CDate(historicoLotacao.Data).ToString("yyyy/MM/dd HH:mm:ss")
@@ -957,7 +957,7 @@ Public Class HistoricoLotacaoBusiness
             Dim DTLotacao As String = CDate(historicoLotacao.DataLotacao).ToString("yyyy/MM/dd HH:mm:ss")
 
             Execute(banco, "INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,DTINCLUSAO,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO,DTHISTORICO,SITUACAO,Usuario,Maquina,DataHora) " &
-                "VALUES (" & CadSis.CodEmp & "," & CadSis.CodFirma & ",'" & DTHistorico & "',@CHAPA,@CargoFUNCAO," & tipo & ",'" & DTExercicio & "','" & DTLotacao & "','" & DTHistoricoLotacao & "',@SITUACAO,@Usuario, @Maquina, '" & Inclusao & "')",
+                "VALUES (" & CadSis.CodEmp & "," & CadSis.CodFirma & ",'" & DTInclusao & "',@CHAPA,@CargoFUNCAO," & tipo & ",'" & DTExercicio & "','" & DTLotacao & "','" & DTHistoricoLotacao & "',@SITUACAO,@Usuario, @Maquina, '" & DataHora & "')",
                 New With {.CHAPA = historicoLotacao.Chapa, .CargoFUNCAO = historicoLotacao.CargoFuncao, .SITUACAO = historicoLotacao.Situacao,
                           .Usuario = CadSis.USUARIO, .Maquina = Environment.MachineName})
             Return True

@@ -51,8 +51,6 @@ Public Class HistoricoLotacaoBusiness
     Public Function LerCSV() As List(Of HistoricoLotacao)
         Try
 
-            Dim Contador As Integer = 0
-            Dim Limite As Integer = 0
             Dim horitoricoLotacaoList As New List(Of HistoricoLotacao)
             ' One instance is filled per line, and a new one is created only after it is added to
             ' the list. A skipped header line leaves it untouched, and every added row is a
@@ -372,12 +370,10 @@ Public Class HistoricoLotacaoBusiness
     Public Function VerificaAudesp(ByVal NomeEntidade As String) As String
 
         Try
-            Dim maxCod = Query(Of String)(banco, "SELECT COUNT (*) FROM TbAudesp WHERE " &
+            Return Query(Of String)(banco, "SELECT COUNT (*) FROM TbAudesp WHERE " &
                     "CODEMP = @empresa " &
                     "AND CODFIRMA = @firma " &
                     "AND NOMEENTIDADE = @nomeEntidade", New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma, .nomeEntidade = NomeEntidade}).FirstOrDefault
-
-            Return maxCod
         Catch ex As Exception
             Return 1
         End Try
@@ -924,12 +920,10 @@ Public Class HistoricoLotacaoBusiness
     ''' </summary>
     Public Function VerificaChapa(CPF As String)
         Try
-            Dim chapa As String = Query(Of String)(banco, "SELECT CHAPA FROM AFPAI09" &
+            Return Query(Of String)(banco, "SELECT CHAPA FROM AFPAI09" &
                 " WHERE CODEMP = " & CadSis.CodEmp &
                 " AND CODFIRMA = " & CadSis.CodFirma &
                 " AND CPF = @CPF", New With {.CPF = CPF}).SingleOrDefault
-
-            Return chapa
         Catch ex As Exception
             Return Nothing
         End Try

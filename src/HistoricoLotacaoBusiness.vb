@@ -388,11 +388,11 @@ Public Class HistoricoLotacaoBusiness
 
         Try
 
-            Dim codigo As String = VerificaAudesp(CadSis.NomeEntidade)
+            Dim total As String = VerificaAudesp(CadSis.NomeEntidade)
 
             ' Exit Try jumps past End Try without reaching a Return, so the function returns
             ' Nothing, the same result as the error path.
-            If codigo = 0 Then
+            If total = 0 Then
                 MsgBox("Erro ao verificar dados do AUDESP, favor conferir a parametrização!", MsgBoxStyle.Critical)
                 Exit Try
             End If

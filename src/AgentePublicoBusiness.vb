@@ -214,13 +214,13 @@ Public Class AgentePublicoBusiness
                     agente.Status = EnumHelper.Status.Invalido
                     agente.StatusDescricao = EnumHelper.Status.Invalido.ToString
                 ElseIf agente.Status = EnumHelper.Status.Inconsistente Then
-                    Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                    rowCrto("Nome") = agente.Nome
-                    rowCrto("CPF") = agente.CPF
-                    rowCrto("PIS") = agente.PIS
-                    rowCrto("DataNascimento") = agente.DataNascimento
-                    rowCrto("Sexo") = agente.Sexo
-                    CadSis.dtInconsistentes.Rows.Add(rowCrto)
+                    Dim rowInconsistente As DataRow = CadSis.dtInconsistentes.NewRow()
+                    rowInconsistente("Nome") = agente.Nome
+                    rowInconsistente("CPF") = agente.CPF
+                    rowInconsistente("PIS") = agente.PIS
+                    rowInconsistente("DataNascimento") = agente.DataNascimento
+                    rowInconsistente("Sexo") = agente.Sexo
+                    CadSis.dtInconsistentes.Rows.Add(rowInconsistente)
                 End If
             Next
 

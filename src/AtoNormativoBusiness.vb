@@ -202,13 +202,13 @@ Public Class AtoNormativoBusiness
                     ato.Status = EnumHelper.Status.Invalido
                     ato.StatusDescricao = EnumHelper.Status.Invalido.ToString
                 ElseIf ato.Status = EnumHelper.Status.Inconsistente Then
-                    Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                    rowCrto("Numero") = ato.Numero
-                    rowCrto("Ano") = ato.Ano
-                    rowCrto("Tipo") = ato.TipoNorma
-                    rowCrto("DataP") = ato.DataPublicacao
-                    rowCrto("DataV") = ato.DataVigencia
-                    CadSis.dtInconsistentes.Rows.Add(rowCrto)
+                    Dim rowInconsistente As DataRow = CadSis.dtInconsistentes.NewRow()
+                    rowInconsistente("Numero") = ato.Numero
+                    rowInconsistente("Ano") = ato.Ano
+                    rowInconsistente("Tipo") = ato.TipoNorma
+                    rowInconsistente("DataP") = ato.DataPublicacao
+                    rowInconsistente("DataV") = ato.DataVigencia
+                    CadSis.dtInconsistentes.Rows.Add(rowInconsistente)
                 End If
             Next
 

@@ -176,10 +176,10 @@ Public Class CargoBusiness
                     cargo.Status = EnumHelper.Status.Invalido
                     cargo.StatusDescricao = EnumHelper.Status.Invalido.ToString
                 ElseIf cargo.Status = EnumHelper.Status.Inconsistente Then
-                    Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                    rowCrto("Codigo") = cargo.CodigoCargo
-                    rowCrto("Nome") = cargo.NomeCargo
-                    CadSis.dtInconsistentes.Rows.Add(rowCrto)
+                    Dim rowInconsistente As DataRow = CadSis.dtInconsistentes.NewRow()
+                    rowInconsistente("Codigo") = cargo.CodigoCargo
+                    rowInconsistente("Nome") = cargo.NomeCargo
+                    CadSis.dtInconsistentes.Rows.Add(rowInconsistente)
                 End If
             Next
 

@@ -176,10 +176,10 @@ Public Class FuncaoBusiness
                     funcao.Status = EnumHelper.Status.Invalido
                     funcao.StatusDescricao = EnumHelper.Status.Invalido.ToString
                 ElseIf funcao.Status = EnumHelper.Status.Inconsistente Then
-                    Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                    rowCrto("Codigo") = funcao.CodigoFuncao
-                    rowCrto("Nome") = funcao.NomeFuncao
-                    CadSis.dtInconsistentes.Rows.Add(rowCrto)
+                    Dim rowInconsistente As DataRow = CadSis.dtInconsistentes.NewRow()
+                    rowInconsistente("Codigo") = funcao.CodigoFuncao
+                    rowInconsistente("Nome") = funcao.NomeFuncao
+                    CadSis.dtInconsistentes.Rows.Add(rowInconsistente)
                 End If
             Next
 

@@ -591,18 +591,18 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     CadSis.dtErro.Rows.Add(rowerro)
                 Else
                     If historicoVaga.Status = EnumHelper.Status.Inconsistente Then
-                        Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                        rowCrto("Codigo") = historicoVaga.CodigoCargo
-                        rowCrto("Nome") = historicoVaga.NomeCargo
-                        rowCrto("Alteracao") = historicoVaga.Alteracao
-                        rowCrto("Quantidade") = historicoVaga.Quantidade
-                        rowCrto("Data") = historicoVaga.Data
-                        rowCrto("Fundamento") = historicoVaga.Fundamento
-                        rowCrto("Numero") = historicoVaga.Ato
-                        rowCrto("Ano") = historicoVaga.Ano
-                        rowCrto("Tipo") = historicoVaga.TipoNorma
+                        Dim rowInconsistente As DataRow = CadSis.dtInconsistentes.NewRow()
+                        rowInconsistente("Codigo") = historicoVaga.CodigoCargo
+                        rowInconsistente("Nome") = historicoVaga.NomeCargo
+                        rowInconsistente("Alteracao") = historicoVaga.Alteracao
+                        rowInconsistente("Quantidade") = historicoVaga.Quantidade
+                        rowInconsistente("Data") = historicoVaga.Data
+                        rowInconsistente("Fundamento") = historicoVaga.Fundamento
+                        rowInconsistente("Numero") = historicoVaga.Ato
+                        rowInconsistente("Ano") = historicoVaga.Ano
+                        rowInconsistente("Tipo") = historicoVaga.TipoNorma
 
-                        CadSis.dtInconsistentes.Rows.Add(rowCrto)
+                        CadSis.dtInconsistentes.Rows.Add(rowInconsistente)
                     End If
                 End If
 

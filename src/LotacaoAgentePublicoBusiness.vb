@@ -240,13 +240,13 @@ Public Class LotacaoAgentePublicoBusiness
                     item.Status = EnumHelper.Status.Invalido
                     item.StatusDescricao = EnumHelper.Status.Invalido.ToString
                 ElseIf item.Status = EnumHelper.Status.Inconsistente Then
-                    Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                    rowCrto("NomeAgente") = item.NomeAgente
-                    rowCrto("CPF") = item.CPF
-                    rowCrto("DTLOTACAO") = item.DataLotacao
-                    rowCrto("DTEXERCICIO") = item.DataExercicio
-                    rowCrto("CARGO") = item.NomeCargoFuncao
-                    CadSis.dtInconsistentes.Rows.Add(rowCrto)
+                    Dim rowInconsistente As DataRow = CadSis.dtInconsistentes.NewRow()
+                    rowInconsistente("NomeAgente") = item.NomeAgente
+                    rowInconsistente("CPF") = item.CPF
+                    rowInconsistente("DTLOTACAO") = item.DataLotacao
+                    rowInconsistente("DTEXERCICIO") = item.DataExercicio
+                    rowInconsistente("CARGO") = item.NomeCargoFuncao
+                    CadSis.dtInconsistentes.Rows.Add(rowInconsistente)
                 End If
             Next
 

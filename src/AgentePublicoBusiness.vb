@@ -197,12 +197,12 @@ Public Class AgentePublicoBusiness
 
             For Each agente As AgentePublico In agentePublicoList
                 Erro = ""
-                If Convert.ToString(agente.Nome) = "" Then Erro &= ", Nome"
-                If Convert.ToString(agente.CPF) = "" Then Erro &= ", CPF"
+                If agente.Nome = "" Then Erro &= ", Nome"
+                If agente.CPF = "" Then Erro &= ", CPF"
                 If Convert.ToString(agente.DataNascimento) = "" Then Erro &= ", Data de Nascimento"
-                If Convert.ToString(agente.Sexo) = "" Then Erro &= ", Sexo"
-                If Convert.ToString(agente.Nacionalidade) = "" Then Erro &= ", Nacionalidade"
-                If Convert.ToString(agente.Escolaridade) = "" Then Erro &= ", Escolaridade"
+                If agente.Sexo = "" Then Erro &= ", Sexo"
+                If agente.Nacionalidade = "" Then Erro &= ", Nacionalidade"
+                If agente.Escolaridade = "" Then Erro &= ", Escolaridade"
 
                 If Erro <> "" Then
                     Dim rowerro As DataRow = CadSis.dtErro.NewRow()

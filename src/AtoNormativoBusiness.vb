@@ -96,7 +96,7 @@ Public Class AtoNormativoBusiness
                     ato.DataVigencia = CDate(ato.DataVigencia).ToShortDateString
                 End If
 
-                Dim cont As Integer = atoNormativoList.Where(Function(x) Convert.ToString(x.Numero) = Convert.ToString(ato.Numero) And Convert.ToString(x.Ano) = Convert.ToString(ato.Ano) And Convert.ToString(x.TipoNorma) = Convert.ToString(ato.TipoNorma)).Count
+                Dim cont As Integer = atoNormativoList.Where(Function(x) x.Numero = ato.Numero And x.Ano = ato.Ano And x.TipoNorma = ato.TipoNorma).Count
                 If cont = 0 Then
                     ato.Image = My.Resources.warning
                     ato.Municipio = CadSis.CodMunicipio
@@ -186,9 +186,9 @@ Public Class AtoNormativoBusiness
 
             For Each ato As AtoNormativo In atoNormativoList
                 Erro = ""
-                If Convert.ToString(ato.Numero) = "" Then Erro &= ", Número"
-                If Convert.ToString(ato.Ano) = "" Then Erro &= ", Ano"
-                If Convert.ToString(ato.TipoNorma) = "" Then Erro &= ", Tipo de Norma"
+                If ato.Numero = "" Then Erro &= ", Número"
+                If ato.Ano = "" Then Erro &= ", Ano"
+                If ato.TipoNorma = "" Then Erro &= ", Tipo de Norma"
                 If Convert.ToString(ato.DataPublicacao) = "" Then Erro &= ", Data de Publicação"
                 If Convert.ToString(ato.DataVigencia) = "" Then Erro &= ", Data de Vigência"
 

@@ -163,8 +163,8 @@ Public Class CargoBusiness
 
             For Each cargo As Cargo In cargoList
                 Erro = ""
-                If Convert.ToString(cargo.CodigoCargo) = "" Then Erro &= ", Código do Cargo"
-                If Convert.ToString(cargo.NomeCargo) = "" Then Erro &= ", Nome do Cargo"
+                If cargo.CodigoCargo = "" Then Erro &= ", Código do Cargo"
+                If cargo.NomeCargo = "" Then Erro &= ", Nome do Cargo"
 
                 If Erro <> "" Then
                     Dim rowerro As DataRow = CadSis.dtErro.NewRow()

@@ -163,8 +163,8 @@ Public Class FuncaoBusiness
 
             For Each funcao As Funcao In funcaoList
                 Erro = ""
-                If Convert.ToString(funcao.CodigoFuncao) = "" Then Erro &= ", Código da Função"
-                If Convert.ToString(funcao.NomeFuncao) = "" Then Erro &= ", Nome da Função"
+                If funcao.CodigoFuncao = "" Then Erro &= ", Código da Função"
+                If funcao.NomeFuncao = "" Then Erro &= ", Nome da Função"
 
                 If Erro <> "" Then
                     Dim rowerro As DataRow = CadSis.dtErro.NewRow()

@@ -129,7 +129,7 @@ Public Class LotacaoAgentePublicoBusiness
                     item.DataLotacao = CDate(item.DataLotacao).ToShortDateString
                 End If
 
-                Dim cont As Integer = lotacaoList.Where(Function(x) x.CPF = item.CPF And Convert.ToString(x.NomeCargoFuncao).ToUpper.Trim = Convert.ToString(item.NomeCargoFuncao).ToUpper.Trim _
+                Dim cont As Integer = lotacaoList.Where(Function(x) x.CPF = item.CPF And x.NomeCargoFuncao.ToUpper.Trim = item.NomeCargoFuncao.ToUpper.Trim _
                                                         And x.DataExercicio = item.DataExercicio And x.DataLotacao = item.DataLotacao).Count
                 If cont = 0 Then
                     item.Image = My.Resources.warning
@@ -225,10 +225,10 @@ Public Class LotacaoAgentePublicoBusiness
 
             For Each item As LotacaoAgentePublico In lotacaoList
                 Erro = ""
-                If Convert.ToString(item.CPF) = "" Then Erro &= ", CPF"
+                If item.CPF = "" Then Erro &= ", CPF"
                 If Convert.ToString(item.DataExercicio) = "" Then Erro &= ", Data de Exercício"
                 If Convert.ToString(item.DataLotacao) = "" Then Erro &= ", Data de Lotação"
-                If Convert.ToString(item.NomeCargoFuncao) = "" Then Erro &= ", Cargo / Função"
+                If item.NomeCargoFuncao = "" Then Erro &= ", Cargo / Função"
 
                 If Erro <> "" Then
                     Dim rowerro As DataRow = CadSis.dtErro.NewRow()

@@ -23,7 +23,7 @@ Public Class QuadroPessoalBusiness
                 New With {.CodEmp = CadSis.CodEmp, .Ano = CadSis.Ano, .Mes = CadSis.Mes}).ToList
 
             If agruparFirmas Then
-                quadroPessoalList = quadroPessoalList.GroupBy(Function(x) If(Convert.ToString(x.CodigoTCE) = "", Convert.ToString(x.CodigoCargo), x.CodigoTCE)).Select(Function(g) New QuadroPessoal With {
+                quadroPessoalList = quadroPessoalList.GroupBy(Function(x) If(x.CodigoTCE = "", Convert.ToString(x.CodigoCargo), x.CodigoTCE)).Select(Function(g) New QuadroPessoal With {
                     .Firma = g.First.Firma, .CodigoCargo = g.First.CodigoCargo, .CodigoTCE = g.First.CodigoTCE, .NomeCargo = g.First.NomeCargo,
                     .VagasTotal = g.Sum(Function(x) x.VagasTotal), .VagasProvidas = g.Sum(Function(x) x.VagasProvidas)}).ToList
             End If
@@ -127,7 +127,7 @@ Public Class QuadroPessoalBusiness
 
             For Each item As QuadroPessoal In quadroPessoalList
                 Erro = ""
-                If Convert.ToString(item.NomeCargo) = "" Then Erro &= ", Nome do Cargo"
+                If item.NomeCargo = "" Then Erro &= ", Nome do Cargo"
                 If item.VagasTotal = 0 Then Erro &= ", Quantidade de Vagas"
 
                 If Erro <> "" Then

@@ -132,7 +132,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                         End If
                         historicoVaga.CodigoCargo = Convert.ToInt32(historicoVaga.CodigoCargo)
 
-                        Dim TotGeral As Object
+                        Dim TotGeral As Integer
                         'Verifica no Banco se já existe esse registro, através do CodEmp, CodFun, data do histórico e TipoAlteracao
                         If CadSis.Ano < 2025 Then
                             ' The first lookup matches the file code against the internal CodFun.

@@ -197,12 +197,12 @@ Public Class AgentePublicoBusiness
 
             For Each agente As AgentePublico In agentePublicoList
                 Erro = ""
-                If Convert.ToString(agente.Nome) = "" Then Erro &= ", Nome"
-                If Convert.ToString(agente.CPF) = "" Then Erro &= ", CPF"
+                If agente.Nome = "" Then Erro &= ", Nome"
+                If agente.CPF = "" Then Erro &= ", CPF"
                 If Convert.ToString(agente.DataNascimento) = "" Then Erro &= ", Data de Nascimento"
-                If Convert.ToString(agente.Sexo) = "" Then Erro &= ", Sexo"
-                If Convert.ToString(agente.Nacionalidade) = "" Then Erro &= ", Nacionalidade"
-                If Convert.ToString(agente.Escolaridade) = "" Then Erro &= ", Escolaridade"
+                If agente.Sexo = "" Then Erro &= ", Sexo"
+                If agente.Nacionalidade = "" Then Erro &= ", Nacionalidade"
+                If agente.Escolaridade = "" Then Erro &= ", Escolaridade"
 
                 If Erro <> "" Then
                     Dim rowerro As DataRow = CadSis.dtErro.NewRow()
@@ -214,13 +214,13 @@ Public Class AgentePublicoBusiness
                     agente.Status = EnumHelper.Status.Invalido
                     agente.StatusDescricao = EnumHelper.Status.Invalido.ToString
                 ElseIf agente.Status = EnumHelper.Status.Inconsistente Then
-                    Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                    rowCrto("Nome") = agente.Nome
-                    rowCrto("CPF") = agente.CPF
-                    rowCrto("PIS") = agente.PIS
-                    rowCrto("DataNascimento") = agente.DataNascimento
-                    rowCrto("Sexo") = agente.Sexo
-                    CadSis.dtInconsistentes.Rows.Add(rowCrto)
+                    Dim rowInconsistente As DataRow = CadSis.dtInconsistentes.NewRow()
+                    rowInconsistente("Nome") = agente.Nome
+                    rowInconsistente("CPF") = agente.CPF
+                    rowInconsistente("PIS") = agente.PIS
+                    rowInconsistente("DataNascimento") = agente.DataNascimento
+                    rowInconsistente("Sexo") = agente.Sexo
+                    CadSis.dtInconsistentes.Rows.Add(rowInconsistente)
                 End If
             Next
 

@@ -51,8 +51,6 @@ Public Class HistoricoLotacaoBusiness
     Public Function LerCSV() As List(Of HistoricoLotacao)
         Try
 
-            Dim Contador As Integer = 0
-            Dim Limite As Integer = 0
             Dim horitoricoLotacaoList As New List(Of HistoricoLotacao)
             ' One instance is filled per line, and a new one is created only after it is added to
             ' the list. A skipped header line leaves it untouched, and every added row is a
@@ -225,7 +223,7 @@ Public Class HistoricoLotacaoBusiness
                         ' Both branches add one, so CadSis.Total counts inconsistent rows. LerCSV
                         ' never resets it, so it keeps accumulating across reads.
                         If Contagem = 0 Then
-                            horitoricoLotacao.Status = 1
+                            horitoricoLotacao.Status = EnumHelper.Status.Inconsistente
                             horitoricoLotacao.StatusDescricao = EnumHelper.Status.Inconsistente.ToString()
                             horitoricoLotacao.Image = My.Resources.cancel_blue
                             If CadSis.Total = 0 Then
@@ -235,7 +233,7 @@ Public Class HistoricoLotacaoBusiness
                             End If
 
                         Else
-                            horitoricoLotacao.Status = 3
+                            horitoricoLotacao.Status = EnumHelper.Status.Enviado
                             horitoricoLotacao.StatusDescricao = EnumHelper.Status.Enviado.ToString()
                             horitoricoLotacao.Image = My.Resources.ok
 
@@ -372,12 +370,10 @@ Public Class HistoricoLotacaoBusiness
     Public Function VerificaAudesp(ByVal NomeEntidade As String) As String
 
         Try
-            Dim maxCod = Query(Of String)(banco, "SELECT COUNT (*) FROM TbAudesp WHERE " &
+            Return Query(Of String)(banco, "SELECT COUNT (*) FROM TbAudesp WHERE " &
                     "CODEMP = @empresa " &
                     "AND CODFIRMA = @firma " &
                     "AND NOMEENTIDADE = @nomeEntidade", New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma, .nomeEntidade = NomeEntidade}).FirstOrDefault
-
-            Return maxCod
         Catch ex As Exception
             Return 1
         End Try
@@ -392,11 +388,11 @@ Public Class HistoricoLotacaoBusiness
 
         Try
 
-            Dim codigo As String = VerificaAudesp(CadSis.NomeEntidade)
+            Dim total As String = VerificaAudesp(CadSis.NomeEntidade)
 
             ' Exit Try jumps past End Try without reaching a Return, so the function returns
             ' Nothing, the same result as the error path.
-            If codigo = 0 Then
+            If total = 0 Then
                 MsgBox("Erro ao verificar dados do AUDESP, favor conferir a parametrização!", MsgBoxStyle.Critical)
                 Exit Try
             End If
@@ -485,7 +481,7 @@ Public Class HistoricoLotacaoBusiness
                     item.Municipio = CadSis.CodMunicipio
                     item.Entidade = CadSis.NomeEntidade
                     item.CodEntidade = CadSis.CodEntidade
-                    item.Status = 2
+                    item.Status = EnumHelper.Status.Pendente
                     item.StatusDescricao = EnumHelper.Status.Pendente.ToString()
 
                     historicoList.Add(item)
@@ -761,7 +757,7 @@ Public Class HistoricoLotacaoBusiness
                     linha("Descricao") = item.NomeAgente
                     linha("Erro") = Campos
 
-                    item.Status = 0
+                    item.Status = EnumHelper.Status.Invalido
                     item.StatusDescricao = EnumHelper.Status.Invalido.ToString()
 
                     ' Campos is cleared only here, but this branch runs whenever Campos is
@@ -769,7 +765,7 @@ Public Class HistoricoLotacaoBusiness
                     Campos = ""
                     CadSis.dtErro.Rows.Add(linha)
 
-                ElseIf item.Status = 1 Then
+                ElseIf item.Status = EnumHelper.Status.Inconsistente Then
 
                     Dim linha As DataRow = CadSis.dtInconsistentes.NewRow
 
@@ -924,12 +920,10 @@ Public Class HistoricoLotacaoBusiness
     ''' </summary>
     Public Function VerificaChapa(CPF As String)
         Try
-            Dim chapa As String = Query(Of String)(banco, "SELECT CHAPA FROM AFPAI09" &
+            Return Query(Of String)(banco, "SELECT CHAPA FROM AFPAI09" &
                 " WHERE CODEMP = " & CadSis.CodEmp &
                 " AND CODFIRMA = " & CadSis.CodFirma &
                 " AND CPF = @CPF", New With {.CPF = CPF}).SingleOrDefault
-
-            Return chapa
         Catch ex As Exception
             Return Nothing
         End Try
@@ -946,10 +940,10 @@ Public Class HistoricoLotacaoBusiness
             ' This is the same TPREGISTRO that LerCSV and LerBase read. Rows inserted here
             ' therefore count as already sent on the next comparison.
             Dim tipo As Integer = 2
-            Dim Inclusao As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
-            ' Despite its name, DTHistorico holds the current time and fills DTINCLUSAO. The
-            ' entry's own history date is DTHistoricoLotacao.
-            Dim DTHistorico As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
+            Dim DataHora As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
+            ' DTInclusao fills DTINCLUSAO and DataHora the DataHora column, both with the current
+            ' time. The entry's own history date is DTHistoricoLotacao.
+            Dim DTInclusao As String = Now.ToString("yyyy/MM/dd HH:mm:ss")
             ' CDate parses with the current culture. Pending rows carry short dates produced under
             ' that same culture, so they parse back to the same day.
             Dim DTHistoricoLotacao As String = CDate(historicoLotacao.Data).ToString("yyyy/MM/dd HH:mm:ss")
@@ -957,7 +951,7 @@ Public Class HistoricoLotacaoBusiness
             Dim DTLotacao As String = CDate(historicoLotacao.DataLotacao).ToString("yyyy/MM/dd HH:mm:ss")
 
             Execute(banco, "INSERT INTO LOTACAOAGP (CODEMP,CODFIRMA,DTINCLUSAO,CHAPA,FUNCAO,TPREGISTRO,DTEXERCICIO,DTLOTACAO,DTHISTORICO,SITUACAO,Usuario,Maquina,DataHora) " &
-                "VALUES (" & CadSis.CodEmp & "," & CadSis.CodFirma & ",'" & DTHistorico & "',@CHAPA,@CargoFUNCAO," & tipo & ",'" & DTExercicio & "','" & DTLotacao & "','" & DTHistoricoLotacao & "',@SITUACAO,@Usuario, @Maquina, '" & Inclusao & "')",
+                "VALUES (" & CadSis.CodEmp & "," & CadSis.CodFirma & ",'" & DTInclusao & "',@CHAPA,@CargoFUNCAO," & tipo & ",'" & DTExercicio & "','" & DTLotacao & "','" & DTHistoricoLotacao & "',@SITUACAO,@Usuario, @Maquina, '" & DataHora & "')",
                 New With {.CHAPA = historicoLotacao.Chapa, .CargoFUNCAO = historicoLotacao.CargoFuncao, .SITUACAO = historicoLotacao.Situacao,
                           .Usuario = CadSis.USUARIO, .Maquina = Environment.MachineName})
             Return True

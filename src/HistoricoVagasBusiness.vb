@@ -132,7 +132,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                         End If
                         historicoVaga.CodigoCargo = Convert.ToInt32(historicoVaga.CodigoCargo)
 
-                        Dim TotGeral As Object
+                        Dim TotGeral As Integer
                         'Verifica no Banco se já existe esse registro, através do CodEmp, CodFun, data do histórico e TipoAlteracao
                         If CadSis.Ano < 2025 Then
                             ' The first lookup matches the file code against the internal CodFun.
@@ -284,23 +284,23 @@ Public Class HistoricoVagasBusiness : Inherits Connection
             MdiPrincipal.BarraCarregamento.Properties.Maximum = historicoVagas.Count
 
 
-            For Each hcm As HistoricoVaga In historicoVagas
+            For Each historicoVaga As HistoricoVaga In historicoVagas
                 ' Database dates are turned into short date text so they can be compared with the
                 ' file's date text.
-                If Convert.ToString(hcm.Data) <> "" Then
-                    hcm.Data = CDate(hcm.Data).ToShortDateString
+                If Convert.ToString(historicoVaga.Data) <> "" Then
+                    historicoVaga.Data = CDate(historicoVaga.Data).ToShortDateString
                 End If
 
                 'Verifica se o Registro existe para a Entidade POR Codigo do Cargo
                 If CadSis.CodEmp = 15 Then
                     ' For CodEmp 15 the codes are compared as text, so "045" and "45" differ. The
                     ' branch below compares them as integers.
-                    Dim hcmTce = ""
+                    Dim codigo = ""
 
-                    If IsNothing(hcm.CodigoTCE) OrElse hcm.CodigoTCE = "" Then
-                        hcmTce = hcm.CodigoCargo
+                    If IsNothing(historicoVaga.CodigoTCE) OrElse historicoVaga.CodigoTCE = "" Then
+                        codigo = historicoVaga.CodigoCargo
                     Else
-                        hcmTce = hcm.CodigoTCE
+                        codigo = historicoVaga.CodigoTCE
                     End If
 
 
@@ -310,19 +310,19 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     ' culture, e.g. "15/03/2024" under a day-first culture. Unmatched rows are
                     ' added to historicoVagaList, so later database rows with the same key are
                     ' treated as present and added only once.
-                    Dim hcmCnt = historicoVagaList.Where(Function(x) ((x.CodigoCargo = hcmTce And x.NomeEntidade.ToUpper = CadSis.NomeEntidade.ToUpper) And x.Alteracao = hcm.Alteracao And Convert.ToString(x.Data) = Convert.ToString(hcm.Data))).Count
+                    Dim cont = historicoVagaList.Where(Function(x) ((x.CodigoCargo = codigo And x.NomeEntidade.ToUpper = CadSis.NomeEntidade.ToUpper) And x.Alteracao = historicoVaga.Alteracao And Convert.ToString(x.Data) = Convert.ToString(historicoVaga.Data))).Count
 
-                    If hcmCnt = 0 Then
-                        hcm.Image = My.Resources.warning
-                        hcm.Municipio = CadSis.CodMunicipio
-                        hcm.CodigoEntidade = CadSis.CodEntidade
-                        hcm.NomeEntidade = CadSis.NomeEntidade
+                    If cont = 0 Then
+                        historicoVaga.Image = My.Resources.warning
+                        historicoVaga.Municipio = CadSis.CodMunicipio
+                        historicoVaga.CodigoEntidade = CadSis.CodEntidade
+                        historicoVaga.NomeEntidade = CadSis.NomeEntidade
                         ' The database ATO column becomes 1 when it holds any text and 0
                         ' otherwise, matching the "1"/"0" codes set during import.
-                        hcm.Fundamento = IIf(Convert.ToString(hcm.Fundamento) <> "", 1, 0)
-                        hcm.Status = EnumHelper.Status.Pendente
-                        hcm.StatusDescricao = EnumHelper.Status.Pendente.ToString
-                        historicoVagaList.Add(hcm)
+                        historicoVaga.Fundamento = IIf(Convert.ToString(historicoVaga.Fundamento) <> "", 1, 0)
+                        historicoVaga.Status = EnumHelper.Status.Pendente
+                        historicoVaga.StatusDescricao = EnumHelper.Status.Pendente.ToString
+                        historicoVagaList.Add(historicoVaga)
 
                     End If
                 End If
@@ -330,16 +330,16 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                 If CadSis.CodEmp <> 15 Then
                     ' CInt throws on a non-numeric code, which sends LerBase to its Catch and
                     ' returns Nothing.
-                    Dim hcmCnt = historicoVagaList.Where(Function(x) ((CInt(x.CodigoCargo) = CInt(IIf(String.IsNullOrEmpty(hcm.CodigoTCE), hcm.CodigoCargo, hcm.CodigoTCE)) And x.NomeEntidade.ToUpper = CadSis.NomeEntidade.ToUpper) And x.Alteracao = hcm.Alteracao And Convert.ToString(x.Data) = Convert.ToString(hcm.Data))).Count
-                    If hcmCnt = 0 Then
-                        hcm.Image = My.Resources.warning
-                        hcm.Municipio = CadSis.CodMunicipio
-                        hcm.CodigoEntidade = CadSis.CodEntidade
-                        hcm.NomeEntidade = CadSis.NomeEntidade
-                        hcm.Fundamento = IIf(Convert.ToString(hcm.Fundamento) <> "", 1, 0)
-                        hcm.Status = EnumHelper.Status.Pendente
-                        hcm.StatusDescricao = EnumHelper.Status.Pendente.ToString
-                        historicoVagaList.Add(hcm)
+                    Dim cont = historicoVagaList.Where(Function(x) ((CInt(x.CodigoCargo) = CInt(IIf(String.IsNullOrEmpty(historicoVaga.CodigoTCE), historicoVaga.CodigoCargo, historicoVaga.CodigoTCE)) And x.NomeEntidade.ToUpper = CadSis.NomeEntidade.ToUpper) And x.Alteracao = historicoVaga.Alteracao And Convert.ToString(x.Data) = Convert.ToString(historicoVaga.Data))).Count
+                    If cont = 0 Then
+                        historicoVaga.Image = My.Resources.warning
+                        historicoVaga.Municipio = CadSis.CodMunicipio
+                        historicoVaga.CodigoEntidade = CadSis.CodEntidade
+                        historicoVaga.NomeEntidade = CadSis.NomeEntidade
+                        historicoVaga.Fundamento = IIf(Convert.ToString(historicoVaga.Fundamento) <> "", 1, 0)
+                        historicoVaga.Status = EnumHelper.Status.Pendente
+                        historicoVaga.StatusDescricao = EnumHelper.Status.Pendente.ToString
+                        historicoVagaList.Add(historicoVaga)
                     End If
                 End If
 
@@ -372,7 +372,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
         MdiPrincipal.HistoricoGridControl.DataSource = historicoVagaList.OrderBy(Function(x) x.Status).ThenBy(Function(x) CInt(x.CodigoCargo)).ToList
         MdiPrincipal.HistoricoGridView.Columns("Image").Caption = " "
         MdiPrincipal.HistoricoGridView.Columns("Image").Width = 25
-        MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowEdit = 0
+        MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowEdit = False
         MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowGroup = DevExpress.Utils.DefaultBoolean.False
         MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowIncrementalSearch = False
         MdiPrincipal.HistoricoGridView.Columns("Image").OptionsColumn.AllowMove = False
@@ -387,85 +387,85 @@ Public Class HistoricoVagasBusiness : Inherits Connection
         MdiPrincipal.HistoricoGridView.Columns("Municipio").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("Municipio").Width = 100
         MdiPrincipal.HistoricoGridView.Columns("Municipio").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("Municipio").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Municipio").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Municipio").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Municipio").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").Width = 100
         MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("CodigoEntidade").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").Width = 100
         MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("NomeEntidade").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").Caption = "Código"
         MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").Width = 100
-        MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("CodigoCargo").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").Caption = "Código TCE"
         MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").Width = 100
-        MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("CodigoTCE").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("NomeCargo").Caption = "Cargo"
         MdiPrincipal.HistoricoGridView.Columns("NomeCargo").Width = 400
-        MdiPrincipal.HistoricoGridView.Columns("NomeCargo").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("NomeCargo").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("NomeCargo").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("NomeCargo").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Alteracao").Caption = "Alteração"
         MdiPrincipal.HistoricoGridView.Columns("Alteracao").Width = 200
-        MdiPrincipal.HistoricoGridView.Columns("Alteracao").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Alteracao").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Alteracao").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Alteracao").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Quantidade").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("Quantidade").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("Quantidade").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("Quantidade").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Quantidade").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Quantidade").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Quantidade").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Data").Caption = "Data"
         MdiPrincipal.HistoricoGridView.Columns("Data").Width = 200
-        MdiPrincipal.HistoricoGridView.Columns("Data").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Data").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Data").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Data").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Fundamento").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("Fundamento").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("Fundamento").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("Fundamento").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Fundamento").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Fundamento").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Fundamento").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Ato").Caption = "Ato"
         MdiPrincipal.HistoricoGridView.Columns("Ato").Width = 180
-        MdiPrincipal.HistoricoGridView.Columns("Ato").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Ato").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Ato").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Ato").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Ano").Caption = "Ano"
         MdiPrincipal.HistoricoGridView.Columns("Ano").Width = 150
-        MdiPrincipal.HistoricoGridView.Columns("Ano").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Ano").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Ano").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Ano").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("TipoNorma").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("TipoNorma").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("TipoNorma").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("TipoNorma").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("TipoNorma").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("TipoNorma").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("TipoNorma").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("Status").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("Status").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("Status").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("Status").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("Status").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("Status").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("Status").OptionsColumn.AllowMove = False
 
         MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").Caption = ""
         MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").Width = 30
         MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").Visible = False
-        MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").OptionsColumn.AllowEdit = 0
-        MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").OptionsColumn.AllowMove = 0
+        MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").OptionsColumn.AllowEdit = False
+        MdiPrincipal.HistoricoGridView.Columns("StatusDescricao").OptionsColumn.AllowMove = False
 
     End Sub
 
@@ -479,8 +479,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
         Try
 
 
-            Dim Codigo As String = ""
-            Dim Cargo As String = ""
+            Dim TipoAlteracao As String = ""
             Dim Quantidade As String = ""
             Dim Data As String = ""
             Dim Fundamento As String = ""
@@ -504,9 +503,9 @@ Public Class HistoricoVagasBusiness : Inherits Connection
             CadSis.dtErro.Columns.Add("Descricao")
             CadSis.dtErro.Columns.Add("Erro")
 
-            For Each hcm As HistoricoVaga In historicoVagasList
-                Cargo = hcm.Alteracao
-                If Cargo = "" Then
+            For Each historicoVaga As HistoricoVaga In historicoVagasList
+                TipoAlteracao = historicoVaga.Alteracao
+                If TipoAlteracao = "" Then
                     If Erro <> "" Then
                         Erro += ", Tipo de Alteração"
                     Else
@@ -514,7 +513,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     End If
                 End If
 
-                Quantidade = hcm.Quantidade
+                Quantidade = historicoVaga.Quantidade
                 If Quantidade = "" Then
                     If Erro <> "" Then
                         Erro += ", Quantidade de Vagas"
@@ -523,7 +522,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     End If
                 End If
 
-                Data = hcm.Data
+                Data = historicoVaga.Data
                 If Data = "" Then
                     If Erro <> "" Then
                         Erro += ", Data"
@@ -532,7 +531,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     End If
                 End If
 
-                Fundamento = hcm.Fundamento
+                Fundamento = historicoVaga.Fundamento
                 If Fundamento = "" Then
                     If Erro <> "" Then
                         Erro += ", Fundamento Legal"
@@ -545,7 +544,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                     ' TipoNorma only when Modo is also 3.
                     If Fundamento = "1" Then
 
-                        Ato = hcm.Ato
+                        Ato = historicoVaga.Ato
                         If Ato = "" Then
                             If Erro <> "" Then
                                 Erro += ", Ato Normativo"
@@ -554,7 +553,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                             End If
                         End If
 
-                        Ano = hcm.Ano
+                        Ano = historicoVaga.Ano
                         If Ano = "" Then
                             If Erro <> "" Then
                                 Erro += ", Ano do Ato"
@@ -564,7 +563,7 @@ Public Class HistoricoVagasBusiness : Inherits Connection
                         End If
 
                         If CadSis.Modo = 3 Then
-                            Tipo = hcm.TipoNorma
+                            Tipo = historicoVaga.TipoNorma
                             If Tipo = "" Then
                                 If Erro <> "" Then
                                     Erro += ", Tipo de Norma"
@@ -579,31 +578,31 @@ Public Class HistoricoVagasBusiness : Inherits Connection
 
                 If Erro <> "" Then
                     Dim rowerro As DataRow = CadSis.dtErro.NewRow()
-                    rowerro("Codigo") = hcm.CodigoCargo
-                    rowerro("Descricao") = hcm.NomeCargo
+                    rowerro("Codigo") = historicoVaga.CodigoCargo
+                    rowerro("Descricao") = historicoVaga.NomeCargo
 
                     rowerro("Erro") = Erro
 
-                    hcm.Status = EnumHelper.Status.Invalido
-                    hcm.StatusDescricao = EnumHelper.Status.Invalido.ToString
+                    historicoVaga.Status = EnumHelper.Status.Invalido
+                    historicoVaga.StatusDescricao = EnumHelper.Status.Invalido.ToString
                     ' Erro accumulates across the checks for one row. It must be cleared here, or
                     ' the next row would inherit this row's messages.
                     Erro = ""
                     CadSis.dtErro.Rows.Add(rowerro)
                 Else
-                    If hcm.Status = EnumHelper.Status.Inconsistente Then
-                        Dim rowCrto As DataRow = CadSis.dtInconsistentes.NewRow()
-                        rowCrto("Codigo") = hcm.CodigoCargo
-                        rowCrto("Nome") = hcm.NomeCargo
-                        rowCrto("Alteracao") = hcm.Alteracao
-                        rowCrto("Quantidade") = hcm.Quantidade
-                        rowCrto("Data") = hcm.Data
-                        rowCrto("Fundamento") = hcm.Fundamento
-                        rowCrto("Numero") = hcm.Ato
-                        rowCrto("Ano") = hcm.Ano
-                        rowCrto("Tipo") = hcm.TipoNorma
+                    If historicoVaga.Status = EnumHelper.Status.Inconsistente Then
+                        Dim rowInconsistente As DataRow = CadSis.dtInconsistentes.NewRow()
+                        rowInconsistente("Codigo") = historicoVaga.CodigoCargo
+                        rowInconsistente("Nome") = historicoVaga.NomeCargo
+                        rowInconsistente("Alteracao") = historicoVaga.Alteracao
+                        rowInconsistente("Quantidade") = historicoVaga.Quantidade
+                        rowInconsistente("Data") = historicoVaga.Data
+                        rowInconsistente("Fundamento") = historicoVaga.Fundamento
+                        rowInconsistente("Numero") = historicoVaga.Ato
+                        rowInconsistente("Ano") = historicoVaga.Ano
+                        rowInconsistente("Tipo") = historicoVaga.TipoNorma
 
-                        CadSis.dtInconsistentes.Rows.Add(rowCrto)
+                        CadSis.dtInconsistentes.Rows.Add(rowInconsistente)
                     End If
                 End If
 

@@ -506,12 +506,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function CalculoRescisorioDesconto(funcionario As Funcionario)
         Try
-            Dim restultado As Decimal
             Dim descontoRescisorio = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM (Valvendes),0) FROM AFPAI20 A20 INNER JOIN AFPAI03 A3 ON A3.codemp = A20.codemp AND A3.CodFirma = A20.Codfirma AND A3.Ano = A20.Ano AND A3.Mes = A20.mes AND A3.CodVendes = A20.Codvendes WHERE A20.codemp = @CodEmp AND A20.codfirma = @CodFirma AND A20.ano = @Ano AND A20.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A20.CODVENDES >= 500 AND A3.GeraAudesp = 1", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
-            ' restultado starts at 0, so the method returns the sum queried above. The
-            ' intermediate variable adds nothing to the value.
-            restultado += descontoRescisorio
-            Return restultado
+            Return descontoRescisorio
         Catch ex As Exception
             MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
@@ -519,10 +515,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function CalculoDecimoTerceiroDesconto(funcionario As Funcionario)
         Try
-            Dim restultado As Decimal
             Dim decimoTerceiro = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI16 A16 INNER JOIN AFPAI03 A3 ON A3.codemp = A16.codemp AND A3.CodFirma = A16.Codfirma AND A3.Ano = A16.Ano AND A3.Mes = A16.mes AND A3.CodVendes = A16.Codvendes WHERE A16.codemp = @CodEmp AND A16.codfirma = @CodFirma AND A16.ano = @Ano AND A16.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A16.CODVENDES >= 500 AND A3.GeraAudesp = 1", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
-            restultado += decimoTerceiro
-            Return restultado
+            Return decimoTerceiro
         Catch ex As Exception
             MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
@@ -704,12 +698,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function CalculoRescisorioDescontoPensionista(funcionario As Funcionario)
         Try
-            Dim restultado As Decimal
-
             Dim descontoRescisorio = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI20 A20 INNER JOIN AFPAI03 A3 ON A3.codemp = A20.codemp AND A3.CodFirma = A20.Codfirma AND A3.Ano = A20.Ano AND A3.Mes = A20.mes AND A3.CodVendes = A20.Codvendes WHERE A20.codemp = @CodEmp AND A20.codfirma = @CodFirma AND A20.ano = @Ano AND A20.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A20.CODVENDES >= 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
-
-            restultado += descontoRescisorio
-            Return restultado
+            Return descontoRescisorio
         Catch ex As Exception
             MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
@@ -717,10 +707,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function CalculoDecimoTerceiroDescontoPensionista(funcionario As Funcionario)
         Try
-            Dim restultado As Decimal
             Dim decimoTerceiro = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI16 A16 INNER JOIN AFPAI03 A3 ON A3.codemp = A16.codemp AND A3.CodFirma = A16.Codfirma AND A3.Ano = A16.Ano AND A3.Mes = A16.mes AND A3.CodVendes = A16.Codvendes WHERE A16.codemp = @CodEmp AND A16.codfirma = @CodFirma AND A16.ano = @Ano AND A16.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A16.CODVENDES >= 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
-            restultado += decimoTerceiro
-            Return restultado
+            Return decimoTerceiro
         Catch ex As Exception
             MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try

@@ -6,7 +6,6 @@ Imports System.Xml
 ''' CadSis: company, year, month and movement.
 ''' </summary>
 Public Class FolhaSuplementarBusiness : Inherits Connection
-    Dim funcionario As New Funcionario
 
     ''' <summary>
     ''' Rebinds the grid to the list and then sets up columns by field name. Every name used below

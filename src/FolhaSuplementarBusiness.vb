@@ -1459,12 +1459,12 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
                 ' as the schemaLocation. If the file is missing, for example for a year with no
                 ' schema installed, the XML is still kept and only a warning is shown.
                 If File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD") Then
-                    Dim Teste As String = CadSis.LoadValidatedXDocument(filePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD")
+                    Dim erroValidacao As String = CadSis.LoadValidatedXDocument(filePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD")
                     ' An empty string back from LoadValidatedXDocument is treated as success. Any
                     ' other text is shown to the user as the validation messages, and the file
                     ' stays on disk either way.
-                    If Teste <> "" Then
-                        MsgBox(Teste, MsgBoxStyle.Exclamation)
+                    If erroValidacao <> "" Then
+                        MsgBox(erroValidacao, MsgBoxStyle.Exclamation)
                         .lblTexto.Text = "Arquivo XML gerado com erros!"
                     Else
                         MsgBox("Arquivo XML gerado com sucesso!", MsgBoxStyle.Information)

@@ -1035,10 +1035,10 @@ proximo:
                 "AUDESP_PAGAMENTO_FOLHA_ORDINARIA_AGENTE_PUBLICO_" & Ano & "_A.XSD"
 
             If File.Exists(caminhoXSD) Then
-                Dim letorVal As String = CadSis.LoadValidatedXDocument(arquivoXML, caminhoXSD)
+                Dim erroValidacao As String = CadSis.LoadValidatedXDocument(arquivoXML, caminhoXSD)
 
-                If letorVal <> "" Then
-                    MsgBox(letorVal, vbExclamation)
+                If erroValidacao <> "" Then
+                    MsgBox(erroValidacao, vbExclamation)
                     MdiPrincipal.lblTexto.Text = "Arquivo XML gerado com erros!"
                 Else
                     MsgBox("Arquivo XML gerado com sucesso!", vbInformation)

@@ -471,22 +471,22 @@ proximo:
     End Function
 
 
-    Function VerificaVerbas(calculoMensal As Boolean, calculo13 As Boolean, calculoRescisorio As Boolean, funcionario As String, sql As String)
+    Function VerificaVerbas(calculoMensal As Boolean, calculo13 As Boolean, calculoRescisorio As Boolean, chapa As String, codigoFirma As String)
         Try
             Dim verbas As Integer
 
             If calculoMensal = True And calculo13 = True And calculoRescisorio = True Then
                 Dim firma = "AND A3.codFirma = @codFirma"
-                verbas = banco.Query(Of Integer)("SELECT COUNT(*) FROM AFPAI12 A12 FULL JOIN AFPAI20 A20 ON A12.codemp = A20.codemp AND A12.Codfirma = A20.Codfirma AND A12.ano = A20.ano AND A12.mes = A20.mes AND A12.Chapa = A20.Chapa FULL JOIN AFPAI16 A16 ON A12.codemp = A16.codemp AND A12.Codfirma = A16.Codfirma AND A12.ano = A16.ano AND A12.mes = A16.mes AND A12.Chapa = A16.Chapa INNER JOIN AFPAI03 A3 ON A3.codemp = ISNULL( ISNULL(A12.codemp, A16.CODEMP), A20.CODEMP ) AND A3.CodFirma = ISNULL( ISNULL(A12.codfirma, A16.CODFIRMA), A20.CODFIRMA ) AND A3.Ano = ISNULL( ISNULL(A12.ano, A16.ANO), A20.ANO ) AND A3.Mes = ISNULL( ISNULL(A12.mes, A16.MES), A20.MES ) AND A3.CodVendes = ISNULL( ISNULL( A12.CODVENDES, A16.CODVENDES ), A20.CODVENDES ) WHERE A3.codemp = " & CodEmp & firma & " AND A3.ano = " & Ano & " AND A3.mes = " & Mes & " AND ISNULL( ISNULL(A12.CHAPA, A16.CHAPA), A20.CHAPA ) = @chapa AND ISNULL( ISNULL(A12.MOVTO, A16.MOVTO), A20.MOVTO ) = " & Movimento & " AND A3.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault()
+                verbas = banco.Query(Of Integer)("SELECT COUNT(*) FROM AFPAI12 A12 FULL JOIN AFPAI20 A20 ON A12.codemp = A20.codemp AND A12.Codfirma = A20.Codfirma AND A12.ano = A20.ano AND A12.mes = A20.mes AND A12.Chapa = A20.Chapa FULL JOIN AFPAI16 A16 ON A12.codemp = A16.codemp AND A12.Codfirma = A16.Codfirma AND A12.ano = A16.ano AND A12.mes = A16.mes AND A12.Chapa = A16.Chapa INNER JOIN AFPAI03 A3 ON A3.codemp = ISNULL( ISNULL(A12.codemp, A16.CODEMP), A20.CODEMP ) AND A3.CodFirma = ISNULL( ISNULL(A12.codfirma, A16.CODFIRMA), A20.CODFIRMA ) AND A3.Ano = ISNULL( ISNULL(A12.ano, A16.ANO), A20.ANO ) AND A3.Mes = ISNULL( ISNULL(A12.mes, A16.MES), A20.MES ) AND A3.CodVendes = ISNULL( ISNULL( A12.CODVENDES, A16.CODVENDES ), A20.CODVENDES ) WHERE A3.codemp = " & CodEmp & firma & " AND A3.ano = " & Ano & " AND A3.mes = " & Mes & " AND ISNULL( ISNULL(A12.CHAPA, A16.CHAPA), A20.CHAPA ) = @chapa AND ISNULL( ISNULL(A12.MOVTO, A16.MOVTO), A20.MOVTO ) = " & Movimento & " AND A3.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault()
             ElseIf calculoMensal = True And calculo13 = True And calculoRescisorio = False Then
                 Dim firma = "AND A3.codFirma = @codFirma"
-                verbas = banco.Query(Of Integer)("SELECT COUNT (*) FROM AFPAI12 A12 FULL JOIN AFPAI16 A16 ON A12.codemp = A16.codemp AND A12.Codfirma = A16.Codfirma AND A12.ano = A16.ano AND A12.mes = A16.mes AND A12.Chapa = A16.Chapa INNER JOIN AFPAI03 A3 ON A3.codemp = ISNULL(A12.codemp, A16.CODEMP) AND A3.CodFirma = ISNULL(A12.codfirma, A16.CODFIRMA) AND A3.Ano = ISNULL(A12.ano, A16.ANO) AND A3.Mes = ISNULL(A12.mes, A16.MES) AND A3.CodVendes = ISNULL( A12.CODVENDES, A16.CODVENDES ) WHERE A3.codemp = " & CodEmp & firma & " AND A3.ano = " & Ano & " AND A3.mes = " & Mes & " AND ISNULL(A12.CHAPA, A16.CHAPA) = @chapa AND ISNULL(A12.MOVTO, A16.MOVTO) = " & Movimento & " AND A3.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                verbas = banco.Query(Of Integer)("SELECT COUNT (*) FROM AFPAI12 A12 FULL JOIN AFPAI16 A16 ON A12.codemp = A16.codemp AND A12.Codfirma = A16.Codfirma AND A12.ano = A16.ano AND A12.mes = A16.mes AND A12.Chapa = A16.Chapa INNER JOIN AFPAI03 A3 ON A3.codemp = ISNULL(A12.codemp, A16.CODEMP) AND A3.CodFirma = ISNULL(A12.codfirma, A16.CODFIRMA) AND A3.Ano = ISNULL(A12.ano, A16.ANO) AND A3.Mes = ISNULL(A12.mes, A16.MES) AND A3.CodVendes = ISNULL( A12.CODVENDES, A16.CODVENDES ) WHERE A3.codemp = " & CodEmp & firma & " AND A3.ano = " & Ano & " AND A3.mes = " & Mes & " AND ISNULL(A12.CHAPA, A16.CHAPA) = @chapa AND ISNULL(A12.MOVTO, A16.MOVTO) = " & Movimento & " AND A3.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
             ElseIf calculoMensal = True And calculo13 = False And calculoRescisorio = True Then
                 Dim firma = "AND A3.codFirma = @codFirma"
-                verbas = banco.Query(Of Integer)("SELECT COUNT (*) FROM AFPAI12 A12 FULL JOIN AFPAI20 A20 ON A12.codemp = A20.codemp AND A12.Codfirma = A20.Codfirma AND A12.ano = A20.ano AND A12.mes = A20.mes AND A12.Chapa = A20.Chapa INNER JOIN AFPAI03 A3 ON A3.codemp = ISNULL(A12.codemp, A20.CODEMP) AND A3.CodFirma = ISNULL(A12.codfirma, A20.CODFIRMA) AND A3.Ano = ISNULL(A12.ano, A20.ANO) AND A3.Mes = ISNULL(A12.mes, A20.MES) AND A3.CodVendes = ISNULL( A12.CODVENDES, A20.CODVENDES ) WHERE A3.codemp = " & CodEmp & firma & " AND A3.ano = " & Ano & " AND A3.mes = " & Mes & " AND ISNULL(A12.CHAPA, A20.CHAPA) = @chapa AND ISNULL(A12.MOVTO, A20.MOVTO) = " & Movimento & " AND A3.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                verbas = banco.Query(Of Integer)("SELECT COUNT (*) FROM AFPAI12 A12 FULL JOIN AFPAI20 A20 ON A12.codemp = A20.codemp AND A12.Codfirma = A20.Codfirma AND A12.ano = A20.ano AND A12.mes = A20.mes AND A12.Chapa = A20.Chapa INNER JOIN AFPAI03 A3 ON A3.codemp = ISNULL(A12.codemp, A20.CODEMP) AND A3.CodFirma = ISNULL(A12.codfirma, A20.CODFIRMA) AND A3.Ano = ISNULL(A12.ano, A20.ANO) AND A3.Mes = ISNULL(A12.mes, A20.MES) AND A3.CodVendes = ISNULL( A12.CODVENDES, A20.CODVENDES ) WHERE A3.codemp = " & CodEmp & firma & " AND A3.ano = " & Ano & " AND A3.mes = " & Mes & " AND ISNULL(A12.CHAPA, A20.CHAPA) = @chapa AND ISNULL(A12.MOVTO, A20.MOVTO) = " & Movimento & " AND A3.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
             ElseIf calculoMensal = True And calculo13 = False And calculoRescisorio = False Then
                 Dim firma = "AND A.codFirma = @codFirma"
-                verbas = banco.Query(Of Integer)("Select count(*) from AFPAI12 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " AND A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and B.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                verbas = banco.Query(Of Integer)("Select count(*) from AFPAI12 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " AND A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and B.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
             End If
 
             Return verbas
@@ -521,14 +521,14 @@ proximo:
     End Function
 
 
-    Function GetVencimentos(calculoMensal As Boolean, calculo13 As Boolean, calculoRescisorio As Boolean, funcionario As String, sql As String)
+    Function GetVencimentos(calculoMensal As Boolean, calculo13 As Boolean, calculoRescisorio As Boolean, chapa As String, codigoFirma As String)
         Try
 
             Dim vencimento As Decimal? = 0
             If calculoMensal = True Then
                 Dim firma = "AND A.codfirma = @codFirma"
 
-                Dim vencMensal = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI12 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES < 500 and B.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                Dim vencMensal = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI12 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES < 500 and B.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
                 If vencMensal.HasValue Then
                     vencimento = vencimento + vencMensal
                 End If
@@ -537,7 +537,7 @@ proximo:
             If calculo13 = True Then
                 Dim firma = "AND A.codfirma = @codFirma"
 
-                Dim venc13 = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI16 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES < 500 and B.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                Dim venc13 = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI16 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES < 500 and B.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
                 If venc13.HasValue Then
                     vencimento = vencimento + venc13
                 End If
@@ -546,7 +546,7 @@ proximo:
             If calculoRescisorio = True Then
                 Dim firma = "AND A.codfirma = @codFirma"
 
-                Dim vencRes = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI20 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES < 500 and B.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                Dim vencRes = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI20 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES < 500 and B.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
                 If vencRes.HasValue Then
                     vencimento = vencimento + vencRes
                 End If
@@ -559,7 +559,7 @@ proximo:
         End Try
     End Function
 
-    Function GetDescontos(calculoMensal As Boolean, calculo13 As Boolean, calculoRescisorio As Boolean, funcionario As String, sql As String)
+    Function GetDescontos(calculoMensal As Boolean, calculo13 As Boolean, calculoRescisorio As Boolean, chapa As String, codigoFirma As String)
         Try
             Dim desconto = New Decimal?(0)
 
@@ -567,7 +567,7 @@ proximo:
             If calculoMensal = True Then
                 Dim firma = "AND A.codfirma = @codFirma"
 
-                Dim descMensal = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI12 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES >= 500 and B.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                Dim descMensal = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI12 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES >= 500 and B.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
                 If descMensal.HasValue Then
                     desconto = desconto + descMensal
                 End If
@@ -576,7 +576,7 @@ proximo:
             If calculo13 = True Then
                 Dim firma = "AND A.codfirma = @codFirma"
 
-                Dim desc13 = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI16 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES >= 500 and B.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                Dim desc13 = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI16 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES >= 500 and B.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
                 If desc13.HasValue Then
                     desconto = desconto + desc13
                 End If
@@ -585,7 +585,7 @@ proximo:
             If calculoRescisorio = True Then
                 Dim firma = "AND A.codfirma = @codFirma"
 
-                Dim descRes = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI20 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES >= 500 and B.GeraAudesp = 1", New With {.codFirma = sql, .chapa = funcionario}).SingleOrDefault
+                Dim descRes = banco.Query(Of Decimal?)("Select sum(Valvendes) from AFPAI20 A inner join AFPAI03 B on B.codemp = A.codemp and B.CodFirma = A.Codfirma and B.Ano = A.Ano and B.Mes = A.mes and B.CodVendes = A.Codvendes where A.codemp = " & CodEmp & firma & " and A.ano = " & Ano & " and A.mes = " & Mes & " and chapa = @chapa and movto = " & Movimento & " and A.CODVENDES >= 500 and B.GeraAudesp = 1", New With {.codFirma = codigoFirma, .chapa = chapa}).SingleOrDefault
                 If descRes.HasValue Then
                     desconto = desconto + descRes
                 End If

@@ -192,12 +192,12 @@ Public Class PagamentoFolhaOrdinariaBusiness
         Try
             Dim lista As New List(Of PagamentoFolhaOrdinaria)
 
-            Dim enti As String = ""
-            Dim molot As String = ""
+            Dim entidade As String = ""
+            Dim municipio As String = ""
             Dim audesp = New FolhaSuplementarBusiness().VerificaAudesp()
             If audesp IsNot Nothing Then
-                enti = audesp.CadastroEntidade
-                molot = audesp.Codigo
+                entidade = audesp.CadastroEntidade
+                municipio = audesp.Codigo
             End If
 
 
@@ -355,13 +355,13 @@ ajustado:
                     If item.Entidade IsNot Nothing AndAlso item.Entidade <> "" Then
                         pfo.CodigoEntidadeFuncao = item.Entidade
                     Else
-                        pfo.CodigoEntidadeFuncao = CInt(enti)
+                        pfo.CodigoEntidadeFuncao = CInt(entidade)
                     End If
 
                     If item.Municipio IsNot Nothing AndAlso item.Municipio <> "" Then
                         pfo.CodigoMunicipioFuncao = item.Municipio
                     Else
-                        pfo.CodigoMunicipioFuncao = molot
+                        pfo.CodigoMunicipioFuncao = municipio
                     End If
 
 

@@ -204,7 +204,7 @@ Public Class AposentadoPensionistaBusiness
                     aposentado.Image = My.Resources.warning
                     aposentado.CodigoMunicipioFuncao = Convert.ToString(CadSis.CodMunicipio)
                     aposentado.CodigoEntidadeFuncao = Convert.ToString(CadSis.CodEntidade)
-                    aposentado.Status = 2
+                    aposentado.Status = EnumHelper.Status.Pendente
                     aposentadoList.Add(aposentado)
                 End If
 
@@ -242,7 +242,7 @@ Public Class AposentadoPensionistaBusiness
             End If
 
             Dim aposentadoPensionistaParaXML As List(Of AposentadoPensionista) =
-    aposentadoList.Where(Function(x) x.Status = 2).ToList
+    aposentadoList.Where(Function(x) x.Status = EnumHelper.Status.Pendente).ToList
 
             ' An empty pending set means everything loaded was already exported.
             If aposentadoPensionistaParaXML.Count = 0 Then

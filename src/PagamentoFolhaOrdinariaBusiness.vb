@@ -398,7 +398,7 @@ ajustado:
                         pfo.CC = pfo.CC.Replace(" ", "")
                     End If
 
-                    pfo.Status = 2
+                    pfo.Status = EnumHelper.Status.Pendente
                     pfo.StatusDescricao = EnumHelper.Status.Pendente.ToString
 
                     lista.Add(pfo)

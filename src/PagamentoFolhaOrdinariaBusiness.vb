@@ -214,7 +214,7 @@ Public Class PagamentoFolhaOrdinariaBusiness
 
             If fList.Count > 0 Then
                 MdiPrincipal.BarraCarregamento.Properties.Maximum = fList.Count
-                MdiPrincipal.BarraCarregamento.EditValue = CInt(0)
+                MdiPrincipal.BarraCarregamento.EditValue = 0
 
                 For Each item In fList
                     Dim pfo As New PagamentoFolhaOrdinaria
@@ -655,7 +655,7 @@ proximo:
 
             With MdiPrincipal
                 .lblTexto.Text = "Gerando XML do Pagamento da Folha Ordinária..."
-                .BarraCarregamento.EditValue = CInt(0)
+                .BarraCarregamento.EditValue = 0
                 .BarraCarregamento.Properties.Maximum = agentesPublicos.Count + pensionistas.Count
             End With
 

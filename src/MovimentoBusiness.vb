@@ -19,10 +19,10 @@ Public Class MovimentoBusiness
                        "INNER JOIN TipoCalculo T ON T.id = M.idtipocalculo " &
                        "WHERE CodEmp = @Empresa AND codfirma = @Firma AND ano = @Ano AND mes = @Mes " &
                        "ORDER BY M.IdTipoCalculo"
-            Dim resWrite = banco.Query(sql, New With _
+            Dim movimentos = banco.Query(sql, New With _
                                           {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma, _
                                            .ano = CadSis.Ano, .mes = CadSis.Mes}).ToList
-            Return resWrite
+            Return movimentos
         Catch ex As Exception
             ' Any failure is shown and returns Nothing rather than an empty list, so callers must
             ' test for Nothing.

@@ -19,65 +19,65 @@ Public Class ConcessaoBusiness
     ''' </summary>
     Public Function LerBase()
         Try
-            Dim csvList As New List(Of Concessao)
-            Dim csv As New Concessao
+            Dim concessaoList As New List(Of Concessao)
+            Dim concessao As New Concessao
 
             If CadSis.TipoEntidade = 1 Then
                 If MsgBox("Houve reajuste salarial para o cargo político 1 - Prefeito Municipal no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    csv.Cargo = 1
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 1
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 1
-                    csv.Reajuste = False
+                    concessao.Cargo = 1
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
+                concessaoList.Add(concessao)
                 ' A fresh Concessao is created after each Add; reusing the instance would put one
                 ' object in the list several times, with the last answers overwriting the earlier
                 ' ones.
-                csv = New Concessao
+                concessao = New Concessao
                 If MsgBox("Houve reajuste salarial para o cargo político 2 - Vice-Prefeito no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    csv.Cargo = 2
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 2
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 2
-                    csv.Reajuste = False
+                    concessao.Cargo = 2
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
-                csv = New Concessao
+                concessaoList.Add(concessao)
+                concessao = New Concessao
 
                 ' vbDefaultButton2 makes No the default button, so pressing Enter answers No here;
                 ' offices 1, 2, 4 and 5 default to Yes.
                 If MsgBox("Houve reajuste salarial para o cargo político 3 - Secretário Municipal no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + vbDefaultButton2) = MsgBoxResult.Yes Then
-                    csv.Cargo = 3
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 3
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 3
-                    csv.Reajuste = False
+                    concessao.Cargo = 3
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
-                csv = New Concessao
+                concessaoList.Add(concessao)
+                concessao = New Concessao
             End If
 
             If CadSis.TipoEntidade = 2 Then
                 If MsgBox("Houve reajuste salarial para o cargo político 4 - Presidente da Câmara Municipal no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    csv.Cargo = 4
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 4
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 4
-                    csv.Reajuste = False
+                    concessao.Cargo = 4
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
-                csv = New Concessao
+                concessaoList.Add(concessao)
+                concessao = New Concessao
 
                 If MsgBox("Houve reajuste salarial para o cargo político 5 - Vereador no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    csv.Cargo = 5
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 5
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 5
-                    csv.Reajuste = False
+                    concessao.Cargo = 5
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
-                csv = New Concessao
+                concessaoList.Add(concessao)
+                concessao = New Concessao
             End If
 
             If CadSis.TipoEntidade = 3 Then
@@ -90,32 +90,32 @@ Public Class ConcessaoBusiness
                 Select Case tipoCargo
                     Case Is = 6
                         If MsgBox("Houve reajuste salarial para o cargo político 6 - Gestor no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + vbDefaultButton2) = MsgBoxResult.Yes Then
-                            csv.Cargo = 6
-                            csv = HouveReajuste(csv)
+                            concessao.Cargo = 6
+                            concessao = HouveReajuste(concessao)
                         Else
-                            csv.Cargo = 6
-                            csv.Reajuste = False
+                            concessao.Cargo = 6
+                            concessao.Reajuste = False
                         End If
-                        csvList.Add(csv)
-                        csv = New Concessao
+                        concessaoList.Add(concessao)
+                        concessao = New Concessao
 
                     Case Is = 7
                         If MsgBox("Houve reajuste salarial para o cargo político 7 - Dirigente no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + vbDefaultButton2) = MsgBoxResult.Yes Then
-                            csv.Cargo = 7
-                            csv = HouveReajuste(csv)
+                            concessao.Cargo = 7
+                            concessao = HouveReajuste(concessao)
                         Else
-                            csv.Cargo = 7
-                            csv.Reajuste = False
+                            concessao.Cargo = 7
+                            concessao.Reajuste = False
                         End If
-                        csvList.Add(csv)
-                        csv = New Concessao
+                        concessaoList.Add(concessao)
+                        concessao = New Concessao
                 End Select
             End If
 
             ' HouveReajuste gives Nothing for a cancelled prompt, which the grid and ConcessaoXML
             ' cannot take.
-            If csvList.Contains(Nothing) Then Return Nothing
-            Return csvList
+            If concessaoList.Contains(Nothing) Then Return Nothing
+            Return concessaoList
 
         Catch ex As Exception
             Return Nothing
@@ -175,7 +175,7 @@ Public Class ConcessaoBusiness
     ''' </summary>
     Shared Sub ConcessaoXML(ByVal concessaoList As List(Of Concessao))
         Try
-            Dim objCSV As Concessao
+            Dim concessao As Concessao
             Dim sFilePath As String
 
             Dim nomeArquivoFolha As String
@@ -218,32 +218,32 @@ Public Class ConcessaoBusiness
             sb.AppendLine("        <gen:AnoReferencia>" & CadSis.Ano & "</gen:AnoReferencia>")
             sb.AppendLine("    </reaj:Descritor>")
 
-            For Each objCSV In concessaoList
+            For Each concessao In concessaoList
                 ' Adjusted items carry ReajusteConcedido with index, month, amounts and act; the
                 ' others carry only the fixed ReajusteNaoConcedido text.
-                If objCSV.Reajuste = True Then
+                If concessao.Reajuste = True Then
                     sb.AppendLine("    <reaj:ReajusteCargo>")
 
                     ' With GeraFirma = 1 the office code gets the firm code as suffix, for example
                     ' office 3 with CodFirma 12 gives "3-12". The branch without adjustment
                     ' repeats this rule and both must change together.
                     If CadSis.GeraFirma = 1 Then
-                        sb.AppendLine("        <reaj:Cargo>" & objCSV.Cargo & "-" & CadSis.CodFirma & "</reaj:Cargo>")
+                        sb.AppendLine("        <reaj:Cargo>" & concessao.Cargo & "-" & CadSis.CodFirma & "</reaj:Cargo>")
                     Else
-                        sb.AppendLine("        <reaj:Cargo>" & objCSV.Cargo & "</reaj:Cargo>")
+                        sb.AppendLine("        <reaj:Cargo>" & concessao.Cargo & "</reaj:Cargo>")
                     End If
 
                     sb.AppendLine("        <reaj:ReajusteConcedido>")
-                    sb.AppendLine("            <reaj:IndiceConcedido>" & System.Security.SecurityElement.Escape(objCSV.Indice) & "</reaj:IndiceConcedido>")
-                    sb.AppendLine("            <reaj:MesReajuste>" & objCSV.MesAtual & "</reaj:MesReajuste>")
+                    sb.AppendLine("            <reaj:IndiceConcedido>" & System.Security.SecurityElement.Escape(concessao.Indice) & "</reaj:IndiceConcedido>")
+                    sb.AppendLine("            <reaj:MesReajuste>" & concessao.MesAtual & "</reaj:MesReajuste>")
                     ' The XML carries a dot as decimal separator and no thousands separator, hence
                     ' the dots are dropped and the comma replaced. The list keeps the values as
                     ' typed, so generating again formats the same values.
-                    Dim valorAnterior As String = Replace(Replace(dbPrincipal.FormatDecimal(objCSV.ValorAnterior, 2), ".", ""), ",", ".")
+                    Dim valorAnterior As String = Replace(Replace(dbPrincipal.FormatDecimal(concessao.ValorAnterior, 2), ".", ""), ",", ".")
                     sb.AppendLine("            <reaj:ValorAnterior>" & valorAnterior & "</reaj:ValorAnterior>")
-                    Dim valorAtual As String = Replace(Replace(dbPrincipal.FormatDecimal(objCSV.ValorAtual, 2), ".", ""), ",", ".")
+                    Dim valorAtual As String = Replace(Replace(dbPrincipal.FormatDecimal(concessao.ValorAtual, 2), ".", ""), ",", ".")
                     sb.AppendLine("            <reaj:ValorAtual>" & valorAtual & "</reaj:ValorAtual>")
-                    sb.AppendLine("            <reaj:IdentificacaoAto>" & System.Security.SecurityElement.Escape(objCSV.Legislacao) & "</reaj:IdentificacaoAto>")
+                    sb.AppendLine("            <reaj:IdentificacaoAto>" & System.Security.SecurityElement.Escape(concessao.Legislacao) & "</reaj:IdentificacaoAto>")
                     sb.AppendLine("        </reaj:ReajusteConcedido>")
                     sb.AppendLine("    </reaj:ReajusteCargo>")
 
@@ -251,9 +251,9 @@ Public Class ConcessaoBusiness
                     sb.AppendLine("    <reaj:ReajusteCargo>")
 
                     If CadSis.GeraFirma = 1 Then
-                        sb.AppendLine("        <reaj:Cargo>" & objCSV.Cargo & "-" & CadSis.CodFirma & "</reaj:Cargo>")
+                        sb.AppendLine("        <reaj:Cargo>" & concessao.Cargo & "-" & CadSis.CodFirma & "</reaj:Cargo>")
                     Else
-                        sb.AppendLine("        <reaj:Cargo>" & objCSV.Cargo & "</reaj:Cargo>")
+                        sb.AppendLine("        <reaj:Cargo>" & concessao.Cargo & "</reaj:Cargo>")
                     End If
 
                     sb.AppendLine("        <reaj:ReajusteNaoConcedido>Nenhum reajuste concedido</reaj:ReajusteNaoConcedido>")

@@ -187,8 +187,6 @@ Public Class ConcessaoBusiness
             caminho = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\ConcessaoReajusteAgentesPoliticos\" & CadSis.Ano & "\"
             CadSis.VerificaCaminho(caminho)
 
-            Dim mdi As MdiPrincipal = MdiPrincipal
-
             ' FileMode.Create creates or truncates the file and yields its full path. The file
             ' name carries only the day, so a second run on the same day replaces the earlier
             ' file.
@@ -197,8 +195,8 @@ Public Class ConcessaoBusiness
             arquivo.Dispose()
 
             ' The progress bar advances one step per office written.
-            mdi.BarraCarregamento.Properties.Maximum = concessaoList.Count
-            mdi.BarraCarregamento.EditValue = 0
+            MdiPrincipal.BarraCarregamento.Properties.Maximum = concessaoList.Count
+            MdiPrincipal.BarraCarregamento.EditValue = 0
 
             sb.AppendLine("<?xml version=""1.0"" encoding=""ISO-8859-1""?>")
             sb.AppendLine("<reaj:ConcessaoReajusteAgentesPoliticos xmlns:gen=""http://www.tce.sp.gov.br/audesp/xml/generico""")
@@ -260,7 +258,7 @@ Public Class ConcessaoBusiness
                     sb.AppendLine("    </reaj:ReajusteCargo>")
 
                 End If
-                mdi.BarraCarregamento.EditValue += 1
+                MdiPrincipal.BarraCarregamento.EditValue += 1
             Next
             sb.AppendLine("</reaj:ConcessaoReajusteAgentesPoliticos>")
 
@@ -279,19 +277,17 @@ Public Class ConcessaoBusiness
 
                 If msgErro <> "" Then
                     MsgBox(msgErro, MsgBoxStyle.Exclamation)
-                    mdi.lblTexto.Text = "Arquivo XML gerado com erros!"
+                    MdiPrincipal.lblTexto.Text = "Arquivo XML gerado com erros!"
                 Else
                     MsgBox("Arquivo XML gerado com sucesso!", MsgBoxStyle.Information)
-                    mdi.lblTexto.Text = "Arquivo XML gerado com sucesso!"
+                    MdiPrincipal.lblTexto.Text = "Arquivo XML gerado com sucesso!"
                 End If
             Else
                 MsgBox("Não foi possível validar o arquivo XML. O arquivo foi gerado mas 'pode' possuir erros em sua estrutura! Favor verificar o campo 'Caminho XSD Coletor' na tela de Parâmetros Audesp.", MsgBoxStyle.Exclamation)
-                mdi.lblTexto.Text = "Arquivo XML gerado, mas não validado!"
+                MdiPrincipal.lblTexto.Text = "Arquivo XML gerado, mas não validado!"
             End If
 
-            Shell("explorer " & caminho & "", 1)
-
-            mdi = Nothing
+            Shell("explorer " & caminho, AppWinStyle.NormalFocus)
 
         Catch ex As Exception
             MsgBox("Erro ao Gerar XML!", MsgBoxStyle.Critical)

@@ -500,8 +500,8 @@ proximo:
     Function VerificaFuncaoGeraAudesp(funcionario As Funcionario)
         Try
 
-            Dim f = banco.Query("Select GeraAudesp, Descricao, Provimento, TipoCadastro from AFPAI06 where codemp = " & CodEmp & " and codfirma = @codFirma and ano = " & Ano & " and mes = " & Mes & " and Codfun = @codFun", New With {.codFirma = funcionario.CodFirma, .codFun = funcionario.CGFuncao}).FirstOrDefault
-            Return f
+            Dim funcao = banco.Query("Select GeraAudesp, Descricao, Provimento, TipoCadastro from AFPAI06 where codemp = " & CodEmp & " and codfirma = @codFirma and ano = " & Ano & " and mes = " & Mes & " and Codfun = @codFun", New With {.codFirma = funcionario.CodFirma, .codFun = funcionario.CGFuncao}).FirstOrDefault
+            Return funcao
 
         Catch ex As Exception
             Return Nothing

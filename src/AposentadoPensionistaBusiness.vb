@@ -461,7 +461,7 @@ Public Class AposentadoPensionistaBusiness
 
                 ' Only now that the file is written are the rows stamped with today's date in
                 ' AudespPensao; from then on LerBase no longer returns them.
-                Dim atualizaStatus As Boolean = bsnAposentadoPensionista.Update(aposentadoPensionistaParaXML)
+                bsnAposentadoPensionista.Update(aposentadoPensionistaParaXML)
 
                 ' The XSD is looked up in the current user's profile. When it is absent, the file
                 ' is still written but goes unvalidated.

@@ -204,7 +204,7 @@ Public Class AposentadoPensionistaBusiness
                     aposentado.Image = My.Resources.warning
                     aposentado.CodigoMunicipioFuncao = Convert.ToString(CadSis.CodMunicipio)
                     aposentado.CodigoEntidadeFuncao = Convert.ToString(CadSis.CodEntidade)
-                    aposentado.Status = 2
+                    aposentado.Status = EnumHelper.Status.Pendente
                     aposentadoList.Add(aposentado)
                 End If
 
@@ -242,7 +242,7 @@ Public Class AposentadoPensionistaBusiness
             End If
 
             Dim aposentadoPensionistaParaXML As List(Of AposentadoPensionista) =
-    aposentadoList.Where(Function(x) x.Status = 2).ToList
+    aposentadoList.Where(Function(x) x.Status = EnumHelper.Status.Pendente).ToList
 
             ' An empty pending set means everything loaded was already exported.
             If aposentadoPensionistaParaXML.Count = 0 Then
@@ -461,7 +461,7 @@ Public Class AposentadoPensionistaBusiness
 
                 ' Only now that the file is written are the rows stamped with today's date in
                 ' AudespPensao; from then on LerBase no longer returns them.
-                Dim atualizaStatus As Boolean = bsnAposentadoPensionista.Update(aposentadoPensionistaParaXML)
+                bsnAposentadoPensionista.Update(aposentadoPensionistaParaXML)
 
                 ' The XSD is looked up in the current user's profile. When it is absent, the file
                 ' is still written but goes unvalidated.

@@ -19,65 +19,65 @@ Public Class ConcessaoBusiness
     ''' </summary>
     Public Function LerBase()
         Try
-            Dim csvList As New List(Of Concessao)
-            Dim csv As New Concessao
+            Dim concessaoList As New List(Of Concessao)
+            Dim concessao As New Concessao
 
             If CadSis.TipoEntidade = 1 Then
                 If MsgBox("Houve reajuste salarial para o cargo político 1 - Prefeito Municipal no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    csv.Cargo = 1
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 1
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 1
-                    csv.Reajuste = False
+                    concessao.Cargo = 1
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
+                concessaoList.Add(concessao)
                 ' A fresh Concessao is created after each Add; reusing the instance would put one
                 ' object in the list several times, with the last answers overwriting the earlier
                 ' ones.
-                csv = New Concessao
+                concessao = New Concessao
                 If MsgBox("Houve reajuste salarial para o cargo político 2 - Vice-Prefeito no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    csv.Cargo = 2
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 2
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 2
-                    csv.Reajuste = False
+                    concessao.Cargo = 2
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
-                csv = New Concessao
+                concessaoList.Add(concessao)
+                concessao = New Concessao
 
                 ' vbDefaultButton2 makes No the default button, so pressing Enter answers No here;
                 ' offices 1, 2, 4 and 5 default to Yes.
                 If MsgBox("Houve reajuste salarial para o cargo político 3 - Secretário Municipal no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + vbDefaultButton2) = MsgBoxResult.Yes Then
-                    csv.Cargo = 3
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 3
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 3
-                    csv.Reajuste = False
+                    concessao.Cargo = 3
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
-                csv = New Concessao
+                concessaoList.Add(concessao)
+                concessao = New Concessao
             End If
 
             If CadSis.TipoEntidade = 2 Then
                 If MsgBox("Houve reajuste salarial para o cargo político 4 - Presidente da Câmara Municipal no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    csv.Cargo = 4
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 4
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 4
-                    csv.Reajuste = False
+                    concessao.Cargo = 4
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
-                csv = New Concessao
+                concessaoList.Add(concessao)
+                concessao = New Concessao
 
                 If MsgBox("Houve reajuste salarial para o cargo político 5 - Vereador no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
-                    csv.Cargo = 5
-                    csv = HouveReajuste(csv)
+                    concessao.Cargo = 5
+                    concessao = HouveReajuste(concessao)
                 Else
-                    csv.Cargo = 5
-                    csv.Reajuste = False
+                    concessao.Cargo = 5
+                    concessao.Reajuste = False
                 End If
-                csvList.Add(csv)
-                csv = New Concessao
+                concessaoList.Add(concessao)
+                concessao = New Concessao
             End If
 
             If CadSis.TipoEntidade = 3 Then
@@ -90,32 +90,32 @@ Public Class ConcessaoBusiness
                 Select Case tipoCargo
                     Case Is = 6
                         If MsgBox("Houve reajuste salarial para o cargo político 6 - Gestor no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + vbDefaultButton2) = MsgBoxResult.Yes Then
-                            csv.Cargo = 6
-                            csv = HouveReajuste(csv)
+                            concessao.Cargo = 6
+                            concessao = HouveReajuste(concessao)
                         Else
-                            csv.Cargo = 6
-                            csv.Reajuste = False
+                            concessao.Cargo = 6
+                            concessao.Reajuste = False
                         End If
-                        csvList.Add(csv)
-                        csv = New Concessao
+                        concessaoList.Add(concessao)
+                        concessao = New Concessao
 
                     Case Is = 7
                         If MsgBox("Houve reajuste salarial para o cargo político 7 - Dirigente no exercício de " & CadSis.Ano & "?", MsgBoxStyle.YesNo + MsgBoxStyle.Question + vbDefaultButton2) = MsgBoxResult.Yes Then
-                            csv.Cargo = 7
-                            csv = HouveReajuste(csv)
+                            concessao.Cargo = 7
+                            concessao = HouveReajuste(concessao)
                         Else
-                            csv.Cargo = 7
-                            csv.Reajuste = False
+                            concessao.Cargo = 7
+                            concessao.Reajuste = False
                         End If
-                        csvList.Add(csv)
-                        csv = New Concessao
+                        concessaoList.Add(concessao)
+                        concessao = New Concessao
                 End Select
             End If
 
             ' HouveReajuste gives Nothing for a cancelled prompt, which the grid and ConcessaoXML
             ' cannot take.
-            If csvList.Contains(Nothing) Then Return Nothing
-            Return csvList
+            If concessaoList.Contains(Nothing) Then Return Nothing
+            Return concessaoList
 
         Catch ex As Exception
             Return Nothing
@@ -175,7 +175,7 @@ Public Class ConcessaoBusiness
     ''' </summary>
     Shared Sub ConcessaoXML(ByVal concessaoList As List(Of Concessao))
         Try
-            Dim objCSV As Concessao
+            Dim concessao As Concessao
             Dim sFilePath As String
 
             Dim nomeArquivoFolha As String
@@ -187,8 +187,6 @@ Public Class ConcessaoBusiness
             caminho = CadSis.CaminhoB & "\Audesp\" & CadSis.NomeEntidade & "\ConcessaoReajusteAgentesPoliticos\" & CadSis.Ano & "\"
             CadSis.VerificaCaminho(caminho)
 
-            Dim mdi As MdiPrincipal = MdiPrincipal
-
             ' FileMode.Create creates or truncates the file and yields its full path. The file
             ' name carries only the day, so a second run on the same day replaces the earlier
             ' file.
@@ -197,8 +195,8 @@ Public Class ConcessaoBusiness
             arquivo.Dispose()
 
             ' The progress bar advances one step per office written.
-            mdi.BarraCarregamento.Properties.Maximum = concessaoList.Count
-            mdi.BarraCarregamento.EditValue = 0
+            MdiPrincipal.BarraCarregamento.Properties.Maximum = concessaoList.Count
+            MdiPrincipal.BarraCarregamento.EditValue = 0
 
             sb.AppendLine("<?xml version=""1.0"" encoding=""ISO-8859-1""?>")
             sb.AppendLine("<reaj:ConcessaoReajusteAgentesPoliticos xmlns:gen=""http://www.tce.sp.gov.br/audesp/xml/generico""")
@@ -218,32 +216,32 @@ Public Class ConcessaoBusiness
             sb.AppendLine("        <gen:AnoReferencia>" & CadSis.Ano & "</gen:AnoReferencia>")
             sb.AppendLine("    </reaj:Descritor>")
 
-            For Each objCSV In concessaoList
+            For Each concessao In concessaoList
                 ' Adjusted items carry ReajusteConcedido with index, month, amounts and act; the
                 ' others carry only the fixed ReajusteNaoConcedido text.
-                If objCSV.Reajuste = True Then
+                If concessao.Reajuste = True Then
                     sb.AppendLine("    <reaj:ReajusteCargo>")
 
                     ' With GeraFirma = 1 the office code gets the firm code as suffix, for example
                     ' office 3 with CodFirma 12 gives "3-12". The branch without adjustment
                     ' repeats this rule and both must change together.
                     If CadSis.GeraFirma = 1 Then
-                        sb.AppendLine("        <reaj:Cargo>" & objCSV.Cargo & "-" & CadSis.CodFirma & "</reaj:Cargo>")
+                        sb.AppendLine("        <reaj:Cargo>" & concessao.Cargo & "-" & CadSis.CodFirma & "</reaj:Cargo>")
                     Else
-                        sb.AppendLine("        <reaj:Cargo>" & objCSV.Cargo & "</reaj:Cargo>")
+                        sb.AppendLine("        <reaj:Cargo>" & concessao.Cargo & "</reaj:Cargo>")
                     End If
 
                     sb.AppendLine("        <reaj:ReajusteConcedido>")
-                    sb.AppendLine("            <reaj:IndiceConcedido>" & System.Security.SecurityElement.Escape(objCSV.Indice) & "</reaj:IndiceConcedido>")
-                    sb.AppendLine("            <reaj:MesReajuste>" & objCSV.MesAtual & "</reaj:MesReajuste>")
+                    sb.AppendLine("            <reaj:IndiceConcedido>" & System.Security.SecurityElement.Escape(concessao.Indice) & "</reaj:IndiceConcedido>")
+                    sb.AppendLine("            <reaj:MesReajuste>" & concessao.MesAtual & "</reaj:MesReajuste>")
                     ' The XML carries a dot as decimal separator and no thousands separator, hence
                     ' the dots are dropped and the comma replaced. The list keeps the values as
                     ' typed, so generating again formats the same values.
-                    Dim valorAnterior As String = Replace(Replace(dbPrincipal.FormatDecimal(objCSV.ValorAnterior, 2), ".", ""), ",", ".")
+                    Dim valorAnterior As String = Replace(Replace(dbPrincipal.FormatDecimal(concessao.ValorAnterior, 2), ".", ""), ",", ".")
                     sb.AppendLine("            <reaj:ValorAnterior>" & valorAnterior & "</reaj:ValorAnterior>")
-                    Dim valorAtual As String = Replace(Replace(dbPrincipal.FormatDecimal(objCSV.ValorAtual, 2), ".", ""), ",", ".")
+                    Dim valorAtual As String = Replace(Replace(dbPrincipal.FormatDecimal(concessao.ValorAtual, 2), ".", ""), ",", ".")
                     sb.AppendLine("            <reaj:ValorAtual>" & valorAtual & "</reaj:ValorAtual>")
-                    sb.AppendLine("            <reaj:IdentificacaoAto>" & System.Security.SecurityElement.Escape(objCSV.Legislacao) & "</reaj:IdentificacaoAto>")
+                    sb.AppendLine("            <reaj:IdentificacaoAto>" & System.Security.SecurityElement.Escape(concessao.Legislacao) & "</reaj:IdentificacaoAto>")
                     sb.AppendLine("        </reaj:ReajusteConcedido>")
                     sb.AppendLine("    </reaj:ReajusteCargo>")
 
@@ -251,16 +249,16 @@ Public Class ConcessaoBusiness
                     sb.AppendLine("    <reaj:ReajusteCargo>")
 
                     If CadSis.GeraFirma = 1 Then
-                        sb.AppendLine("        <reaj:Cargo>" & objCSV.Cargo & "-" & CadSis.CodFirma & "</reaj:Cargo>")
+                        sb.AppendLine("        <reaj:Cargo>" & concessao.Cargo & "-" & CadSis.CodFirma & "</reaj:Cargo>")
                     Else
-                        sb.AppendLine("        <reaj:Cargo>" & objCSV.Cargo & "</reaj:Cargo>")
+                        sb.AppendLine("        <reaj:Cargo>" & concessao.Cargo & "</reaj:Cargo>")
                     End If
 
                     sb.AppendLine("        <reaj:ReajusteNaoConcedido>Nenhum reajuste concedido</reaj:ReajusteNaoConcedido>")
                     sb.AppendLine("    </reaj:ReajusteCargo>")
 
                 End If
-                mdi.BarraCarregamento.EditValue += 1
+                MdiPrincipal.BarraCarregamento.EditValue += 1
             Next
             sb.AppendLine("</reaj:ConcessaoReajusteAgentesPoliticos>")
 
@@ -279,19 +277,17 @@ Public Class ConcessaoBusiness
 
                 If msgErro <> "" Then
                     MsgBox(msgErro, MsgBoxStyle.Exclamation)
-                    mdi.lblTexto.Text = "Arquivo XML gerado com erros!"
+                    MdiPrincipal.lblTexto.Text = "Arquivo XML gerado com erros!"
                 Else
                     MsgBox("Arquivo XML gerado com sucesso!", MsgBoxStyle.Information)
-                    mdi.lblTexto.Text = "Arquivo XML gerado com sucesso!"
+                    MdiPrincipal.lblTexto.Text = "Arquivo XML gerado com sucesso!"
                 End If
             Else
                 MsgBox("Não foi possível validar o arquivo XML. O arquivo foi gerado mas 'pode' possuir erros em sua estrutura! Favor verificar o campo 'Caminho XSD Coletor' na tela de Parâmetros Audesp.", MsgBoxStyle.Exclamation)
-                mdi.lblTexto.Text = "Arquivo XML gerado, mas não validado!"
+                MdiPrincipal.lblTexto.Text = "Arquivo XML gerado, mas não validado!"
             End If
 
-            Shell("explorer " & caminho & "", 1)
-
-            mdi = Nothing
+            Shell("explorer " & caminho, AppWinStyle.NormalFocus)
 
         Catch ex As Exception
             MsgBox("Erro ao Gerar XML!", MsgBoxStyle.Critical)

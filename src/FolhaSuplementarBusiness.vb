@@ -6,7 +6,6 @@ Imports System.Xml
 ''' CadSis: company, year, month and movement.
 ''' </summary>
 Public Class FolhaSuplementarBusiness : Inherits Connection
-    Dim funcionario As New Funcionario
 
     ''' <summary>
     ''' Rebinds the grid to the list and then sets up columns by field name. Every name used below
@@ -382,8 +381,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             ' Returns the AFPAI09 record, Nothing when no record matches, or False when the query
             ' fails, so a caller cannot treat the result as a Funcionario without checking for all
             ' three.
-            Dim funcionarios = Dapper.SqlMapper.Query(Of Funcionario)(banco, "Select * from AFPAI09 where codemp = @CodEmp and codfirma = @CodFirma and chapa = @Chapa", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Chapa = funcionario.CODIGO}).FirstOrDefault
-            Return funcionarios
+            Dim registro = Dapper.SqlMapper.Query(Of Funcionario)(banco, "Select * from AFPAI09 where codemp = @CodEmp and codfirma = @CodFirma and chapa = @Chapa", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Chapa = funcionario.CODIGO}).FirstOrDefault
+            Return registro
         Catch ex As Exception
         End Try
         Return False
@@ -506,12 +505,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function CalculoRescisorioDesconto(funcionario As Funcionario)
         Try
-            Dim restultado As Decimal
             Dim descontoRescisorio = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM (Valvendes),0) FROM AFPAI20 A20 INNER JOIN AFPAI03 A3 ON A3.codemp = A20.codemp AND A3.CodFirma = A20.Codfirma AND A3.Ano = A20.Ano AND A3.Mes = A20.mes AND A3.CodVendes = A20.Codvendes WHERE A20.codemp = @CodEmp AND A20.codfirma = @CodFirma AND A20.ano = @Ano AND A20.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A20.CODVENDES >= 500 AND A3.GeraAudesp = 1", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
-            ' restultado starts at 0, so the method returns the sum queried above. The
-            ' intermediate variable adds nothing to the value.
-            restultado += descontoRescisorio
-            Return restultado
+            Return descontoRescisorio
         Catch ex As Exception
             MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
@@ -519,10 +514,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function CalculoDecimoTerceiroDesconto(funcionario As Funcionario)
         Try
-            Dim restultado As Decimal
             Dim decimoTerceiro = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI16 A16 INNER JOIN AFPAI03 A3 ON A3.codemp = A16.codemp AND A3.CodFirma = A16.Codfirma AND A3.Ano = A16.Ano AND A3.Mes = A16.mes AND A3.CodVendes = A16.Codvendes WHERE A16.codemp = @CodEmp AND A16.codfirma = @CodFirma AND A16.ano = @Ano AND A16.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A16.CODVENDES >= 500 AND A3.GeraAudesp = 1", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
-            restultado += decimoTerceiro
-            Return restultado
+            Return decimoTerceiro
         Catch ex As Exception
             MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
@@ -577,11 +570,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function VerificaBanco(bancoPagamento As String)
         Try
-            ' The local "banco" holds the result and hides the inherited connection field, which
-            ' is why the connection is written as Me.banco here. Renaming the local would allow
-            ' plain "banco" again.
-            Dim banco = Dapper.SqlMapper.Query(Me.banco, "Select COD_BANCO from afpai04 where CodEmpresa = @CodEmp and COD_BANCO = @Banco", New With {.CodEmp = CadSis.CodEmp, .Banco = bancoPagamento}).FirstOrDefault
-            Return banco
+            Dim registroBanco = Dapper.SqlMapper.Query(banco, "Select COD_BANCO from afpai04 where CodEmpresa = @CodEmp and COD_BANCO = @Banco", New With {.CodEmp = CadSis.CodEmp, .Banco = bancoPagamento}).FirstOrDefault
+            Return registroBanco
         Catch ex As Exception
             MsgBox("Erro ao verificar banco!", MsgBoxStyle.Critical)
         End Try
@@ -597,8 +587,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
             ' by default, so "CODFIRMA" is left as it is in every variant. Pass the column
             ' unqualified, because an already prefixed "A12.codFirma" would become
             ' "A12.A12.codFirma" in the agent variants.
-            Dim CalculoMensalRescisorio = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI12 A12 FULL JOIN AFPAI20 A20 ON A12.codemp = A20.codemp AND A12.Codfirma = A20.Codfirma AND A12.ano = A20.ano AND A12.mes = A20.mes AND A12.Chapa = A20.Chapa INNER JOIN AFPAI07 A7 ON isnull(A12.codemp, A20.codemp) = A7.codemp AND isnull(A12.codfirma, A20.codfirma) = A7.codfirma AND isnull(A12.ano, A20.ano) = A7.ano AND isnull(A12.mes, A20.mes) = A7.mes AND isnull(A12.chapa, A20.chapa) = A7.chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A7.CODEMP = @CodEmp" & Replace(sql, " codFirma ", " A7.codFirma ") & " AND A7.ano = @Ano AND A7.mes = @Mes AND isnull(A12.movto, A20.movto) = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
-            Return CalculoMensalRescisorio
+            Dim lista = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI12 A12 FULL JOIN AFPAI20 A20 ON A12.codemp = A20.codemp AND A12.Codfirma = A20.Codfirma AND A12.ano = A20.ano AND A12.mes = A20.mes AND A12.Chapa = A20.Chapa INNER JOIN AFPAI07 A7 ON isnull(A12.codemp, A20.codemp) = A7.codemp AND isnull(A12.codfirma, A20.codfirma) = A7.codfirma AND isnull(A12.ano, A20.ano) = A7.ano AND isnull(A12.mes, A20.mes) = A7.mes AND isnull(A12.chapa, A20.chapa) = A7.chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A7.CODEMP = @CodEmp" & Replace(sql, " codFirma ", " A7.codFirma ") & " AND A7.ano = @Ano AND A7.mes = @Mes AND isnull(A12.movto, A20.movto) = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
+            Return lista
         Catch ex As Exception
             MsgBox("Erro ao consultar os pensionistas!", MsgBoxStyle.Critical)
         End Try
@@ -607,8 +597,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     Public Function CalculoMensalPensionista(funcionario As Funcionario, sql As String)
         Try
             Dim parametros = New With {.CodEmp = CadSis.CodEmp, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Movto = CadSis.Movimento, .AnoMes = CadSis.Ano & CadSis.Mes.ToString.PadLeft(2, "0")}
-            Dim CalculoMensal = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A9.Especificar, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI12 A12 INNER JOIN AFPAI07 A7 ON A12.codemp = A7.codemp AND A12.codfirma = A7.codfirma AND A12.ano = A7.ano AND A12.mes = A7.mes AND A12.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A12.codemp = @CodEmp" & Replace(sql, " codFirma ", " A12.codFirma ") & " AND A12.ano = @Ano AND A12.mes = @Mes AND A12.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
-            Return CalculoMensal
+            Dim lista = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A9.Especificar, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI12 A12 INNER JOIN AFPAI07 A7 ON A12.codemp = A7.codemp AND A12.codfirma = A7.codfirma AND A12.ano = A7.ano AND A12.mes = A7.mes AND A12.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A12.codemp = @CodEmp" & Replace(sql, " codFirma ", " A12.codFirma ") & " AND A12.ano = @Ano AND A12.mes = @Mes AND A12.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
+            Return lista
         Catch ex As Exception
             MsgBox("Erro ao consultar os pensionistas!", MsgBoxStyle.Critical)
         End Try
@@ -617,8 +607,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     Public Function CalculoRescisorioPensionista(funcionario As Funcionario, sql As String)
         Try
             Dim parametros = New With {.CodEmp = CadSis.CodEmp, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Movto = CadSis.Movimento, .AnoMes = CadSis.Ano & CadSis.Mes.ToString.PadLeft(2, "0")}
-            Dim CalculoRescisorio = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI20 A20 INNER JOIN AFPAI07 A7 ON A20.codemp = A7.codemp AND A20.codfirma = A7.codfirma AND A20.ano = A7.ano AND A20.mes = A7.mes AND A20.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A20.codemp = @CodEmp" & Replace(sql, " codFirma ", " A20.codFirma ") & " AND A20.ano = @Ano AND A20.mes = @Mes AND A20.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
-            Return CalculoRescisorio
+            Dim lista = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI20 A20 INNER JOIN AFPAI07 A7 ON A20.codemp = A7.codemp AND A20.codfirma = A7.codfirma AND A20.ano = A7.ano AND A20.mes = A7.mes AND A20.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A20.codemp = @CodEmp" & Replace(sql, " codFirma ", " A20.codFirma ") & " AND A20.ano = @Ano AND A20.mes = @Mes AND A20.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
+            Return lista
         Catch ex As Exception
             MsgBox("Erro ao consultar os pensionistas!", MsgBoxStyle.Critical)
         End Try
@@ -627,8 +617,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     Public Function CalculoDecimoTerceiroPensionista(funcionario As Funcionario, sql As String)
         Try
             Dim parametros = New With {.CodEmp = CadSis.CodEmp, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Movto = CadSis.Movimento, .AnoMes = CadSis.Ano & CadSis.Mes.ToString.PadLeft(2, "0")}
-            Dim CalculoDecimoTerceiro = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI16 A16 INNER JOIN AFPAI07 A7 ON A16.codemp = A7.codemp AND A16.codfirma = A7.codfirma AND A16.ano = A7.ano AND A16.mes = A7.mes AND A16.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A16.codemp = @CodEmp" & Replace(sql, " codFirma ", " A16.codFirma ") & " AND A16.ano = @Ano AND A16.mes = @Mes AND A16.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
-            Return CalculoDecimoTerceiro
+            Dim lista = Dapper.SqlMapper.Query(Of Funcionario)(banco, "SELECT DISTINCT A9.CODFIRMA, A9.CPF, A9.NOME, A9.PensaoJudicial, A9.DTNASC, A7.TIPMOVTO, A7.NaoGeraAposentado, A7.Ativid, A7.CGFuncao, A7.chapa AS CODIGO, A7.fxsal_fc_calc, A7.CargoOrigem, A7.Entidade, A7.Municipio, A7.TetoConstitucional, A7.Processo, A7.FuncaoComissao, A7.RegimeJuridico, A9.Qualificacao, A7.NROCONTA AS NumeroConta, A7.Agencia, A4.COD_BANCO AS Banco, A7.BCOPagto FROM AFPAI16 A16 INNER JOIN AFPAI07 A7 ON A16.codemp = A7.codemp AND A16.codfirma = A7.codfirma AND A16.ano = A7.ano AND A16.mes = A7.mes AND A16.Chapa = A7.Chapa INNER JOIN AFPAI09 A9 ON A7.CODEMP = A9.CODEMP AND A7.CODFIRMA = A9.CODFIRMA AND A7.CHAPA = A9.CHAPA INNER JOIN AFPAI04 A4 ON A4.CODEMPRESA = A7.CODEMP AND A4.CODBANCO = A7.BCOPagto AND ( A7.ativid <> 1 OR ( A7.ativid = 1 AND CONVERT ( nvarchar (4), YEAR (A7.dtdemissao)) + RIGHT ( '00' + CONVERT ( nvarchar (2), MONTH (dtdemissao)), 2 ) = @AnoMes )) AND (A7.TipMovto = 6 OR A7.TipMovto = 10) WHERE A16.codemp = @CodEmp" & Replace(sql, " codFirma ", " A16.codFirma ") & " AND A16.ano = @Ano AND A16.mes = @Mes AND A16.movto = @Movto AND ( A9.PensaoJudicial <> 'S' OR A9.PensaoJudicial IS NULL )", parametros).ToList
+            Return lista
         Catch ex As Exception
             MsgBox("Erro ao consultar os pensionistas!", MsgBoxStyle.Critical)
         End Try
@@ -704,12 +694,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function CalculoRescisorioDescontoPensionista(funcionario As Funcionario)
         Try
-            Dim restultado As Decimal
-
             Dim descontoRescisorio = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI20 A20 INNER JOIN AFPAI03 A3 ON A3.codemp = A20.codemp AND A3.CodFirma = A20.Codfirma AND A3.Ano = A20.Ano AND A3.Mes = A20.mes AND A3.CodVendes = A20.Codvendes WHERE A20.codemp = @CodEmp AND A20.codfirma = @CodFirma AND A20.ano = @Ano AND A20.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A20.CODVENDES >= 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
-
-            restultado += descontoRescisorio
-            Return restultado
+            Return descontoRescisorio
         Catch ex As Exception
             MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
@@ -717,10 +703,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
     End Function
     Public Function CalculoDecimoTerceiroDescontoPensionista(funcionario As Funcionario)
         Try
-            Dim restultado As Decimal
             Dim decimoTerceiro = Dapper.SqlMapper.Query(Of Decimal)(banco, "SELECT isnull(SUM(Valvendes), 0) FROM AFPAI16 A16 INNER JOIN AFPAI03 A3 ON A3.codemp = A16.codemp AND A3.CodFirma = A16.Codfirma AND A3.Ano = A16.Ano AND A3.Mes = A16.mes AND A3.CodVendes = A16.Codvendes WHERE A16.codemp = @CodEmp AND A16.codfirma = @CodFirma AND A16.ano = @Ano AND A16.mes = @Mes AND chapa = @Chapa AND movto = @Movto AND A16.CODVENDES >= 500 AND A3.GeraAudesp = 1 ", New With {.CodEmp = CadSis.CodEmp, .CodFirma = funcionario.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes, .Chapa = funcionario.CODIGO, .Movto = CadSis.Movimento}).SingleOrDefault
-            restultado += decimoTerceiro
-            Return restultado
+            Return decimoTerceiro
         Catch ex As Exception
             MsgBox("Erro ao calcular o desconto!", MsgBoxStyle.Critical)
         End Try
@@ -1475,12 +1459,12 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
                 ' as the schemaLocation. If the file is missing, for example for a year with no
                 ' schema installed, the XML is still kept and only a warning is shown.
                 If File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD") Then
-                    Dim Teste As String = CadSis.LoadValidatedXDocument(filePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD")
+                    Dim erroValidacao As String = CadSis.LoadValidatedXDocument(filePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD")
                     ' An empty string back from LoadValidatedXDocument is treated as success. Any
                     ' other text is shown to the user as the validation messages, and the file
                     ' stays on disk either way.
-                    If Teste <> "" Then
-                        MsgBox(Teste, MsgBoxStyle.Exclamation)
+                    If erroValidacao <> "" Then
+                        MsgBox(erroValidacao, MsgBoxStyle.Exclamation)
                         .lblTexto.Text = "Arquivo XML gerado com erros!"
                     Else
                         MsgBox("Arquivo XML gerado com sucesso!", MsgBoxStyle.Information)

@@ -1,5 +1,4 @@
 Imports System.Data.SqlClient
-Imports System.Drawing.Printing
 
 
 Public Class Connection
@@ -10,14 +9,14 @@ Public Class Connection
         Try
             ' Waits up to 99 seconds to connect; construction failures return Nothing, not an
             ' exception.
-            Return (New SqlConnection(CadSis.StringConexao & ";Connection Timeout=99"))
+            Return New SqlConnection(CadSis.StringConexao & ";Connection Timeout=99")
         Catch ex As Exception
             Return Nothing
         End Try
     End Function
 
     Sub New()
-        banco = New SqlClient.SqlConnection(CadSis.StringConexao)
+        banco = New SqlConnection(CadSis.StringConexao)
     End Sub
 
 End Class

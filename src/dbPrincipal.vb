@@ -14,7 +14,6 @@ Public Class dbPrincipal
     ''' again inserts them again.
     ''' </summary>
     Public Sub GravarAtoNormativo(atoNormativoList As List(Of AtoNormativo))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = atoNormativoList.Count
         For Each registro As AtoNormativo In atoNormativoList
@@ -31,8 +30,6 @@ Public Class dbPrincipal
             CadSis.Total -= 1
             MdiPrincipal.BarraCarregamento.EditValue += 1
         Next
-        msg = ""
-        msg = "Gravado com sucesso!"
         MsgBox("Gravado com Sucesso!", vbInformation)
         For Each registro As AtoNormativo In atoNormativoList
             ' Status 3 is set only after every insert has succeeded; other statuses are left as
@@ -43,7 +40,6 @@ Public Class dbPrincipal
     End Sub
 
     Public Sub GravarFuncao(funcaoList As List(Of Funcao))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = funcaoList.Count
         For Each registro As Funcao In funcaoList
@@ -67,7 +63,6 @@ Public Class dbPrincipal
             CadSis.Total -= 1
             MdiPrincipal.BarraCarregamento.EditValue += 1
         Next
-        msg = ""
         MsgBox("Função gravada com Sucesso, favor prencher os campos obrigatórios no sistema da 'Folha de Pagamento' " & vbCrLf & vbCrLf &
                "Observação: Caminho para cadastrada a Função corretamente no sistema da Folha de Pagamento: Arquivos, Cadastro,Cargos e Funções!", vbInformation)
         For Each registro As Funcao In funcaoList
@@ -77,7 +72,6 @@ Public Class dbPrincipal
     End Sub
 
     Public Sub GravarLotacaoAgentePublico(lotacaoAgentePublicoList As List(Of LotacaoAgentePublico))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = lotacaoAgentePublicoList.Count
         For Each registro As LotacaoAgentePublico In lotacaoAgentePublicoList
@@ -100,8 +94,6 @@ Public Class dbPrincipal
             CadSis.Total -= 1
             MdiPrincipal.BarraCarregamento.EditValue += 1
         Next
-        msg = ""
-        msg = "Gravado com sucesso!"
         For Each registro As LotacaoAgentePublico In lotacaoAgentePublicoList
             If registro.Status = 1 Then registro.Status = 3
             CadSis.AtualizaGrid(False)
@@ -110,7 +102,6 @@ Public Class dbPrincipal
     End Sub
 
     Public Sub GravarHistoricoAgentePublico(historicoAgentePublicoList As List(Of HistoricoLotacao))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = historicoAgentePublicoList.Count
         Dim rowhandle As Integer
@@ -119,7 +110,6 @@ Public Class dbPrincipal
                 Case 1
                     Dim gravaCargo As Boolean = True
                     Dim gravaChapa As Boolean = True
-                    Dim msgErro As String = ""
                     ' Positions are matched by name, not by code, and CargoFuncao is replaced by
                     ' the id found. A result of 0 means no match and stops the run.
                     Dim cargo = New CargoBusiness().VerificaCargo(registro.NomeCargoFuncao)
@@ -127,7 +117,6 @@ Public Class dbPrincipal
                     If cargo = 0 Then
                         MsgBox("O Cargo " & registro.NomeCargoFuncao & " não foi encontrado!", vbCritical)
                         gravaCargo = False
-                        msgErro = "Cargo"
                         Exit Sub
                     End If
                     ' CHAPA is looked up from the CPF alone and overwrites the value that was read
@@ -158,7 +147,6 @@ Public Class dbPrincipal
             End Select
         Next
         Application.DoEvents()
-        msg = "Gravado com sucesso!"
         For Each registro As HistoricoLotacao In historicoAgentePublicoList
             If registro.Status = 1 Then registro.Status = 3
         Next
@@ -180,7 +168,6 @@ Public Class dbPrincipal
     End Function
 
     Public Sub GravarCargos(cargoList As List(Of Cargo))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = cargoList.Count
         For Each registro As Cargo In cargoList
@@ -216,8 +203,6 @@ Public Class dbPrincipal
             CadSis.Total -= 1
             MdiPrincipal.BarraCarregamento.EditValue += 1
         Next
-        msg = ""
-        msg = "Gravado com sucesso!"
         MsgBox("Gravado com Sucesso!", vbInformation)
         For Each registro As Cargo In cargoList
             If registro.Status = 1 Then registro.Status = 3
@@ -227,7 +212,6 @@ Public Class dbPrincipal
 
 
     Public Sub GravarHistoricoVagas(historicoVagaList As List(Of HistoricoVaga))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = historicoVagaList.Count
         For Each registro As HistoricoVaga In historicoVagaList
@@ -427,15 +411,10 @@ Public Class dbPrincipal
     ''' </summary>
     Public Sub GravarAgentePublico(agentePublicoList As List(Of AgentePublico))
         Try
-            Dim msg As String = ""
             MdiPrincipal.BarraCarregamento.EditValue = 0
             MdiPrincipal.BarraCarregamento.Properties.Maximum = agentePublicoList.Count
             For Each registro As AgentePublico In agentePublicoList
-                Dim Municipio As String = ""
-                Dim Entidade As String = ""
                 Dim chapa As String = ""
-                Municipio = registro.Municipio
-                Entidade = registro.NomeEntidade
                 Dim Nome As String = registro.Nome
                 Dim Cpf As String = registro.CPF
                 Dim Pis As String = registro.PIS
@@ -483,7 +462,6 @@ Public Class dbPrincipal
                 CadSis.Total -= 1
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             Next
-            msg = "Gravado com sucesso!"
             For Each registro As AgentePublico In agentePublicoList
                 If registro.Status = 1 Then registro.Status = 3
                 CadSis.AtualizaGrid(False)

@@ -172,10 +172,9 @@ Public Class dbPrincipal
         MdiPrincipal.BarraCarregamento.Properties.Maximum = cargoList.Count
         For Each registro As Cargo In cargoList
             Dim result As Boolean
-            Dim reg = registro
             ' Verifica returning 0 means the code is new, and only then is Status checked. A code
             ' already present is offered for Update whatever its Status.
-            Dim verificaCargo = New CargoBusiness().Verifica(reg.CodigoCargo)
+            Dim verificaCargo = New CargoBusiness().Verifica(registro.CodigoCargo)
             If verificaCargo = 0 Then
                 Select Case registro.Status
                     Case 1
@@ -188,7 +187,7 @@ Public Class dbPrincipal
             Else
                 ' Yes updates the existing record. No clears the progress bar and ends the run,
                 ' and records saved earlier in the loop stay saved.
-                Dim r As DialogResult = MessageBox.Show("Cargo " & reg.CodigoCargo & " - " & reg.NomeCargo & " já enviado para o AUDESP, está cadastrado incorretamente no Sistema de Folha de Pagamento como Função." & vbCrLf & vbCrLf & "Observação: Se a informação do AUDESP estiver incorreta será necessário enviar um fale conosco explicando e pedindo a remoção do cargo do arquivo, para envia-lo corretamente como Função.", "Alerta!", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+                Dim r As DialogResult = MessageBox.Show("Cargo " & registro.CodigoCargo & " - " & registro.NomeCargo & " já enviado para o AUDESP, está cadastrado incorretamente no Sistema de Folha de Pagamento como Função." & vbCrLf & vbCrLf & "Observação: Se a informação do AUDESP estiver incorreta será necessário enviar um fale conosco explicando e pedindo a remoção do cargo do arquivo, para envia-lo corretamente como Função.", "Alerta!", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                 If r = System.Windows.Forms.DialogResult.Yes Then
                     result = New CargoBusiness().Update(registro)
                     If result = False Then

@@ -479,32 +479,26 @@ Public Class dbPrincipal
     ''' parameter by the caller.
     ''' </summary>
     Public Function GeraCodigo()
-        Try
-            Dim cmd3 As New SqlCommand("", CadSis.conn)
-            cmd3.CommandText = "Select count(*) from AFPAI09"
-            cmd3.Connection = CadSis.conn
+        Dim cmd As New SqlCommand("", CadSis.conn)
+        cmd.CommandText = "Select count(*) from AFPAI09"
+        If CadSis.conn.State = ConnectionState.Closed Then
+            CadSis.conn.Open()
+        End If
+        Dim achou As Integer = cmd.ExecuteScalar
+        CadSis.conn.Close()
+        If achou > 0 Then
+            cmd.CommandText = "select max(CHAPA) from AFPAI09"
             If CadSis.conn.State = ConnectionState.Closed Then
                 CadSis.conn.Open()
             End If
-            Dim achou As Integer = cmd3.ExecuteScalar
-            CadSis.conn.Close()
-            If achou > 0 Then
-                cmd3.CommandText = "select max(CHAPA) from AFPAI09"
-                cmd3.Connection = CadSis.conn
-                If CadSis.conn.State = ConnectionState.Closed Then
-                    CadSis.conn.Open()
-                End If
-                ' CHAPA is the highest value in the whole AFPAI09 table plus one, across every
-                ' CODEMP and CODFIRMA. For a largest CHAPA of 57 the new one is 58. The shared
-                ' connection is left open after this query.
-                Dim max As Integer = cmd3.ExecuteScalar() + 1
-                Return max
-            Else
-                Return 1
-            End If
-        Catch ex As Exception
-            Throw
-        End Try
+            ' CHAPA is the highest value in the whole AFPAI09 table plus one, across every
+            ' CODEMP and CODFIRMA. For a largest CHAPA of 57 the new one is 58. The shared
+            ' connection is left open after this query.
+            Dim max As Integer = cmd.ExecuteScalar() + 1
+            Return max
+        Else
+            Return 1
+        End If
     End Function
 
     Public Function LerAgentePublico()

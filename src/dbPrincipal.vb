@@ -160,13 +160,6 @@ Public Class dbPrincipal
     End Sub
 
 
-    ''' <summary>
-    ''' True for any dialog result other than None, i.e. once the user has answered.
-    ''' </summary>
-    Private Shared Function canCloseFunc(parameter As DialogResult) As Boolean
-        Return parameter <> DialogResult.None
-    End Function
-
     Public Sub GravarCargos(cargoList As List(Of Cargo))
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = cargoList.Count

@@ -558,7 +558,6 @@ Public Class dbPrincipal
         resumoFolha.Status = EnumHelper.Status.Pendente
         resumoFolha.StatusDescricao = EnumHelper.Status.Pendente.ToString
         resumoFolhaOrdinariaList.Add(resumoFolha)
-        resumoFolha = New ResumoFolhaOrdinaria()
         ResumoFolhaOrdinariaBusiness.ArrumaGrid(resumoFolhaOrdinariaList)
         CadSis.AtualizaGrid(True)
         Return resumoFolhaOrdinariaList
@@ -655,8 +654,7 @@ Public Class dbPrincipal
                 If parts(0).Length = 0 Then parts(0) = "0"
                 ' Padding happens only when nothing follows the comma, so "12,5" reaches
                 ' FormatNumber with one decimal digit.
-                If parts(1).Length = 0 Then : parts(1) = parts(1).PadRight(casasDecimais, "0")
-                End If
+                If parts(1).Length = 0 Then parts(1) = parts(1).PadRight(casasDecimais, "0")
                 text = parts(0) & "," & parts(1)
             Else
                 If text = "" Then text = "0"

@@ -1,6 +1,4 @@
-Imports GeraXML.EnumHelper
 Imports System.Data.SqlClient
-Imports Dapper
 
 Public Class dbPrincipal
 

@@ -8,10 +8,10 @@ Public Class AudespBusiness
     Public Function VerificaTabelaTbAudesp() As Boolean
 
         Try
-            Dim commands = banco.Query(Of Integer)("SELECT COUNT(*) FROM TbAudesp WHERE CODEMP = @empresa AND Codfirma = @firma", New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma}).FirstOrDefault()
+            Dim quantidade = banco.Query(Of Integer)("SELECT COUNT(*) FROM TbAudesp WHERE CODEMP = @empresa AND Codfirma = @firma", New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma}).FirstOrDefault()
             ' COUNT(*) comes back as an Integer, and Nothing there is 0, so this is True when at
             ' least one row exists. Any error yields False.
-            Return commands <> Nothing
+            Return quantidade <> Nothing
         Catch ex As Exception
             Return False
         End Try
@@ -21,7 +21,7 @@ Public Class AudespBusiness
     Public Function AlteraTableTbAudesp() As Boolean
         Try
             ' Any error, such as the column already existing, yields False.
-            Dim commands = banco.Execute("ALTER TABLE TbAudesp ADD CaminhoXSD nvarchar (255)")
+            banco.Execute("ALTER TABLE TbAudesp ADD CaminhoXSD nvarchar (255)")
             Return True
         Catch ex As Exception
             Return False
@@ -33,9 +33,7 @@ Public Class AudespBusiness
         Try
             Dim consulta_SQL As String = "SELECT Codigo, NomeEntidade, TipoEntidade, CadastroEntidade, GeraFirma, GeraFirmaVerba, CaminhoXSD FROM TbAudesp WHERE CODEMP = @empresa AND Codfirma = @firma"
             ' First throws when no row matches, which shows the message and returns Nothing.
-            Dim commands = banco.Query(Of Audesp)(consulta_SQL, New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma}).First
-
-            Return CType(commands, Audesp)
+            Return banco.Query(Of Audesp)(consulta_SQL, New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma}).First
         Catch ex As Exception
             MsgBox("Erro ao carregar último registro!", MsgBoxStyle.Information)
             Return Nothing
@@ -47,8 +45,7 @@ Public Class AudespBusiness
     ''' </summary>
     Public Function List() As List(Of Audesp)
         Try
-            Dim commands = banco.Query(Of Audesp)("SELECT Codigo, NomeEntidade, TipoEntidade, CadastroEntidade, GeraFirma, GeraFirmaVerba, caminhoXSD FROM TbAudesp WHERE CODEMP = @empresa AND Codfirma = @firma", New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma}).ToList()
-            Return commands
+            Return banco.Query(Of Audesp)("SELECT Codigo, NomeEntidade, TipoEntidade, CadastroEntidade, GeraFirma, GeraFirmaVerba, caminhoXSD FROM TbAudesp WHERE CODEMP = @empresa AND Codfirma = @firma", New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma}).ToList()
         Catch ex As Exception
             Return Nothing
         End Try
@@ -61,7 +58,7 @@ Public Class AudespBusiness
             Dim parametros As New DynamicParameters(audesp)
             parametros.Add("empresa", CadSis.CodEmp)
             parametros.Add("firma", CadSis.CodFirma)
-            Dim commands = banco.Execute("INSERT INTO TbAudesp (CODEMP,CodFirma, Codigo, TipoEntidade, NomeEntidade, CadastroEntidade,GeraFirma, GeraFirmaVerba, CaminhoXSD) VALUES(@empresa, @firma,@Codigo, @TipoEntidade, @NomeEntidade, @CadastroEntidade,@GeraFirma, @GeraFirmaVerba, @CaminhoXSD)", parametros)
+            banco.Execute("INSERT INTO TbAudesp (CODEMP,CodFirma, Codigo, TipoEntidade, NomeEntidade, CadastroEntidade,GeraFirma, GeraFirmaVerba, CaminhoXSD) VALUES(@empresa, @firma,@Codigo, @TipoEntidade, @NomeEntidade, @CadastroEntidade,@GeraFirma, @GeraFirmaVerba, @CaminhoXSD)", parametros)
             Return True
         Catch ex As Exception
             Return False
@@ -73,7 +70,7 @@ Public Class AudespBusiness
             parametros.Add("empresa", CadSis.CodEmp)
             parametros.Add("firma", CadSis.CodFirma)
             ' Updates every row for this company and branch.
-            Dim commands = banco.Execute("UPDATE TbAudesp SET Codigo = @Codigo, TipoEntidade = @TipoEntidade, NomeEntidade = @NomeEntidade, CadastroEntidade = @CadastroEntidade, GeraFirma = @GeraFirma, GeraFirmaVerba = @GeraFirmaVerba, CaminhoXSD = @CaminhoXSD WHERE CODEMP = @empresa and  CODFIRMA = @firma", parametros)
+            banco.Execute("UPDATE TbAudesp SET Codigo = @Codigo, TipoEntidade = @TipoEntidade, NomeEntidade = @NomeEntidade, CadastroEntidade = @CadastroEntidade, GeraFirma = @GeraFirma, GeraFirmaVerba = @GeraFirmaVerba, CaminhoXSD = @CaminhoXSD WHERE CODEMP = @empresa and  CODFIRMA = @firma", parametros)
             Return True
         Catch ex As Exception
             Return False
@@ -82,8 +79,7 @@ Public Class AudespBusiness
     End Function
     Public Function VerificaDados(audesp As Audesp) As Integer
         Try
-            Dim commands = banco.Query(Of Integer)("SELECT COUNT(*) FROM TbAudesp WHERE CODEMP = @empresa and Codfirma = @firma", New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma}).SingleOrDefault
-            Return CType(commands, Integer)
+            Return banco.Query(Of Integer)("SELECT COUNT(*) FROM TbAudesp WHERE CODEMP = @empresa and Codfirma = @firma", New With {.empresa = CadSis.CodEmp, .firma = CadSis.CodFirma}).SingleOrDefault
         Catch ex As Exception
             MsgBox("Erro ao verificar os dados do Audesp!", MsgBoxStyle.Critical)
             ' An error gives 1, the same result as one existing row.

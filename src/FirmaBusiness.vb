@@ -5,7 +5,7 @@ Public Class FirmaBusiness
     Public Function GetFirma() As Firma
         Try
             ' Returns Nothing when no row matches the CadSis company and period.
-            Dim firma = (From query In banco.Query(Of Firma)("SELECT NOMFIRMA AS NOME, ENDER AS Endereco, Bairro, CIDADE, UF AS Estado, CEP, CGC AS CNPJ, DDDFONE AS Telefone, Ano, Numero, DDD, EMail,(select Brazao from Brazao) as Brazao FROM AFPAI02 WHERE CODEMP = @CodEmp AND CODFIRMA = @CodFirma AND ANO = @Ano AND MES = @Mes", New With {.CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes})).FirstOrDefault()
+            Dim firma = banco.Query(Of Firma)("SELECT NOMFIRMA AS NOME, ENDER AS Endereco, Bairro, CIDADE, UF AS Estado, CEP, CGC AS CNPJ, DDDFONE AS Telefone, Ano, Numero, DDD, EMail,(select Brazao from Brazao) as Brazao FROM AFPAI02 WHERE CODEMP = @CodEmp AND CODFIRMA = @CodFirma AND ANO = @Ano AND MES = @Mes", New With {.CodEmp = CadSis.CodEmp, .CodFirma = CadSis.CodFirma, .Ano = CadSis.Ano, .Mes = CadSis.Mes}).FirstOrDefault()
             Return firma
         Catch ex As Exception
             MsgBox("Erro ao carregar firma!", MsgBoxStyle.Information)
@@ -16,7 +16,7 @@ Public Class FirmaBusiness
         Try
             ' SingleOrDefault throws if BRAZAO has several rows; the catch returns Nothing, same
             ' as for an empty table.
-            Dim imagem = (From query In banco.Query(Of String)("SELECT img FROM BRAZAO")).SingleOrDefault()
+            Dim imagem = banco.Query(Of String)("SELECT img FROM BRAZAO").SingleOrDefault()
             Return imagem
         Catch ex As Exception
             Return Nothing

@@ -23,7 +23,7 @@ Partial Class FrmConfiguracao
     <System.Diagnostics.DebuggerStepThrough()>
     Private Sub InitializeComponent()
         Me.txtCaminhoRel = New System.Windows.Forms.TextBox()
-        Me.Label1 = New System.Windows.Forms.Label()
+        Me.lblCaminhoRel = New System.Windows.Forms.Label()
         Me.txtPorta = New System.Windows.Forms.TextBox()
         Me.lblPorta = New System.Windows.Forms.Label()
         Me.txtUsuario = New System.Windows.Forms.TextBox()
@@ -44,14 +44,14 @@ Partial Class FrmConfiguracao
         Me.txtCaminhoRel.Size = New System.Drawing.Size(270, 20)
         Me.txtCaminhoRel.TabIndex = 47
         '
-        'Label1
+        'lblCaminhoRel
         '
-        Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(9, 233)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(122, 13)
-        Me.Label1.TabIndex = 48
-        Me.Label1.Text = "CAMINHO RELATÓRIO"
+        Me.lblCaminhoRel.AutoSize = True
+        Me.lblCaminhoRel.Location = New System.Drawing.Point(9, 233)
+        Me.lblCaminhoRel.Name = "lblCaminhoRel"
+        Me.lblCaminhoRel.Size = New System.Drawing.Size(122, 13)
+        Me.lblCaminhoRel.TabIndex = 48
+        Me.lblCaminhoRel.Text = "CAMINHO RELATÓRIO"
         '
         'txtPorta
         '
@@ -148,7 +148,7 @@ Partial Class FrmConfiguracao
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(296, 346)
         Me.Controls.Add(Me.txtCaminhoRel)
-        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.lblCaminhoRel)
         Me.Controls.Add(Me.txtPorta)
         Me.Controls.Add(Me.lblPorta)
         Me.Controls.Add(Me.btnSalvar)
@@ -171,7 +171,7 @@ Partial Class FrmConfiguracao
     End Sub
 
     Friend WithEvents txtCaminhoRel As TextBox
-    Friend WithEvents Label1 As Label
+    Friend WithEvents lblCaminhoRel As Label
     Friend WithEvents txtPorta As TextBox
     Friend WithEvents lblPorta As Label
     Friend WithEvents btnSalvar As Button

@@ -1,6 +1,4 @@
-Imports GeraXML.EnumHelper
 Imports System.Data.SqlClient
-Imports Dapper
 
 Public Class dbPrincipal
 
@@ -14,7 +12,6 @@ Public Class dbPrincipal
     ''' again inserts them again.
     ''' </summary>
     Public Sub GravarAtoNormativo(atoNormativoList As List(Of AtoNormativo))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = atoNormativoList.Count
         For Each registro As AtoNormativo In atoNormativoList
@@ -31,8 +28,6 @@ Public Class dbPrincipal
             CadSis.Total -= 1
             MdiPrincipal.BarraCarregamento.EditValue += 1
         Next
-        msg = ""
-        msg = "Gravado com sucesso!"
         MsgBox("Gravado com Sucesso!", vbInformation)
         For Each registro As AtoNormativo In atoNormativoList
             ' Status 3 is set only after every insert has succeeded; other statuses are left as
@@ -43,7 +38,6 @@ Public Class dbPrincipal
     End Sub
 
     Public Sub GravarFuncao(funcaoList As List(Of Funcao))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = funcaoList.Count
         For Each registro As Funcao In funcaoList
@@ -67,7 +61,6 @@ Public Class dbPrincipal
             CadSis.Total -= 1
             MdiPrincipal.BarraCarregamento.EditValue += 1
         Next
-        msg = ""
         MsgBox("Função gravada com Sucesso, favor prencher os campos obrigatórios no sistema da 'Folha de Pagamento' " & vbCrLf & vbCrLf &
                "Observação: Caminho para cadastrada a Função corretamente no sistema da Folha de Pagamento: Arquivos, Cadastro,Cargos e Funções!", vbInformation)
         For Each registro As Funcao In funcaoList
@@ -77,7 +70,6 @@ Public Class dbPrincipal
     End Sub
 
     Public Sub GravarLotacaoAgentePublico(lotacaoAgentePublicoList As List(Of LotacaoAgentePublico))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = lotacaoAgentePublicoList.Count
         For Each registro As LotacaoAgentePublico In lotacaoAgentePublicoList
@@ -100,8 +92,6 @@ Public Class dbPrincipal
             CadSis.Total -= 1
             MdiPrincipal.BarraCarregamento.EditValue += 1
         Next
-        msg = ""
-        msg = "Gravado com sucesso!"
         For Each registro As LotacaoAgentePublico In lotacaoAgentePublicoList
             If registro.Status = 1 Then registro.Status = 3
             CadSis.AtualizaGrid(False)
@@ -110,7 +100,6 @@ Public Class dbPrincipal
     End Sub
 
     Public Sub GravarHistoricoAgentePublico(historicoAgentePublicoList As List(Of HistoricoLotacao))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = historicoAgentePublicoList.Count
         Dim rowhandle As Integer
@@ -119,7 +108,6 @@ Public Class dbPrincipal
                 Case 1
                     Dim gravaCargo As Boolean = True
                     Dim gravaChapa As Boolean = True
-                    Dim msgErro As String = ""
                     ' Positions are matched by name, not by code, and CargoFuncao is replaced by
                     ' the id found. A result of 0 means no match and stops the run.
                     Dim cargo = New CargoBusiness().VerificaCargo(registro.NomeCargoFuncao)
@@ -127,7 +115,6 @@ Public Class dbPrincipal
                     If cargo = 0 Then
                         MsgBox("O Cargo " & registro.NomeCargoFuncao & " não foi encontrado!", vbCritical)
                         gravaCargo = False
-                        msgErro = "Cargo"
                         Exit Sub
                     End If
                     ' CHAPA is looked up from the CPF alone and overwrites the value that was read
@@ -158,7 +145,6 @@ Public Class dbPrincipal
             End Select
         Next
         Application.DoEvents()
-        msg = "Gravado com sucesso!"
         For Each registro As HistoricoLotacao In historicoAgentePublicoList
             If registro.Status = 1 Then registro.Status = 3
         Next
@@ -172,23 +158,14 @@ Public Class dbPrincipal
     End Sub
 
 
-    ''' <summary>
-    ''' True for any dialog result other than None, i.e. once the user has answered.
-    ''' </summary>
-    Private Shared Function canCloseFunc(parameter As DialogResult) As Boolean
-        Return parameter <> DialogResult.None
-    End Function
-
     Public Sub GravarCargos(cargoList As List(Of Cargo))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = cargoList.Count
         For Each registro As Cargo In cargoList
             Dim result As Boolean
-            Dim reg = registro
             ' Verifica returning 0 means the code is new, and only then is Status checked. A code
             ' already present is offered for Update whatever its Status.
-            Dim verificaCargo = New CargoBusiness().Verifica(reg.CodigoCargo)
+            Dim verificaCargo = New CargoBusiness().Verifica(registro.CodigoCargo)
             If verificaCargo = 0 Then
                 Select Case registro.Status
                     Case 1
@@ -201,7 +178,7 @@ Public Class dbPrincipal
             Else
                 ' Yes updates the existing record. No clears the progress bar and ends the run,
                 ' and records saved earlier in the loop stay saved.
-                Dim r As DialogResult = MessageBox.Show("Cargo " & reg.CodigoCargo & " - " & reg.NomeCargo & " já enviado para o AUDESP, está cadastrado incorretamente no Sistema de Folha de Pagamento como Função." & vbCrLf & vbCrLf & "Observação: Se a informação do AUDESP estiver incorreta será necessário enviar um fale conosco explicando e pedindo a remoção do cargo do arquivo, para envia-lo corretamente como Função.", "Alerta!", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+                Dim r As DialogResult = MessageBox.Show("Cargo " & registro.CodigoCargo & " - " & registro.NomeCargo & " já enviado para o AUDESP, está cadastrado incorretamente no Sistema de Folha de Pagamento como Função." & vbCrLf & vbCrLf & "Observação: Se a informação do AUDESP estiver incorreta será necessário enviar um fale conosco explicando e pedindo a remoção do cargo do arquivo, para envia-lo corretamente como Função.", "Alerta!", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                 If r = System.Windows.Forms.DialogResult.Yes Then
                     result = New CargoBusiness().Update(registro)
                     If result = False Then
@@ -216,8 +193,6 @@ Public Class dbPrincipal
             CadSis.Total -= 1
             MdiPrincipal.BarraCarregamento.EditValue += 1
         Next
-        msg = ""
-        msg = "Gravado com sucesso!"
         MsgBox("Gravado com Sucesso!", vbInformation)
         For Each registro As Cargo In cargoList
             If registro.Status = 1 Then registro.Status = 3
@@ -227,7 +202,6 @@ Public Class dbPrincipal
 
 
     Public Sub GravarHistoricoVagas(historicoVagaList As List(Of HistoricoVaga))
-        Dim msg As String = ""
         MdiPrincipal.BarraCarregamento.EditValue = 0
         MdiPrincipal.BarraCarregamento.Properties.Maximum = historicoVagaList.Count
         For Each registro As HistoricoVaga In historicoVagaList
@@ -427,15 +401,10 @@ Public Class dbPrincipal
     ''' </summary>
     Public Sub GravarAgentePublico(agentePublicoList As List(Of AgentePublico))
         Try
-            Dim msg As String = ""
             MdiPrincipal.BarraCarregamento.EditValue = 0
             MdiPrincipal.BarraCarregamento.Properties.Maximum = agentePublicoList.Count
             For Each registro As AgentePublico In agentePublicoList
-                Dim Municipio As String = ""
-                Dim Entidade As String = ""
                 Dim chapa As String = ""
-                Municipio = registro.Municipio
-                Entidade = registro.NomeEntidade
                 Dim Nome As String = registro.Nome
                 Dim Cpf As String = registro.CPF
                 Dim Pis As String = registro.PIS
@@ -483,7 +452,6 @@ Public Class dbPrincipal
                 CadSis.Total -= 1
                 MdiPrincipal.BarraCarregamento.EditValue += 1
             Next
-            msg = "Gravado com sucesso!"
             For Each registro As AgentePublico In agentePublicoList
                 If registro.Status = 1 Then registro.Status = 3
                 CadSis.AtualizaGrid(False)
@@ -502,32 +470,26 @@ Public Class dbPrincipal
     ''' parameter by the caller.
     ''' </summary>
     Public Function GeraCodigo()
-        Try
-            Dim cmd3 As New SqlCommand("", CadSis.conn)
-            cmd3.CommandText = "Select count(*) from AFPAI09"
-            cmd3.Connection = CadSis.conn
+        Dim cmd As New SqlCommand("", CadSis.conn)
+        cmd.CommandText = "Select count(*) from AFPAI09"
+        If CadSis.conn.State = ConnectionState.Closed Then
+            CadSis.conn.Open()
+        End If
+        Dim achou As Integer = cmd.ExecuteScalar
+        CadSis.conn.Close()
+        If achou > 0 Then
+            cmd.CommandText = "select max(CHAPA) from AFPAI09"
             If CadSis.conn.State = ConnectionState.Closed Then
                 CadSis.conn.Open()
             End If
-            Dim achou As Integer = cmd3.ExecuteScalar
-            CadSis.conn.Close()
-            If achou > 0 Then
-                cmd3.CommandText = "select max(CHAPA) from AFPAI09"
-                cmd3.Connection = CadSis.conn
-                If CadSis.conn.State = ConnectionState.Closed Then
-                    CadSis.conn.Open()
-                End If
-                ' CHAPA is the highest value in the whole AFPAI09 table plus one, across every
-                ' CODEMP and CODFIRMA. For a largest CHAPA of 57 the new one is 58. The shared
-                ' connection is left open after this query.
-                Dim max As Integer = cmd3.ExecuteScalar() + 1
-                Return max
-            Else
-                Return 1
-            End If
-        Catch ex As Exception
-            Throw
-        End Try
+            ' CHAPA is the highest value in the whole AFPAI09 table plus one, across every
+            ' CODEMP and CODFIRMA. For a largest CHAPA of 57 the new one is 58. The shared
+            ' connection is left open after this query.
+            Dim max As Integer = cmd.ExecuteScalar() + 1
+            Return max
+        Else
+            Return 1
+        End If
     End Function
 
     Public Function LerAgentePublico()
@@ -594,7 +556,6 @@ Public Class dbPrincipal
         resumoFolha.Status = EnumHelper.Status.Pendente
         resumoFolha.StatusDescricao = EnumHelper.Status.Pendente.ToString
         resumoFolhaOrdinariaList.Add(resumoFolha)
-        resumoFolha = New ResumoFolhaOrdinaria()
         ResumoFolhaOrdinariaBusiness.ArrumaGrid(resumoFolhaOrdinariaList)
         CadSis.AtualizaGrid(True)
         Return resumoFolhaOrdinariaList
@@ -691,8 +652,7 @@ Public Class dbPrincipal
                 If parts(0).Length = 0 Then parts(0) = "0"
                 ' Padding happens only when nothing follows the comma, so "12,5" reaches
                 ' FormatNumber with one decimal digit.
-                If parts(1).Length = 0 Then : parts(1) = parts(1).PadRight(casasDecimais, "0")
-                End If
+                If parts(1).Length = 0 Then parts(1) = parts(1).PadRight(casasDecimais, "0")
                 text = parts(0) & "," & parts(1)
             Else
                 If text = "" Then text = "0"

@@ -51,11 +51,11 @@ Public Class HistoricoLotacaoBusiness
     Public Function LerCSV() As List(Of HistoricoLotacao)
         Try
 
-            Dim horitoricoLotacaoList As New List(Of HistoricoLotacao)
+            Dim historicoLotacaoList As New List(Of HistoricoLotacao)
             ' One instance is filled per line, and a new one is created only after it is added to
             ' the list. A skipped header line leaves it untouched, and every added row is a
             ' separate object.
-            Dim horitoricoLotacao As New HistoricoLotacao
+            Dim historicoLotacao As New HistoricoLotacao
 
             Dim info As New FileInfo(MdiPrincipal.OpenFileDialog1.FileName)
             ' Encoding.Default is the system ANSI code page. The header test below needs
@@ -77,88 +77,88 @@ Public Class HistoricoLotacaoBusiness
                     ' Any other first line is read as data.
                     If campos(0) <> "Município" Then
 
-                        horitoricoLotacao.Municipio = campos(0)
+                        historicoLotacao.Municipio = campos(0)
                         ' "N/A" is the placeholder for empty fields. The Cargo choice below checks
                         ' for "N/A" and not "", so the two must stay in step.
-                        If horitoricoLotacao.Municipio = "" Then
-                            horitoricoLotacao.Municipio = "N/A"
+                        If historicoLotacao.Municipio = "" Then
+                            historicoLotacao.Municipio = "N/A"
                         End If
 
-                        horitoricoLotacao.Entidade = campos(1)
-                        If horitoricoLotacao.Entidade = "" Then
-                            horitoricoLotacao.Entidade = "N/A"
+                        historicoLotacao.Entidade = campos(1)
+                        If historicoLotacao.Entidade = "" Then
+                            historicoLotacao.Entidade = "N/A"
                         End If
 
-                        horitoricoLotacao.NomeAgente = campos(2)
-                        If horitoricoLotacao.NomeAgente = "" Then
-                            horitoricoLotacao.NomeAgente = "N/A"
+                        historicoLotacao.NomeAgente = campos(2)
+                        If historicoLotacao.NomeAgente = "" Then
+                            historicoLotacao.NomeAgente = "N/A"
                         End If
 
-                        horitoricoLotacao.CPF = campos(3)
-                        If horitoricoLotacao.CPF = "" Then
-                            horitoricoLotacao.CPF = "N/A"
+                        historicoLotacao.CPF = campos(3)
+                        If historicoLotacao.CPF = "" Then
+                            historicoLotacao.CPF = "N/A"
                         End If
 
-                        horitoricoLotacao.DataExercicio = campos(4)
-                        If horitoricoLotacao.DataExercicio = "" Then
-                            horitoricoLotacao.DataExercicio = "N/A"
+                        historicoLotacao.DataExercicio = campos(4)
+                        If historicoLotacao.DataExercicio = "" Then
+                            historicoLotacao.DataExercicio = "N/A"
                         End If
 
-                        horitoricoLotacao.DataLotacao = campos(5)
-                        If horitoricoLotacao.DataLotacao = "" Then
-                            horitoricoLotacao.DataLotacao = "N/A"
+                        historicoLotacao.DataLotacao = campos(5)
+                        If historicoLotacao.DataLotacao = "" Then
+                            historicoLotacao.DataLotacao = "N/A"
                         End If
 
-                        horitoricoLotacao.NomeCargo = campos(6)
-                        If horitoricoLotacao.NomeCargo = "" Then
-                            horitoricoLotacao.NomeCargo = "N/A"
+                        historicoLotacao.NomeCargo = campos(6)
+                        If historicoLotacao.NomeCargo = "" Then
+                            historicoLotacao.NomeCargo = "N/A"
                         End If
 
-                        horitoricoLotacao.NomeFuncao = campos(7)
-                        If horitoricoLotacao.NomeFuncao = "" Then
-                            horitoricoLotacao.NomeFuncao = "N/A"
+                        historicoLotacao.NomeFuncao = campos(7)
+                        If historicoLotacao.NomeFuncao = "" Then
+                            historicoLotacao.NomeFuncao = "N/A"
                         End If
 
-                        horitoricoLotacao.Data = campos(8)
-                        If horitoricoLotacao.Data = "" Then
-                            horitoricoLotacao.Data = "N/A"
+                        historicoLotacao.Data = campos(8)
+                        If historicoLotacao.Data = "" Then
+                            historicoLotacao.Data = "N/A"
                         End If
 
-                        horitoricoLotacao.Situacao = campos(9)
-                        If horitoricoLotacao.Situacao = "" Then
-                            horitoricoLotacao.Situacao = "N/A"
+                        historicoLotacao.Situacao = campos(9)
+                        If historicoLotacao.Situacao = "" Then
+                            historicoLotacao.Situacao = "N/A"
                         End If
 
                         ' The label is replaced by its numeric code as text. LerBase compares this
                         ' code with L.situacao.
-                        horitoricoLotacao.Situacao = BuscarSituacao(horitoricoLotacao.Situacao)
+                        historicoLotacao.Situacao = BuscarSituacao(historicoLotacao.Situacao)
 
                         ' This strips CPF punctuation to match A9.CPF. For example,
                         ' "111.222.333-44" becomes "11122233344".
-                        horitoricoLotacao.CPF = horitoricoLotacao.CPF.Replace(".", "")
-                        horitoricoLotacao.CPF = horitoricoLotacao.CPF.Replace("-", "")
+                        historicoLotacao.CPF = historicoLotacao.CPF.Replace(".", "")
+                        historicoLotacao.CPF = historicoLotacao.CPF.Replace("-", "")
 
                         Dim DataExercicio As String = ""
                         ' CDate parses with the current culture. An empty date became "N/A" above,
                         ' which CDate cannot parse, so it stays "" and the row matches nothing. The
                         ' "yyyy-MM-dd HH:mm:ss" text is what the count query compares against
                         ' DTEXERCICIO, DTLOTACAO and DTHISTORICO.
-                        If horitoricoLotacao.DataExercicio <> "N/A" Then DataExercicio = CDate(horitoricoLotacao.DataExercicio).ToString("yyyy-MM-dd HH:mm:ss")
+                        If historicoLotacao.DataExercicio <> "N/A" Then DataExercicio = CDate(historicoLotacao.DataExercicio).ToString("yyyy-MM-dd HH:mm:ss")
 
                         Dim DataLotacao As String = ""
-                        If horitoricoLotacao.DataLotacao <> "N/A" Then DataLotacao = CDate(horitoricoLotacao.DataLotacao).ToString("yyyy-MM-dd HH:mm:ss")
+                        If historicoLotacao.DataLotacao <> "N/A" Then DataLotacao = CDate(historicoLotacao.DataLotacao).ToString("yyyy-MM-dd HH:mm:ss")
 
                         Dim DataHistorico As String = ""
-                        If horitoricoLotacao.Data <> "N/A" Then DataHistorico = CDate(horitoricoLotacao.Data).ToString("yyyy-MM-dd HH:mm:ss")
+                        If historicoLotacao.Data <> "N/A" Then DataHistorico = CDate(historicoLotacao.Data).ToString("yyyy-MM-dd HH:mm:ss")
 
                         ' The function name wins over the position name. When both are "N/A",
                         ' Cargo stays "" and the count only matches rows whose DESCRICAO equals
                         ' "".
                         Dim Cargo As String = ""
-                        If horitoricoLotacao.NomeFuncao <> "N/A" Then
-                            Cargo = horitoricoLotacao.NomeFuncao
-                        ElseIf horitoricoLotacao.NomeCargo <> "N/A" Then
-                            Cargo = horitoricoLotacao.NomeCargo
+                        If historicoLotacao.NomeFuncao <> "N/A" Then
+                            Cargo = historicoLotacao.NomeFuncao
+                        ElseIf historicoLotacao.NomeCargo <> "N/A" Then
+                            Cargo = historicoLotacao.NomeCargo
                         End If
 
                         Dim Contagem As Integer
@@ -188,7 +188,7 @@ Public Class HistoricoLotacaoBusiness
                                 " AND A6.DESCRICAO = @Cargo" &
                                 " AND A6.ANO =" & CadSis.Ano &
                                 " AND A6.MES =" & CadSis.Mes,
-                                New With {.CPF = horitoricoLotacao.CPF, .DataExercicio = DataExercicio, .DataLotacao = DataLotacao,
+                                New With {.CPF = historicoLotacao.CPF, .DataExercicio = DataExercicio, .DataLotacao = DataLotacao,
                                           .DataHistorico = DataHistorico, .Cargo = Cargo}).FirstOrDefault
 
                         ' This fetches only the first history row for the CPF, whatever its dates
@@ -212,20 +212,20 @@ Public Class HistoricoLotacaoBusiness
                     " AND A9.CPF = @CPF" &
                     " AND A6.ANO =" & CadSis.Ano &
                     " AND A6.MES =" & CadSis.Mes,
-                    New With {.CPF = horitoricoLotacao.CPF}).FirstOrDefault
+                    New With {.CPF = historicoLotacao.CPF}).FirstOrDefault
 
-                        If horitoricoLotacao.NomeFuncao <> "N/A" Then
-                            horitoricoLotacao.NomeCargoFuncao = horitoricoLotacao.NomeFuncao
-                        ElseIf horitoricoLotacao.NomeCargo <> "N/A" Then
-                            horitoricoLotacao.NomeCargoFuncao = horitoricoLotacao.NomeCargo
+                        If historicoLotacao.NomeFuncao <> "N/A" Then
+                            historicoLotacao.NomeCargoFuncao = historicoLotacao.NomeFuncao
+                        ElseIf historicoLotacao.NomeCargo <> "N/A" Then
+                            historicoLotacao.NomeCargoFuncao = historicoLotacao.NomeCargo
                         End If
 
                         ' Both branches add one, so CadSis.Total counts inconsistent rows. LerCSV
                         ' never resets it, so it keeps accumulating across reads.
                         If Contagem = 0 Then
-                            horitoricoLotacao.Status = EnumHelper.Status.Inconsistente
-                            horitoricoLotacao.StatusDescricao = EnumHelper.Status.Inconsistente.ToString()
-                            horitoricoLotacao.Image = My.Resources.cancel_blue
+                            historicoLotacao.Status = EnumHelper.Status.Inconsistente
+                            historicoLotacao.StatusDescricao = EnumHelper.Status.Inconsistente.ToString()
+                            historicoLotacao.Image = My.Resources.cancel_blue
                             If CadSis.Total = 0 Then
                                 CadSis.Total = 1
                             Else
@@ -233,18 +233,18 @@ Public Class HistoricoLotacaoBusiness
                             End If
 
                         Else
-                            horitoricoLotacao.Status = EnumHelper.Status.Enviado
-                            horitoricoLotacao.StatusDescricao = EnumHelper.Status.Enviado.ToString()
-                            horitoricoLotacao.Image = My.Resources.ok
+                            historicoLotacao.Status = EnumHelper.Status.Enviado
+                            historicoLotacao.StatusDescricao = EnumHelper.Status.Enviado.ToString()
+                            historicoLotacao.Image = My.Resources.ok
 
                             ' Chapa is set only for Enviado rows. Inconsistent file rows keep
                             ' whatever default HistoricoLotacao gives it.
-                            horitoricoLotacao.Chapa = data.CHAPA
+                            historicoLotacao.Chapa = data.CHAPA
                         End If
 
 
-                        horitoricoLotacaoList.Add(horitoricoLotacao)
-                        horitoricoLotacao = New HistoricoLotacao
+                        historicoLotacaoList.Add(historicoLotacao)
+                        historicoLotacao = New HistoricoLotacao
 
                     End If
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
@@ -263,7 +263,7 @@ Public Class HistoricoLotacaoBusiness
             Application.DoEvents()
             MdiPrincipal.pbLoading.Visible = False
 
-            Return horitoricoLotacaoList
+            Return historicoLotacaoList
 
         Catch ex As Exception
             MsgBox("Erro ao Ler CSV do Histórico de Lotação. Favor informar a EldeVan!", MsgBoxStyle.Critical)

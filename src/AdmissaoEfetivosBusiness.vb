@@ -615,7 +615,7 @@ Public Class AdmissaoEfetivosBusiness
                 ' Validation runs only when the XSD for CadSis.Ano is present in the user's
                 ' profile folder. Without it the file stays written but unchecked.
                 If File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD") Then
-                    Dim errosValidacao As String = CadSis.LoadValidatedXDocument(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD")
+                    Dim errosValidacao As String = CadSis.ValidaXML(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_ADMISSAO_EFETIVOS_" & CadSis.Ano & "_A.XSD")
 
                     ' A non-empty string holds the validation messages. The file remains on disk
                     ' either way.

@@ -470,7 +470,7 @@ Public Class AposentadoPensionistaBusiness
                 If IO.File.Exists(caminhoXsdPadrao) Then
                     ' An empty string means the document passed the schema. Any other value is the
                     ' message to show.
-                    Dim erroValidacao As String = CadSis.LoadValidatedXDocument(caminhoArquivoXML, caminhoXsdPadrao)
+                    Dim erroValidacao As String = CadSis.ValidaXML(caminhoArquivoXML, caminhoXsdPadrao)
                     If erroValidacao <> "" Then
                         MsgBox(erroValidacao, MsgBoxStyle.Exclamation)
                         .lblTexto.Text = "Arquivo XML gerado com erros!"

@@ -113,7 +113,7 @@ Public Module CadSis
     ''' Validates the XML file against the XSD. Nothing (equal to "") when valid, otherwise the
     ''' message listing the errors.
     ''' </summary>
-    Public Function LoadValidatedXDocument(arquivoXml As String, arquivoXsd As String) As String
+    Public Function ValidaXML(arquivoXml As String, arquivoXsd As String) As String
         Dim schemas As New XmlSchemaSet()
         schemas.Add(Nothing, arquivoXsd)
         Dim erros As New XmlValidationErrorBuilder()

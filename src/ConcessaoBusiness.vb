@@ -273,7 +273,7 @@ Public Class ConcessaoBusiness
             ' validated.
             If System.IO.File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\concessaoreajuste\AUDESP_CONCESSAOREAJUSTE_AP_" & CadSis.Ano + 1 & "_A.XSD") Then
                 Dim msgErro As String
-                msgErro = CadSis.LoadValidatedXDocument(sFilePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\concessaoreajuste\AUDESP_CONCESSAOREAJUSTE_AP_" & CadSis.Ano + 1 & "_A.XSD")
+                msgErro = CadSis.ValidaXML(sFilePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\concessaoreajuste\AUDESP_CONCESSAOREAJUSTE_AP_" & CadSis.Ano + 1 & "_A.XSD")
 
                 If msgErro <> "" Then
                     MsgBox(msgErro, MsgBoxStyle.Exclamation)

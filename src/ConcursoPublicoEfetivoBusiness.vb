@@ -996,7 +996,7 @@ Public Class ConcursoPublicoEfetivoBusiness
                 ' Validation runs only when the XSD for this year exists under the current Windows
                 ' user's profile. The file stays on disk in every outcome.
                 If IO.File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD") Then
-                    Dim errosValidacao = CadSis.LoadValidatedXDocument(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD")
+                    Dim errosValidacao = CadSis.ValidaXML(caminhoArquivo, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_EFETIVO_" & CadSis.Ano & "_A.XSD")
                     ' A non-empty result is shown to the user as the validation message, and the
                     ' status label reports errors.
                     If errosValidacao <> "" Then

@@ -1123,9 +1123,9 @@ Public Class ConcursoPublicoTemporarioBusiness
                 ' path. If the schema is missing, the file stays on disk unvalidated and only a
                 ' warning is shown.
                 If System.IO.File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_TEMPORARIO_" & CadSis.Ano & "_A.XSD") = True Then
-                    Dim errosValidacao As String = CadSis.LoadValidatedXDocument(caminho, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_TEMPORARIO_" & CadSis.Ano & "_A.XSD")
+                    Dim errosValidacao As String = CadSis.ValidaXML(caminho, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_CONCURSO_PUBLICO_TEMPORARIO_" & CadSis.Ano & "_A.XSD")
 
-                    ' An empty string from LoadValidatedXDocument is treated as success. Any other
+                    ' An empty string from ValidaXML is treated as success. Any other
                     ' text is shown to the user as the list of validation errors.
                     If errosValidacao <> "" Then
                         MsgBox(errosValidacao, MsgBoxStyle.Exclamation)

@@ -759,10 +759,10 @@ Public Class ContTempSemProcSelBusiness
 
                 ' The XSD is looked up in the current user's coletor folder for CadSis.Ano, the
                 ' same file named in schemaLocation. When it is missing, the generated file stays
-                ' on disk unvalidated. The text returned by LoadValidatedXDocument is shown as
+                ' on disk unvalidated. The text returned by ValidaXML is shown as
                 ' errors, and an empty result counts as valid.
                 If File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_CONTRATACAO_TEMPORARIOS_SEM_PROCESSO_SELETIVO_" & CadSis.Ano & "_A.XSD") Then
-                    Dim Erros As String = CadSis.LoadValidatedXDocument(fullPath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_CONTRATACAO_TEMPORARIOS_SEM_PROCESSO_SELETIVO_" & CadSis.Ano & "_A.XSD")
+                    Dim Erros As String = CadSis.ValidaXML(fullPath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\admissao\AUDESP_CONTRATACAO_TEMPORARIOS_SEM_PROCESSO_SELETIVO_" & CadSis.Ano & "_A.XSD")
                     If Not Erros = "" Then
                         MsgBox(Erros, MsgBoxStyle.Exclamation)
                         .lblTexto.Text = "Arquivo XML gerado com erros!"

@@ -1459,8 +1459,8 @@ Public Class FolhaSuplementarBusiness : Inherits Connection
                 ' as the schemaLocation. If the file is missing, for example for a year with no
                 ' schema installed, the XML is still kept and only a warning is shown.
                 If File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD") Then
-                    Dim erroValidacao As String = CadSis.LoadValidatedXDocument(filePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD")
-                    ' An empty string back from LoadValidatedXDocument is treated as success. Any
+                    Dim erroValidacao As String = CadSis.ValidaXML(filePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\folhasuplementar\AUDESP_FOLHA_SUPLEMENTAR_AGENTE_PUBLICO_" & CadSis.Ano & "_A.XSD")
+                    ' An empty string back from ValidaXML is treated as success. Any
                     ' other text is shown to the user as the validation messages, and the file
                     ' stays on disk either way.
                     If erroValidacao <> "" Then

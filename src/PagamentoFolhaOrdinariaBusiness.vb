@@ -1035,7 +1035,7 @@ proximo:
                 "AUDESP_PAGAMENTO_FOLHA_ORDINARIA_AGENTE_PUBLICO_" & Ano & "_A.XSD"
 
             If File.Exists(caminhoXSD) Then
-                Dim erroValidacao As String = CadSis.LoadValidatedXDocument(arquivoXML, caminhoXSD)
+                Dim erroValidacao As String = CadSis.ValidaXML(arquivoXML, caminhoXSD)
 
                 If erroValidacao <> "" Then
                     MsgBox(erroValidacao, vbExclamation)

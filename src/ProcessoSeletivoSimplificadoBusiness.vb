@@ -673,7 +673,7 @@ Public Class ProcessoSeletivoSimplificadoBusiness
                 ' warned.
                 If File.Exists("C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_PROCESSO_SELETIVO_SIMPLIFICADO_" & CadSis.Ano & "_A.XSD") Then
 
-                    Dim validacao_erro As String = CadSis.LoadValidatedXDocument(xmlFilePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_PROCESSO_SELETIVO_SIMPLIFICADO_" & CadSis.Ano & "_A.XSD")
+                    Dim validacao_erro As String = CadSis.ValidaXML(xmlFilePath, "C:\Users\" & Environment.UserName & "\.coletor\cfg\Parametros\xsd\processoselecao\AUDESP_PROCESSO_SELETIVO_SIMPLIFICADO_" & CadSis.Ano & "_A.XSD")
 
                     ' A non-empty string means the schema reported errors. The file stays on disk
                     ' in both cases.

@@ -26,7 +26,7 @@ Partial Public Class MdiPrincipal
             Dim ListaLotacaoHistorico As New List(Of FolhaOrdinaria)
             Dim LotacaoHistorico As New FolhaOrdinaria
             Dim FolhaVerificada As New List(Of FolhaOrdinaria)
-            Dim FolhaErro As New List(Of FolhaOrdinaria)
+            Dim FolhaPensionista As New List(Of FolhaOrdinaria)
             Dim Funcionario As New Funcionario
             Dim RetornoFuncionario As New List(Of Funcionario)
             Dim ConsultaAudesp = New FolhaOrdinariaBusiness().VerificaAudesp
@@ -755,7 +755,7 @@ Proximo:
                                     ' Pensioner and retiree rows are collected in this list and
                                     ' appended after the staff rows in the grid. Being added here
                                     ' does not mark a row as failed.
-                                    FolhaErro.Add(FolhaOrdinaria)
+                                    FolhaPensionista.Add(FolhaOrdinaria)
                                 End If
                             End If
                         End If
@@ -771,7 +771,7 @@ ProximoPensionista:
             ' Status 2.
             FolhaGrid = New List(Of FolhaOrdinaria)
             FolhaGrid.AddRange(FolhaVerificada)
-            FolhaGrid.AddRange(FolhaErro)
+            FolhaGrid.AddRange(FolhaPensionista)
             For Each item In FolhaGrid
                 item.Status = 2
                 item.StatusDescricao = EnumHelper.Status.Pendente.ToString
@@ -804,7 +804,7 @@ ProximoPensionista:
             Return Nothing
         End Try
 ' Every GoTo FolhaErro lands here, outside the Try, and the function returns Nothing, so the run
-' stops at the first failing record. This label is not the FolhaErro list.
+' stops at the first failing record.
 FolhaErro:
     End Function
 

@@ -773,12 +773,12 @@ ProximoPensionista:
             FolhaGrid.AddRange(FolhaVerificada)
             FolhaGrid.AddRange(FolhaPensionista)
             For Each item In FolhaGrid
-                item.Status = 2
+                item.Status = EnumHelper.Status.Pendente
                 item.StatusDescricao = EnumHelper.Status.Pendente.ToString
             Next
 
             If ListaLotacaoHistorico.Count > 0 Then
-                MsgBox("Foram encontradas: " & CStr(ListaLotacaoHistorico.Count) & " especificações Lotação/Historico de Lotação dos funcionário!", vbInformation)
+                MsgBox("Foram encontradas: " & ListaLotacaoHistorico.Count & " especificações Lotação/Historico de Lotação dos funcionário!", vbInformation)
                 Dim report As New StiReport
 
                 report.Load(Application.StartupPath + "\relatorios\" + "registros_ErroLotacaoHistorico.mrt")

@@ -65,8 +65,8 @@ Partial Public Class MdiPrincipal
                     ' For Ativid "3" the employee is kept only when VerificaAfastamento returns a
                     ' record. Otherwise the employee is skipped without an error.
                     If Funcionario.Ativid = "3" Then 'Verifica se o Funcionario está afastado
-                        Dim Afa = New FolhaOrdinariaBusiness().VerificaAfastamento(Funcionario)
-                        If Afa Is Nothing Then
+                        Dim Afastamento = New FolhaOrdinariaBusiness().VerificaAfastamento(Funcionario)
+                        If Afastamento Is Nothing Then
                             GoTo Proximo
                         End If
                     End If
@@ -269,10 +269,10 @@ Partial Public Class MdiPrincipal
                         FolhaOrdinaria.RegimeJuridico = CInt(Funcionario.RegimeJuridico)
                         Application.DoEvents()
                         If Not FolhaOrdinaria.Apo = "S" Then ' Ativo
-                            Dim Lota = New FolhaOrdinariaBusiness().Lotacao(Funcionario)
+                            Dim LotacaoAtual = New FolhaOrdinariaBusiness().Lotacao(Funcionario)
 
-                            If Not Lota Is Nothing Then
-                                FolhaOrdinaria.Situacao = Lota.SITUACAO
+                            If Not LotacaoAtual Is Nothing Then
+                                FolhaOrdinaria.Situacao = LotacaoAtual.SITUACAO
                             End If
                             FolhaOrdinaria.Tipo = 2
 

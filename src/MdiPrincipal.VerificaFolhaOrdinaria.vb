@@ -303,26 +303,20 @@ Partial Public Class MdiPrincipal
                         ' The checkboxes are read again for each employee, and DoEvents processes
                         ' form input between those reads.
                         If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then 'Mensal e Rescisão
-                            Dim Vencimento = New FolhaOrdinariaBusiness().CalculoMensalRescisorioVencimento(Funcionario)
-                            FolhaOrdinaria.Vencimento = Vencimento
+                            FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoMensalRescisorioVencimento(Funcionario)
                         ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then ' Mensal
-                            Dim Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimento(Funcionario)
-                            FolhaOrdinaria.Vencimento = Vencimento
+                            FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimento(Funcionario)
                         ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                            Dim Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimento(Funcionario)
-                            FolhaOrdinaria.Vencimento = Vencimento
+                            FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimento(Funcionario)
                         End If
 
                         Application.DoEvents()
                         If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then 'Mensal e Rescisão
-                            Dim Desconto = New FolhaOrdinariaBusiness().CalculoMensalRescisorioDesconto(Funcionario)
-                            FolhaOrdinaria.Desconto = Desconto
+                            FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoMensalRescisorioDesconto(Funcionario)
                         ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then ' Mensal
-                            Dim Desconto = New FolhaOrdinariaBusiness().CalculoMensalDesconto(Funcionario)
-                            FolhaOrdinaria.Desconto = Desconto
+                            FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoMensalDesconto(Funcionario)
                         ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                            Dim Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDesconto(Funcionario)
-                            FolhaOrdinaria.Desconto = Desconto
+                            FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDesconto(Funcionario)
                         End If
                         ' Rows with neither earnings nor deductions are dropped before their items
                         ' are checked. For example, Vencimento 3000 and Desconto 750 give Liquido
@@ -618,25 +612,19 @@ Proximo:
                                 End If
 
                                 If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then 'Mensal e Rescisão
-                                    Dim Vencimento = New FolhaOrdinariaBusiness().CalculoMenResVencimentoPensionista(Funcionario)
-                                    FolhaOrdinaria.Vencimento = Vencimento
+                                    FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoMenResVencimentoPensionista(Funcionario)
                                 ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then ' Mensal
-                                    Dim Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimentoPensionista(Funcionario)
-                                    FolhaOrdinaria.Vencimento = Vencimento
+                                    FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimentoPensionista(Funcionario)
                                 ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                                    Dim Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimentoPensionista(Funcionario)
-                                    FolhaOrdinaria.Vencimento = Vencimento
+                                    FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimentoPensionista(Funcionario)
                                 End If
 
                                 If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then 'Mensal e Rescisão
-                                    Dim Desconto = New FolhaOrdinariaBusiness().CalculoMenResDescontoPensionista(Funcionario)
-                                    FolhaOrdinaria.Desconto = Desconto
+                                    FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoMenResDescontoPensionista(Funcionario)
                                 ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then ' Mensal
-                                    Dim Desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(Funcionario)
-                                    FolhaOrdinaria.Desconto = Desconto
+                                    FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(Funcionario)
                                 ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                                    Dim Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(Funcionario)
-                                    FolhaOrdinaria.Desconto = Desconto
+                                    FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(Funcionario)
                                 End If
 
                                 ' Continue For skips the ProximoPensionista label, so the bar is

@@ -284,31 +284,23 @@ Partial Public Class MdiPrincipal
                     folha.ProcessoJudicial = IIf(Not IsNothing(funcionario.Processo), funcionario.Processo, "")
 
                     If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then
-                        Dim vencimento = New FolhaSuplementarBusiness().CalculoMensalRescisorioVencimento(funcionario)
-                        folha.Vencimento = vencimento
+                        folha.Vencimento = New FolhaSuplementarBusiness().CalculoMensalRescisorioVencimento(funcionario)
                     ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then
-                        Dim vencimento = New FolhaSuplementarBusiness().CalculoMensalVencimento(funcionario)
-                        folha.Vencimento = vencimento
+                        folha.Vencimento = New FolhaSuplementarBusiness().CalculoMensalVencimento(funcionario)
                     ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then
-                        Dim vencimento = New FolhaSuplementarBusiness().CalculoRescisorioVencimento(funcionario)
-                        folha.Vencimento = vencimento
+                        folha.Vencimento = New FolhaSuplementarBusiness().CalculoRescisorioVencimento(funcionario)
                     ElseIf decimoTerceiroCheckBox.Checked = True Then
-                        Dim vencimento = New FolhaSuplementarBusiness().CalculoDecimoTerceiroVencimento(funcionario)
-                        folha.Vencimento = vencimento
+                        folha.Vencimento = New FolhaSuplementarBusiness().CalculoDecimoTerceiroVencimento(funcionario)
                     End If
 
                     If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then
-                        Dim desconto = New FolhaSuplementarBusiness().CalculoMensalRescisorioDesconto(funcionario)
-                        folha.Desconto = desconto
+                        folha.Desconto = New FolhaSuplementarBusiness().CalculoMensalRescisorioDesconto(funcionario)
                     ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then
-                        Dim desconto = New FolhaSuplementarBusiness().CalculoMensalDesconto(funcionario)
-                        folha.Desconto = desconto
+                        folha.Desconto = New FolhaSuplementarBusiness().CalculoMensalDesconto(funcionario)
                     ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then
-                        Dim desconto = New FolhaSuplementarBusiness().CalculoRescisorioDesconto(funcionario)
-                        folha.Desconto = desconto
+                        folha.Desconto = New FolhaSuplementarBusiness().CalculoRescisorioDesconto(funcionario)
                     ElseIf decimoTerceiroCheckBox.Checked = True Then
-                        Dim desconto = New FolhaSuplementarBusiness().CalculoDecimoTerceiroDesconto(funcionario)
-                        folha.Desconto = desconto
+                        folha.Desconto = New FolhaSuplementarBusiness().CalculoDecimoTerceiroDesconto(funcionario)
                     End If
                     ' For example, Vencimento 3000.00 and Desconto 450.00 give Liquido 2550.00,
                     ' which starts as ValorPagto. If the bank code is zero, the 2550.00 moves to
@@ -593,31 +585,23 @@ next_record:
                     End If
 
                     If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then
-                        Dim vencimento = New FolhaSuplementarBusiness().CalculoMenResVencimentoPensionista(funcionario)
-                        folha.Vencimento = vencimento
+                        folha.Vencimento = New FolhaSuplementarBusiness().CalculoMenResVencimentoPensionista(funcionario)
                     ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then
-                        Dim vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimentoPensionista(funcionario)
-                        folha.Vencimento = vencimento
+                        folha.Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimentoPensionista(funcionario)
                     ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then
-                        Dim vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimentoPensionista(funcionario)
-                        folha.Vencimento = vencimento
+                        folha.Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimentoPensionista(funcionario)
                     ElseIf decimoTerceiroCheckBox.Checked = True Then
-                        Dim vencimento = New FolhaSuplementarBusiness().CalculoDecimoTerceiroVencimentoPensionista(funcionario)
-                        folha.Vencimento = vencimento
+                        folha.Vencimento = New FolhaSuplementarBusiness().CalculoDecimoTerceiroVencimentoPensionista(funcionario)
                     End If
 
                     If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then
-                        Dim desconto = New FolhaOrdinariaBusiness().CalculoMenResDescontoPensionista(funcionario)
-                        folha.Desconto = desconto
+                        folha.Desconto = New FolhaOrdinariaBusiness().CalculoMenResDescontoPensionista(funcionario)
                     ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then
-                        Dim desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(funcionario)
-                        folha.Desconto = desconto
+                        folha.Desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(funcionario)
                     ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then
-                        Dim desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(funcionario)
-                        folha.Desconto = desconto
+                        folha.Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(funcionario)
                     ElseIf decimoTerceiroCheckBox.Checked = True Then
-                        Dim desconto = New FolhaSuplementarBusiness().CalculoDecimoTerceiroDescontoPensionista(funcionario)
-                        folha.Desconto = desconto
+                        folha.Desconto = New FolhaSuplementarBusiness().CalculoDecimoTerceiroDescontoPensionista(funcionario)
                     End If
 
                     folha.Liquido = folha.Vencimento - folha.Desconto

@@ -6,9 +6,7 @@ Partial Public Class MdiPrincipal
     Inherits System.Windows.Forms.Form
 
     Private Sub MdiPrincipal_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim appVersion As Version = My.Application.Info.Version()
         versaoLabel.Text = "Versão: " & My.Application.Info.Version.ToString()
-        appVersion = Nothing
 
         GetCommandLineArgs()
         ''CONFIGURAR TAMANHO DO DESKTOP

@@ -566,7 +566,7 @@ Partial Public Class MdiPrincipal
         Dim formulario As New AudespForm
         ' The dialog result is not used. Closing the dialog has no effect on the main form's
         ' state.
-        Dim resultado = formulario.ShowDialog()
+        formulario.ShowDialog()
 
     End Sub
 

@@ -606,7 +606,6 @@ next_record:
 
                     folha.Liquido = folha.Vencimento - folha.Desconto
                     folha.ValorPagto = folha.Liquido
-                    folha.ValorPagto = folha.ValorPagto
                     folha.ValorPagtoOutra = "0.00"
 
 

@@ -17,7 +17,6 @@ Partial Public Class MdiPrincipal
 
 
             Dim TipoEntidade, Entidade As String
-            Dim funcprin As New Funcionario
 
             TipoEntidade = "" : Entidade = ""
             ' ent can be Nothing. In that case both values stay as empty strings and none of the
@@ -122,7 +121,6 @@ Partial Public Class MdiPrincipal
                 Dim [rem] As New RemuneracaoAgentePoliticos
 
                 For Each func In lista
-                    funcprin = func
                     ' Only the first two characters of the political office code are exported. The
                     ' same value is set again before each Add.
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)

@@ -49,7 +49,7 @@ Partial Public Class MdiPrincipal
     Dim pensaoList As New List(Of Pensao)
     Dim resumoFolhaOrdinariaList As New List(Of ResumoFolhaOrdinaria)
     Dim resumoList As New List(Of ResumoFolhaOrdinaria)
-    Dim sql As Object = ""
+    Dim sql As String = ""
 
     ''' <summary>
     ''' InitializeComponent creates the form's controls, so it must run before any code reads them.

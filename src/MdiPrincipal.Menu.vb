@@ -17,14 +17,12 @@ Partial Public Class MdiPrincipal
         Me.Size = Screen.PrimaryScreen.WorkingArea.Size
 
 
-        Dim DB As Object
-
-        DB = CONECTA_SQL()
+        Dim resultadoConexao As String = CONECTA_SQL()
         ' CONECTA_SQL is compared as text. "ERRADO" only shows a message and "CONFIG" opens the
         ' settings modally. Load continues with the rest of the setup in every case.
-        If DB = "ERRADO" Then
+        If resultadoConexao = "ERRADO" Then
             MsgBox("ERRO DE CONEXÃO")
-        ElseIf DB = "CONFIG" Then
+        ElseIf resultadoConexao = "CONFIG" Then
             FrmConfiguracao.ShowDialog()
         End If
         lblTexto.Visible = False

@@ -19,12 +19,12 @@ Partial Public Class MdiPrincipal
             Dim TipoEntidade, Entidade As String
 
             TipoEntidade = "" : Entidade = ""
-            ' ent can be Nothing. In that case both values stay as empty strings and none of the
+            ' audesp can be Nothing. In that case both values stay as empty strings and none of the
             ' entity-type branches match.
-            Dim ent = New RemuneracaoAgentePoliticosBusiness().VerificaAudesp()
-            If ent IsNot Nothing Then
-                TipoEntidade = ent.TipoEntidade
-                Entidade = ent.Codigo
+            Dim audesp = New RemuneracaoAgentePoliticosBusiness().VerificaAudesp()
+            If audesp IsNot Nothing Then
+                TipoEntidade = audesp.TipoEntidade
+                Entidade = audesp.Codigo
             End If
 
             Dim lista As New List(Of Funcionario)
@@ -32,41 +32,41 @@ Partial Public Class MdiPrincipal
             If TipoEntidade = 1 Then
                 Dim item = New RemuneracaoAgentePoliticosBusiness().VerificaItem()
                 If item.Count = 0 Then MsgBox("Não foi encontrado nenhum item parametrizado com código de tabela 27 - Faltas, se já existe apenas redefina o código da tabela!", MsgBoxStyle.Information) : Return Nothing
-                Dim lisfunc = New RemuneracaoAgentePoliticosBusiness().CargoPolitico1()
-                Dim list As String = ""
-                For Each l In lisfunc
-                    list = list & l.codigo & ", "
+                Dim agentes = New RemuneracaoAgentePoliticosBusiness().CargoPolitico1()
+                Dim codigos As String = ""
+                For Each agente In agentes
+                    codigos = codigos & agente.codigo & ", "
                 Next
                 ' The trailing ", " is cut only when the list is non-empty, because Mid with a
                 ' length of Len - 2 on an empty string would get a negative length. Example: "12,
                 ' 15, " becomes "12, 15".
-                If list <> "" Then list = "Funcionários: " + Mid(list, 1, Len(list) - 2)
+                If codigos <> "" Then codigos = "Funcionários: " + Mid(codigos, 1, Len(codigos) - 2)
                 ' The entity must have exactly one mayor. Zero or more than one stops the export
                 ' and lists the codes found.
-                If lisfunc.Count <> 1 Then MsgBox("Foram encontrados " & lisfunc.Count & " agentes com o cargo político 1 - Prefeito Municipal, selecione 1 (um) agente! " & list & ".", MsgBoxStyle.Information) : Return Nothing
-                lisfunc = New RemuneracaoAgentePoliticosBusiness().CargoPolitico2()
+                If agentes.Count <> 1 Then MsgBox("Foram encontrados " & agentes.Count & " agentes com o cargo político 1 - Prefeito Municipal, selecione 1 (um) agente! " & codigos & ".", MsgBoxStyle.Information) : Return Nothing
+                agentes = New RemuneracaoAgentePoliticosBusiness().CargoPolitico2()
 
-                list = ""
-                For Each l In lisfunc
-                    list = list & l.codigo & ", "
+                codigos = ""
+                For Each agente In agentes
+                    codigos = codigos & agente.codigo & ", "
                 Next
-                If list <> "" Then list = "Funcionários: " + Mid(list, 1, Len(list) - 2)
+                If codigos <> "" Then codigos = "Funcionários: " + Mid(codigos, 1, Len(codigos) - 2)
                 ' For the vice-mayor, zero is accepted only if the user confirms it. More than one
                 ' always stops the export.
-                If lisfunc.Count <> 1 Then
-                    If lisfunc.Count = 0 Then
+                If agentes.Count <> 1 Then
+                    If agentes.Count = 0 Then
                         If MsgBox("Confirma que a entidade não possui VICE-PREFEITO?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.No Then
-                            MsgBox("Foram encontrados " & lisfunc.Count & " agentes com o cargo político 2 - Vice-Prefeito, selecione 1 (um) agente! " & list & "", MsgBoxStyle.Information) : Return Nothing
+                            MsgBox("Foram encontrados " & agentes.Count & " agentes com o cargo político 2 - Vice-Prefeito, selecione 1 (um) agente! " & codigos & "", MsgBoxStyle.Information) : Return Nothing
                         End If
                     Else
-                        MsgBox("Foram encontrados " & lisfunc.Count & " agentes com o cargo político 2 - Vice-Prefeito, selecione 1 (um) agente! " & list & "", MsgBoxStyle.Information) : Return Nothing
+                        MsgBox("Foram encontrados " & agentes.Count & " agentes com o cargo político 2 - Vice-Prefeito, selecione 1 (um) agente! " & codigos & "", MsgBoxStyle.Information) : Return Nothing
                     End If
 
                 End If
 
-                lisfunc = New RemuneracaoAgentePoliticosBusiness().CargoPolitico3()
+                agentes = New RemuneracaoAgentePoliticosBusiness().CargoPolitico3()
                 ' Having no secretaries only produces a warning, and processing continues.
-                If lisfunc.Count = 0 Then MsgBox("Não foi encontrado nenhum agente com o cargo político 3 - Secretário Municipal!", MsgBoxStyle.Information)
+                If agentes.Count = 0 Then MsgBox("Não foi encontrado nenhum agente com o cargo político 3 - Secretário Municipal!", MsgBoxStyle.Information)
                 lista = New RemuneracaoAgentePoliticosBusiness().Prefeitura()
 
             ElseIf TipoEntidade = 2 Then
@@ -74,24 +74,24 @@ Partial Public Class MdiPrincipal
                 ' Exit Function returns Nothing here, just like Return Nothing in the first
                 ' branch.
                 If item.Count = 0 Then MsgBox("Não foi encontrado nenhum item parametrizado com código de tabela 27 - Faltas, se já existe apenas redefina o código da tabela!", MsgBoxStyle.Information) : Exit Function
-                Dim lisfunc = New RemuneracaoAgentePoliticosBusiness().CargoPolitico4()
+                Dim agentes = New RemuneracaoAgentePoliticosBusiness().CargoPolitico4()
                 ' The chamber must have exactly one president.
-                If lisfunc.Count <> 1 Then MsgBox("Foram encontrados " & lisfunc.Count & " agentes com o cargo político 4 - Presidente da Câmara Municipal, selecione 1 (um)!", MsgBoxStyle.Information) : Exit Function
+                If agentes.Count <> 1 Then MsgBox("Foram encontrados " & agentes.Count & " agentes com o cargo político 4 - Presidente da Câmara Municipal, selecione 1 (um)!", MsgBoxStyle.Information) : Exit Function
 
-                lisfunc = New RemuneracaoAgentePoliticosBusiness().CargoPolitico5()
-                Dim verec As String = ""
-                For Each l In lisfunc
-                    verec = verec & l.codigo & ", "
+                agentes = New RemuneracaoAgentePoliticosBusiness().CargoPolitico5()
+                Dim codigos As String = ""
+                For Each agente In agentes
+                    codigos = codigos & agente.codigo & ", "
                 Next
-                If verec <> "" Then verec = "Funcionários: " + Mid(verec, 1, Len(verec) - 2)
+                If codigos <> "" Then codigos = "Funcionários: " + Mid(codigos, 1, Len(codigos) - 2)
                 ' Exactly 8 councillors are required. For company code 33 a different count only
                 ' shows a message and the export continues.
-                If lisfunc.Count <> 8 Then
+                If agentes.Count <> 8 Then
                     If CadSis.CodEmp = 33 Then
-                        MsgBox("Foram encontrados " & lisfunc.Count & " agentes com o cargo político 5 - Vereador.", MsgBoxStyle.Information)
+                        MsgBox("Foram encontrados " & agentes.Count & " agentes com o cargo político 5 - Vereador.", MsgBoxStyle.Information)
 
                     Else
-                        MsgBox("Foram encontrados " & lisfunc.Count & " agentes com o cargo político 5 - Vereador, selecione os 8 (oito) vereadores, conforme dispõe o Art. 29, inciso IV, alínea a) da CF/88, para municípios de até 15.000 (quinze mil) habitantes! " & vbCrLf & verec, MsgBoxStyle.Information)
+                        MsgBox("Foram encontrados " & agentes.Count & " agentes com o cargo político 5 - Vereador, selecione os 8 (oito) vereadores, conforme dispõe o Art. 29, inciso IV, alínea a) da CF/88, para municípios de até 15.000 (quinze mil) habitantes! " & vbCrLf & codigos, MsgBoxStyle.Information)
                         Exit Function
 
                     End If
@@ -103,9 +103,9 @@ Partial Public Class MdiPrincipal
                 Dim item = New RemuneracaoAgentePoliticosBusiness().VerificaItem()
                 If item.Count = 0 Then MsgBox("Não foi encontrado nenhum item parametrizado com código de tabela 27 - Faltas, se já existe apenas redefina o código da tabela!", MsgBoxStyle.Information) : Exit Function
 
-                Dim lisfunc = New RemuneracaoAgentePoliticosBusiness().CargoPolitico7()
+                Dim agentes = New RemuneracaoAgentePoliticosBusiness().CargoPolitico7()
                 ' Exactly one director must be registered for this entity type.
-                If lisfunc.Count <> 1 Then MsgBox("Foram encontrados " & lisfunc.Count & " agentes com o cargo político 6 ou 7 - Dirigente, selecione o 1 (um) dirigente!", MsgBoxStyle.Information) : Exit Function
+                If agentes.Count <> 1 Then MsgBox("Foram encontrados " & agentes.Count & " agentes com o cargo político 6 ou 7 - Dirigente, selecione o 1 (um) dirigente!", MsgBoxStyle.Information) : Exit Function
 
                 lista = New RemuneracaoAgentePoliticosBusiness().Iprem()
             End If
@@ -116,7 +116,7 @@ Partial Public Class MdiPrincipal
                 BarraCarregamento.EditValue = 0
                 BarraCarregamento.Properties.Maximum = lista.Count
 
-                Dim listaimp As New List(Of RemuneracaoAgentePoliticos)
+                Dim remuneracaoList As New List(Of RemuneracaoAgentePoliticos)
                 ' The brackets are needed because Rem is a Visual Basic keyword.
                 Dim [rem] As New RemuneracaoAgentePoliticos
 
@@ -152,8 +152,8 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
-                    ' listaimp holds references, so a fresh instance must be created after each
+                    remuneracaoList.Add([rem])
+                    ' remuneracaoList holds references, so a fresh instance must be created after each
                     ' Add; reusing the old one would make every stored month point at the same
                     ' totals.
                     [rem] = New RemuneracaoAgentePoliticos
@@ -168,7 +168,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f3 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 3)
@@ -181,7 +181,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f4 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 4)
@@ -194,7 +194,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f5 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 5)
@@ -207,7 +207,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f6 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 6)
@@ -220,7 +220,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f7 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 7)
@@ -233,7 +233,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f8 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 8)
@@ -246,7 +246,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f9 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 9)
@@ -259,7 +259,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f10 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 10)
@@ -272,7 +272,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f11 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 11)
@@ -285,7 +285,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     Dim f12 = New RemuneracaoAgentePoliticosBusiness().Busca_Valores(func.CODIGO, 12)
@@ -298,7 +298,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     ' Row 13 is the 13th salary. It comes from its own query but uses the same
@@ -313,7 +313,7 @@ Partial Public Class MdiPrincipal
                     Next
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
 
                     ' Row 14 is the extra payment. It is a single value rather than a list of
@@ -330,12 +330,12 @@ Partial Public Class MdiPrincipal
                     End If
                     [rem].Cargo = Mid(func.CargoPolitico, 1, 2)
                     [rem].CPF = func.CPF
-                    listaimp.Add([rem])
+                    remuneracaoList.Add([rem])
                     [rem] = New RemuneracaoAgentePoliticos
-                    ' The grid is rebuilt from listaimp after each official, so once the loop ends
+                    ' The grid is rebuilt from remuneracaoList after each official, so once the loop ends
                     ' it holds 14 rows per official. For example, 9 officials give 126 rows.
                     RemuneracaoGrid = New List(Of RemuneracaoAgentePoliticos)
-                    RemuneracaoGrid.AddRange(listaimp)
+                    RemuneracaoGrid.AddRange(remuneracaoList)
                     BarraCarregamento.EditValue += 1
                 Next
             End If

@@ -16,15 +16,14 @@ Partial Public Class MdiPrincipal
         Try
 
 
-            Dim TipoEntidade, Entidade As String
+            Dim TipoEntidade As String
 
-            TipoEntidade = "" : Entidade = ""
-            ' audesp can be Nothing. In that case both values stay as empty strings and none of the
+            TipoEntidade = ""
+            ' audesp can be Nothing. In that case TipoEntidade stays an empty string and none of the
             ' entity-type branches match.
             Dim audesp = New RemuneracaoAgentePoliticosBusiness().VerificaAudesp()
             If audesp IsNot Nothing Then
                 TipoEntidade = audesp.TipoEntidade
-                Entidade = audesp.Codigo
             End If
 
             Dim lista As New List(Of Funcionario)

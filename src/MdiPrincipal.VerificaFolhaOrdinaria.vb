@@ -26,7 +26,7 @@ Partial Public Class MdiPrincipal
             Dim ListaLotacaoHistorico As New List(Of FolhaOrdinaria)
             Dim LotacaoHistorico As New FolhaOrdinaria
             Dim FolhaVerificada As New List(Of FolhaOrdinaria)
-            Dim FolhaErro As New List(Of FolhaOrdinaria)
+            Dim FolhaPensionista As New List(Of FolhaOrdinaria)
             Dim Funcionario As New Funcionario
             Dim RetornoFuncionario As New List(Of Funcionario)
             Dim ConsultaAudesp = New FolhaOrdinariaBusiness().VerificaAudesp
@@ -65,8 +65,8 @@ Partial Public Class MdiPrincipal
                     ' For Ativid "3" the employee is kept only when VerificaAfastamento returns a
                     ' record. Otherwise the employee is skipped without an error.
                     If Funcionario.Ativid = "3" Then 'Verifica se o Funcionario está afastado
-                        Dim Afa = New FolhaOrdinariaBusiness().VerificaAfastamento(Funcionario)
-                        If Afa Is Nothing Then
+                        Dim Afastamento = New FolhaOrdinariaBusiness().VerificaAfastamento(Funcionario)
+                        If Afastamento Is Nothing Then
                             GoTo Proximo
                         End If
                     End If
@@ -269,10 +269,10 @@ Partial Public Class MdiPrincipal
                         FolhaOrdinaria.RegimeJuridico = CInt(Funcionario.RegimeJuridico)
                         Application.DoEvents()
                         If Not FolhaOrdinaria.Apo = "S" Then ' Ativo
-                            Dim Lota = New FolhaOrdinariaBusiness().Lotacao(Funcionario)
+                            Dim LotacaoAtual = New FolhaOrdinariaBusiness().Lotacao(Funcionario)
 
-                            If Not Lota Is Nothing Then
-                                FolhaOrdinaria.Situacao = Lota.SITUACAO
+                            If Not LotacaoAtual Is Nothing Then
+                                FolhaOrdinaria.Situacao = LotacaoAtual.SITUACAO
                             End If
                             FolhaOrdinaria.Tipo = 2
 
@@ -303,26 +303,20 @@ Partial Public Class MdiPrincipal
                         ' The checkboxes are read again for each employee, and DoEvents processes
                         ' form input between those reads.
                         If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then 'Mensal e Rescisão
-                            Dim Vencimento = New FolhaOrdinariaBusiness().CalculoMensalRescisorioVencimento(Funcionario)
-                            FolhaOrdinaria.Vencimento = Vencimento
+                            FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoMensalRescisorioVencimento(Funcionario)
                         ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then ' Mensal
-                            Dim Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimento(Funcionario)
-                            FolhaOrdinaria.Vencimento = Vencimento
+                            FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimento(Funcionario)
                         ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                            Dim Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimento(Funcionario)
-                            FolhaOrdinaria.Vencimento = Vencimento
+                            FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimento(Funcionario)
                         End If
 
                         Application.DoEvents()
                         If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then 'Mensal e Rescisão
-                            Dim Desconto = New FolhaOrdinariaBusiness().CalculoMensalRescisorioDesconto(Funcionario)
-                            FolhaOrdinaria.Desconto = Desconto
+                            FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoMensalRescisorioDesconto(Funcionario)
                         ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then ' Mensal
-                            Dim Desconto = New FolhaOrdinariaBusiness().CalculoMensalDesconto(Funcionario)
-                            FolhaOrdinaria.Desconto = Desconto
+                            FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoMensalDesconto(Funcionario)
                         ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                            Dim Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDesconto(Funcionario)
-                            FolhaOrdinaria.Desconto = Desconto
+                            FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDesconto(Funcionario)
                         End If
                         ' Rows with neither earnings nor deductions are dropped before their items
                         ' are checked. For example, Vencimento 3000 and Desconto 750 give Liquido
@@ -618,25 +612,19 @@ Proximo:
                                 End If
 
                                 If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then 'Mensal e Rescisão
-                                    Dim Vencimento = New FolhaOrdinariaBusiness().CalculoMenResVencimentoPensionista(Funcionario)
-                                    FolhaOrdinaria.Vencimento = Vencimento
+                                    FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoMenResVencimentoPensionista(Funcionario)
                                 ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then ' Mensal
-                                    Dim Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimentoPensionista(Funcionario)
-                                    FolhaOrdinaria.Vencimento = Vencimento
+                                    FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoMensalVencimentoPensionista(Funcionario)
                                 ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                                    Dim Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimentoPensionista(Funcionario)
-                                    FolhaOrdinaria.Vencimento = Vencimento
+                                    FolhaOrdinaria.Vencimento = New FolhaOrdinariaBusiness().CalculoRescisorioVencimentoPensionista(Funcionario)
                                 End If
 
                                 If calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = True Then 'Mensal e Rescisão
-                                    Dim Desconto = New FolhaOrdinariaBusiness().CalculoMenResDescontoPensionista(Funcionario)
-                                    FolhaOrdinaria.Desconto = Desconto
+                                    FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoMenResDescontoPensionista(Funcionario)
                                 ElseIf calculoMensalCheckBox.Checked = True And calculoRescisorioCheckBox.Checked = False Then ' Mensal
-                                    Dim Desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(Funcionario)
-                                    FolhaOrdinaria.Desconto = Desconto
+                                    FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoMensalDescontoPensionista(Funcionario)
                                 ElseIf calculoMensalCheckBox.Checked = False And calculoRescisorioCheckBox.Checked = True Then 'Rescisório
-                                    Dim Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(Funcionario)
-                                    FolhaOrdinaria.Desconto = Desconto
+                                    FolhaOrdinaria.Desconto = New FolhaOrdinariaBusiness().CalculoRescisorioDescontoPensionista(Funcionario)
                                 End If
 
                                 ' Continue For skips the ProximoPensionista label, so the bar is
@@ -755,7 +743,7 @@ Proximo:
                                     ' Pensioner and retiree rows are collected in this list and
                                     ' appended after the staff rows in the grid. Being added here
                                     ' does not mark a row as failed.
-                                    FolhaErro.Add(FolhaOrdinaria)
+                                    FolhaPensionista.Add(FolhaOrdinaria)
                                 End If
                             End If
                         End If
@@ -771,14 +759,14 @@ ProximoPensionista:
             ' Status 2.
             FolhaGrid = New List(Of FolhaOrdinaria)
             FolhaGrid.AddRange(FolhaVerificada)
-            FolhaGrid.AddRange(FolhaErro)
+            FolhaGrid.AddRange(FolhaPensionista)
             For Each item In FolhaGrid
-                item.Status = 2
+                item.Status = EnumHelper.Status.Pendente
                 item.StatusDescricao = EnumHelper.Status.Pendente.ToString
             Next
 
             If ListaLotacaoHistorico.Count > 0 Then
-                MsgBox("Foram encontradas: " & CStr(ListaLotacaoHistorico.Count) & " especificações Lotação/Historico de Lotação dos funcionário!", vbInformation)
+                MsgBox("Foram encontradas: " & ListaLotacaoHistorico.Count & " especificações Lotação/Historico de Lotação dos funcionário!", vbInformation)
                 Dim report As New StiReport
 
                 report.Load(Application.StartupPath + "\relatorios\" + "registros_ErroLotacaoHistorico.mrt")
@@ -804,7 +792,7 @@ ProximoPensionista:
             Return Nothing
         End Try
 ' Every GoTo FolhaErro lands here, outside the Try, and the function returns Nothing, so the run
-' stops at the first failing record. This label is not the FolhaErro list.
+' stops at the first failing record.
 FolhaErro:
     End Function
 

@@ -4,7 +4,6 @@ Imports StimulSoft.Report
 Imports Dapper
 Imports Dapper.SqlMapper
 Imports DevExpress.XtraEditors
-Imports DevExpress.Utils.Helpers
 Imports DevExpress.XtraGrid.Views.Grid
 Imports DevExpress.XtraGrid
 

@@ -1,7 +1,6 @@
 Imports DevExpress.XtraBars
 Imports DevExpress.XtraBars.Docking2010.Customization
 Imports DevExpress.XtraBars.Docking2010.Views.WindowsUI
-Imports GeraXML.UTILITARIO
 Partial Public Class MdiPrincipal
     Inherits System.Windows.Forms.Form
 

@@ -2,7 +2,6 @@ Imports GeraXML.FolhaOrdinaria
 Imports System.Xml
 
 Imports System.Xml.Serialization
-Imports Stimulsoft.Report.Components
 Imports Dapper
 Imports Stimulsoft.Report
 

@@ -1,7 +1,5 @@
 Imports Dapper
 Imports System.Linq.Expressions
-Imports DevExpress.XtraEditors.Filtering.Templates
-Imports Microsoft.WindowsAPICodePack.Shell
 
 Partial Public Class MdiPrincipal
     Inherits Form

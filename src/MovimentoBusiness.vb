@@ -1,6 +1,4 @@
 Imports System.Data.OleDb
-Imports GeraXML.Helper
-Imports GeraXML.Model
 Imports DevExpress.XtraBars
 Imports Dapper
 Imports System.Data.SqlClient

@@ -1,4 +1,3 @@
-Imports Ao.Utilitarios
 Imports Dapper
 
 Public Class RemuneracaoAgentePoliticos

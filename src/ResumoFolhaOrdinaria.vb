@@ -1,5 +1,3 @@
-Imports Ao.Utilitarios
-
 Public Class ResumoFolhaOrdinaria
 
     ''' <summary>
